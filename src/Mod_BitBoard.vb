@@ -356,6 +356,7 @@ Module Mod_BitBoard
         ' The start hash covers every piece on its square, each side's castling rights and Rokert,
         ' and then the en passant file. BondeZobrist takes pieces 1 to 8 only, the pawns.
         bbBrett.Zobrist = 0
+        bbBrett.BondeZobrist = 0
         For FarXTeller = 0 To 1
             For BrikkeNrTeller = 1 To 8
                 bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FarXTeller, BrikkeNrTeller, bbBrett.BrikkeType(FarXTeller, BrikkeNrTeller), bbBrett.BrikkePlass(FarXTeller, BrikkeNrTeller))
@@ -2805,6 +2806,7 @@ KSslutt:
                 If j < 7 Then UtBrett.Brikker(i, j) = InnBrett.Brikker(i, j)
                 UtBrett.BrikkeType(i, j) = InnBrett.BrikkeType(i, j)
                 UtBrett.Lovlig(i, j) = InnBrett.Lovlig(i, j)
+                UtBrett.Truer(i, j) = InnBrett.Truer(i, j)
 
                 ' The copy's move lists start with 31 empty slots each and are not taken from
                 ' InnBrett.
@@ -2876,4 +2878,76 @@ KSslutt:
         If Not UtBrett.Pessent = InnBrett.Pessent Then Likt = False
         LikebbBrett = Likt
     End Function
+
+    ''' <summary>
+    ''' The board: Brikker(colour, type 0..6) are bitboards, type 0 the colour's union; Lovlig,
+    ''' Berørte and Truer are masks per colour and piece number 1..16.
+    ''' </summary>
+    Public Structure bbBrettType
+        Public Brikker(,) As ULong
+        Public Lovlig(,) As ULong
+        Public Berørte(,) As ULong
+        Public Truer(,) As ULong
+        Public BrikkePlass(,) As Short
+        Public BrikkeType(,) As Byte
+        Public AntTrekk(,) As Short
+        Public AntBrikker(,) As Short
+        Public LovligTabell(,) As TrekkTabellType
+        Public RuteFarge() As Byte
+        Public RuteBrikkeNr() As Byte
+        Public Rokade() As Byte
+        Public Rokert() As Byte
+        Public Poeng() As Integer
+        Public TilleggsPoeng() As Integer
+        Public TilleggsBPoeng() As Integer
+        Public Brikker90 As ULong
+        Public BrikkerDiag1 As ULong
+        Public BrikkerDiag2 As ULong
+        Public Pessent As Byte
+        Public Zobrist As ULong
+        Public BondeZobrist As ULong
+        Public Sjakk As Boolean
+        Public Trekk As Integer
+        Public Trekk50 As Integer
+        Public Tur As Byte
+    End Structure
+
+    ''' <summary>
+    ''' The target squares of one piece, as Trekk2Tabell fills them from slot 1.
+    ''' </summary>
+    Public Structure TrekkTabellType
+        Public Tabell() As Short
+    End Structure
+
+    ''' <summary>
+    ''' What Flytt saves to take a move back: the move, the piece, what was captured, castling,
+    ''' promotion and en passant, and the state that FlyttTilbake restores as it was.
+    ''' </summary>
+    Public Structure UFlyttType
+        Public Fra As Byte
+        Public Til As Byte
+        Public BrikkeType As Byte
+        Public BrikkeTypeSlått As Byte
+        Public BrikkeNrTil As Byte
+        Public PBrikkeNr As Byte
+        Public Rokering As Byte
+        Public NyDronning As Boolean
+        Public SPessent As Boolean
+        Public Pessent As Byte
+        Public Sjakk As Boolean
+        Public Trekk50 As Integer
+        Public Rokade0 As Byte
+        Public Rokade1 As Byte
+        Public Rokert0 As Byte
+        Public Rokert1 As Byte
+        Public Brikker90 As ULong
+        Public BrikkerDiag1 As ULong
+        Public BrikkerDiag2 As ULong
+        Public Zobrist As ULong
+        Public BondeZobrist As ULong
+        Public TilleggsPoeng0 As Integer
+        Public TilleggsPoeng1 As Integer
+        Public TilleggsBPoeng0 As Integer
+        Public TilleggsBPoeng1 As Integer
+    End Structure
 End Module

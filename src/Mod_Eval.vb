@@ -6,6 +6,46 @@ Module Mod_Eval
     Public EvalFaktor As Double
     Public EvalJustering As Integer
 
+    ' Tabellene under fylles av InitierEval. Masker er bitbrett (rute n er bit n); verdier er i
+    ' BrikkePoeng sin skala (bonde 100). Farge 0 er hvit og 1 er sort, og sort er hvit speilet.
+    Public ForanBonde(1, 63) As ULong ' Rutene foran bonden på egen linje
+    Public FriBonde(1, 63) As ULong ' Rutene foran bonden på egen linje og nabolinjene
+    Public BondeStøtte(63) As ULong ' Nabolinjene fra raden bak til raden foran
+    Public BondeStøtteSvakB(1, 63) As ULong ' Nabolinjene bak og på samme rad
+    Public AleneBondeNøkkelFelt(1, 63) As ULong ' Nøkkelfeltene for konge og bonde mot konge
+    Public KongeBønder(1, 63, 6) As Byte ' Skjoldrutene: 1-3 raden foran kongen, 4-6 raden etter; 64 er ingen
+    Public uKongeBønder1(1, 63) As ULong ' Skjoldraden foran kongen
+    Public uKongeBønder2(1, 63) As ULong ' Raden etter den
+    Public AntKBønder(7) As Integer ' Manglende bønder i en skjoldrad på tre ruter
+    Public KSikkerhet(1) As Integer
+    Public KSikkerhetFradrag(14) As Integer
+    Public KAngrepTillegg(255) As Integer
+    Public KongeiMidt(63) As Integer
+    Public KongeikkeSlutt(1, 63) As Integer
+    Public KongeNærBonde(1, 8) As Integer ' Farge og rad
+    Public MobilitetVerdi(5, 27) As Integer ' Brikketype og antall trekk
+    Public MobilitetSluttVerdi(5, 27) As Integer
+    Public SpringerSvakMobilitet(8) As Integer
+    Public LøperSvakMobilitet(13) As Integer
+    Public BondeVerdi(1, 63) As Integer
+    Public BondeVerdiSlutt(1, 63) As Integer
+    Public BlokkertBondeVerdi(1, 63) As Integer
+    Public FriBondeVerdi(1, 63) As Integer
+    Public FarligFriBondeVerdi(3, 5, 5, 6) As Integer ' Rad fra 5., egne hjelpere, fiendens, fiendens minste type
+    Public DobbelFribondeVerdi(1, 8, 2) As Integer ' Farge, rad og mulighet
+    Public TårnBakBondeVerdi(1, 63) As Integer
+    Public SterkSpringerVerdiH(63) As Integer
+    Public SterkSpringerVerdiS(63) As Integer
+    Public IsolertBonde(9) As Integer ' Linje
+    Public BondeStøtteVerdi(1, 8) As Integer ' Farge og rad
+    Public BondeStøtteMangelVerdi(1, 8) As Integer
+    Public DobbelBondeJusteringAntBønder(16) As Integer ' Antall bønder på brettet
+    Public TårnJusteringAntBønder(16) As Integer
+    Public SpringerJusteringAntBønder(16) As Integer
+    Public LøperJusteringAntBønder(16) As Integer
+    Public LettMotBønderFradrag(8) As Integer
+    Public gSkalerEval As Double
+
     Public Function Eval(ByVal Farge As Byte) As Integer
         Dim Verdi As Integer
         Dim BVerdi(1) As Integer
@@ -1486,5 +1526,157 @@ FeilFarligFriBondeS:
     ''' </summary>
     Public Function VektMidt(ByVal Poeng As Integer) As Single
         If Poeng < 16000 Then VektMidt = 0 Else If Poeng < 17500 Then VektMidt = (Poeng - 16000) / 1500 Else VektMidt = 1
+    End Function
+
+    ''' <summary>
+    ''' Fills the tables above and BrikkeEval. It reads Rute2X, Rute2Y and the distance tables, so
+    ''' InitierbbBrett calls it after InitierAvstandsTabeller. For each colour d is the step forward
+    ''' (+1 rank for white, -1 for black) and r the rank counted from that colour's own side.
+    ''' </summary>
+    Public Sub InitierEval()
+        Dim F, R, R2, X, Y, X2, Y2, r1, d, fram, i, j, k, Midt As Integer
+        Dim Basis() As Integer = {20, 40, 70, 100}
+        Dim FriVerdi() As Integer = {0, 0, 5, 10, 20, 35, 60, 100, 0}
+
+        gSkalerEval = 1
+        For i = 0 To 7
+            AntKBønder(i) = 3 - AntTrekk(CULng(i))
+        Next
+        For i = 0 To 14
+            KSikkerhetFradrag(i) = -i * (i + 3) \ 2
+        Next
+        For i = 0 To 255
+            KAngrepTillegg(i) = Math.Min(i * i \ 4, 200)
+        Next
+        For i = 0 To 27
+            ' Mobilitet over et snitt per type gir tillegg, under gir fradrag.
+            MobilitetVerdi(2, i) = (i - 4) * 4 : MobilitetSluttVerdi(2, i) = (i - 4) * 4
+            MobilitetVerdi(3, i) = (i - 6) * 3 : MobilitetSluttVerdi(3, i) = (i - 6) * 4
+            MobilitetVerdi(4, i) = (i - 7) * 2 : MobilitetSluttVerdi(4, i) = (i - 7) * 3
+            MobilitetVerdi(5, i) = i - 13 : MobilitetSluttVerdi(5, i) = (i - 13) * 2
+            If i <= 8 Then SpringerSvakMobilitet(i) = -Math.Max(0, 4 - i) * 5
+            If i <= 13 Then LøperSvakMobilitet(i) = -Math.Max(0, 4 - i) * 5
+        Next
+        For i = 0 To 16
+            DobbelBondeJusteringAntBønder(i) = 6 + (16 - i) \ 2
+            TårnJusteringAntBønder(i) = (10 - i) * 2
+            SpringerJusteringAntBønder(i) = (i - 10) * 2
+            LøperJusteringAntBønder(i) = 10 - i
+            If i <= 8 Then LettMotBønderFradrag(i) = i * 30
+        Next
+        For i = 1 To 8
+            IsolertBonde(i) = 8 + 2 * Math.Min(i - 1, 8 - i)
+        Next
+        For i = 0 To 3
+            For j = 0 To 5
+                For k = 0 To 5
+                    For R = 1 To 6
+                        ' Flere egne hjelpere enn fiendens gjør fribonden farligere, og mest når
+                        ' fienden ikke har noen brikke (type 6) foran den.
+                        fram = Math.Max(0, Basis(i) + (j - k) * Basis(i) \ 4)
+                        If R = 6 Then fram += Basis(i) \ 2
+                        FarligFriBondeVerdi(i, j, k, R) = fram
+                    Next
+                Next
+            Next
+        Next
+
+        For R = 0 To 63
+            X = Rute2X(R) : Y = Rute2Y(R)
+            Midt = KantXAvstand(R) + KantYAvstand(R) ' 0 i hjørnet og 6 på de fire midtrutene
+            KongeiMidt(R) = Midt * 5
+            For F = 0 To 1
+                If F = 0 Then d = 1 : r1 = Y Else d = -1 : r1 = 9 - Y
+                For i = 1 To 6
+                    KongeBønder(F, R, i) = 64
+                Next
+                For R2 = 0 To 63
+                    X2 = Rute2X(R2) : Y2 = Rute2Y(R2)
+                    fram = (Y2 - Y) * d
+                    If X2 = X And fram > 0 Then ForanBonde(F, R) = ForanBonde(F, R) Or En << R2
+                    If Math.Abs(X2 - X) <= 1 And fram > 0 Then FriBonde(F, R) = FriBonde(F, R) Or En << R2
+                    If Math.Abs(X2 - X) = 1 And fram <= 0 Then BondeStøtteSvakB(F, R) = BondeStøtteSvakB(F, R) Or En << R2
+                    If F = 0 And Math.Abs(X2 - X) = 1 And Math.Abs(fram) <= 1 Then BondeStøtte(R) = BondeStøtte(R) Or En << R2
+                    If Math.Abs(X2 - X) <= 1 And (fram = 1 Or fram = 2) Then
+                        KongeBønder(F, R, (fram - 1) * 3 + X2 - X + 2) = R2
+                        If fram = 1 Then uKongeBønder1(F, R) = uKongeBønder1(F, R) Or En << R2
+                        If fram = 2 Then uKongeBønder2(F, R) = uKongeBønder2(F, R) Or En << R2
+                    End If
+                    ' Nøkkelfelt: for en kantbonde de to rutene på nabolinjen nærmest
+                    ' forvandlingen, ellers to rader foran bonden, fra 5. rad også raden foran.
+                    If X = 1 Or X = 8 Then
+                        If Math.Abs(X2 - X) = 1 And fram > 0 And r1 + fram >= 7 Then AleneBondeNøkkelFelt(F, R) = AleneBondeNøkkelFelt(F, R) Or En << R2
+                    ElseIf Math.Abs(X2 - X) <= 1 And (fram = 2 And r1 < 7 Or fram = 1 And r1 >= 5) Then
+                        AleneBondeNøkkelFelt(F, R) = AleneBondeNøkkelFelt(F, R) Or En << R2
+                    End If
+                Next R2
+
+                ' Bønder: sentrumsbønder fram i midtspillet, alle bønder fram i sluttspillet.
+                BondeVerdiSlutt(F, R) = Math.Max(0, r1 - 2) * 6
+                BondeVerdi(F, R) = Math.Max(0, Math.Min(r1, 5) - 2) * If(X = 4 Or X = 5, 6, If(X = 3 Or X = 6, 3, 1))
+                BlokkertBondeVerdi(F, R) = If((X = 4 Or X = 5) And r1 <= 3, -10, -5)
+                FriBondeVerdi(F, R) = FriVerdi(r1)
+                TårnBakBondeVerdi(F, R) = Math.Max(0, r1 - 1) * 5
+                If r1 = 1 Then
+                    KongeikkeSlutt(F, R) = If(X = 4 Or X = 5 Or X = 6, 0, 10)
+                Else
+                    KongeikkeSlutt(F, R) = If(r1 = 2, -10, -30)
+                End If
+                If r1 >= 4 And r1 <= 6 And X >= 3 And X <= 6 Then
+                    If F = 0 Then SterkSpringerVerdiH(R) = 10 + (r1 - 4) * 5 Else SterkSpringerVerdiS(R) = 10 + (r1 - 4) * 5
+                End If
+
+                ' BrikkeEval etter type: 1 bonde, 2 springer, 3 løper, 4 tårn, 5 dronning, 6
+                ' konge i midtspillet (0, kongen styres av KongeikkeSlutt og sikkerheten) og 7
+                ' konge i sluttspillet.
+                BrikkeEval(F, 1, R) = BondeVerdiSlutt(F, R)
+                BrikkeEval(F, 2, R) = Midt * 4 - 10
+                BrikkeEval(F, 3, R) = Midt * 2 - 4
+                BrikkeEval(F, 4, R) = If(r1 = 7, 10, 0)
+                BrikkeEval(F, 5, R) = Midt - 2
+                BrikkeEval(F, 7, R) = KongeiMidt(R)
+            Next F
+        Next R
+
+        For F = 0 To 1
+            For Y = 1 To 8
+                If F = 0 Then r1 = Y Else r1 = 9 - Y
+                KongeNærBonde(F, Y) = Math.Max(0, r1 - 2)
+                BondeStøtteVerdi(F, Y) = (r1 - 1) * 2
+                BondeStøtteMangelVerdi(F, Y) = -3
+                DobbelFribondeVerdi(F, Y, 1) = (r1 - 1) * 5
+                DobbelFribondeVerdi(F, Y, 2) = (r1 - 1) * 10
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Names the ending from each side's count of pawns, knights, bishops, rooks and queens
+    ''' (H white, S black), as Eval's Select reads it: 1 king against king, 2 king and pawn against
+    ''' king, 3 one bishop each and nothing else but pawns, 4 rook against a knight or bishop with no
+    ''' pawns, 5 one rook each and a single pawn, 6 only pawns, 7 queen against rook, 8 and 9 white
+    ''' or black bishop and pawn against the bare king. 0 is any other position.
+    ''' </summary>
+    Public Function SluttSpillType(ByVal HB As Short, ByVal HS As Short, ByVal HL As Short, ByVal HT As Short, ByVal HD As Short, _
+                                   ByVal SB As Short, ByVal SS As Short, ByVal SL As Short, ByVal ST As Short, ByVal SD As Short) As Byte
+        Dim HOff, SOff As Integer
+        HOff = HS + HL + HT + HD
+        SOff = SS + SL + ST + SD
+        If HOff + SOff = 0 Then
+            If HB + SB = 0 Then Return 1
+            If HB + SB = 1 Then Return 2
+            Return 6
+        End If
+        If HL = 1 And SL = 1 And HOff = 1 And SOff = 1 Then Return 3
+        If HB + SB = 0 Then
+            If HT = 1 And HOff = 1 And SOff = 1 And ST = 0 And SD = 0 Then Return 4
+            If ST = 1 And SOff = 1 And HOff = 1 And HT = 0 And HD = 0 Then Return 4
+            If HD = 1 And HOff = 1 And ST = 1 And SOff = 1 Then Return 7
+            If SD = 1 And SOff = 1 And HT = 1 And HOff = 1 Then Return 7
+        End If
+        If HT = 1 And ST = 1 And HOff = 1 And SOff = 1 And HB + SB = 1 Then Return 5
+        If HL = 1 And HOff = 1 And HB = 1 And SOff + SB = 0 Then Return 8
+        If SL = 1 And SOff = 1 And SB = 1 And HOff + HB = 0 Then Return 9
+        Return 0
     End Function
 End Module

@@ -875,5 +875,35 @@ Friend Module Mod_Init
         End If
     End Function
 
+    ''' <summary>
+    ''' One hash entry. Type 1 is an exact value, 2 an upper bound and 3 a lower bound; Trekk is
+    ''' the move number it was written at.
+    ''' </summary>
+    Public Structure TranspTabellType
+        Public Zobrist As ULong
+        Public Dybde As Short
+        Public Fra As Byte
+        Public Til As Byte
+        Public Trekk As Byte
+        Public Type As Byte
+        Public Verdi As Integer
+    End Structure
 
+    ''' <summary>
+    ''' A position played in the game and how many times it has stood on the board.
+    ''' </summary>
+    Public Structure SpilteTrekkType
+        Public Zobrist As ULong
+        Public Ant As Integer
+    End Structure
+
+    ''' <summary>
+    ''' The pawn score of one pawn structure, with its passed pawns for each side.
+    ''' </summary>
+    Public Structure BondeHashType
+        Public Zobrist As ULong
+        Public Verdi As Integer
+        Public HFri As Integer
+        Public SFri As Integer
+    End Structure
 End Module

@@ -1,8 +1,6 @@
 Partial Public Class ufSjakk
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliSeconds As Long)
-
     Private Sub cbStartSpill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbStartSpill.Click
         Dim B As Integer
         Dim Svar As String
@@ -25,6 +23,7 @@ Partial Public Class ufSjakk
                 For B = 1 To 10000
                     Bok(0, B) = ÅpnBok(B)
                 Next B
+                AktivBok = 0
                 ' Reset so that VisMaskinTrekk tags lines with " Bok" again while the book is in
                 ' use.
                 BokFerdig = False
@@ -134,8 +133,7 @@ Partial Public Class ufSjakk
     Private Sub MenneskeFlytt()
         Dim Lovlig, Slutt As Boolean
         Dim Svar As String
-        Dim Brikke As Integer
-        Dim Fra, Til, H As Byte
+        Dim Fra, Til As Byte
         Fra = S2Rute(tbFra.Text)
         Til = S2Rute(tbTil.Text)
         ' Break asks any running search to stop. The loop then spins until TenkFerdig is True, so
@@ -157,36 +155,7 @@ Partial Public Class ufSjakk
                     ' Flytt2 leaves type 5 on Til. Any other choice XORs type 5 out and the chosen
                     ' type in, both in the Zobrist key and in the bitboards, so the key matches
                     ' the one for the same position reached directly.
-                    If CDbl(Svar) <> 5 Then
-                        Brikke = bbBrett.RuteBrikkeNr(Til)
-                        H = bbBrett.RuteFarge(Til)
-                        'Rett Zobrist verdien
-                        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(H, Brikke, 5, Til)
-                        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(H, Brikke, CInt(Svar), Til)
-                        'Rett bitboardet
-                        bbBrett.Brikker(H, 5) = bbBrett.Brikker(H, 5) Xor (En << Til)
-                        bbBrett.Brikker(H, CInt(Svar)) = bbBrett.Brikker(H, CInt(Svar)) Xor (En << Til)
-                        'Fra bonde til Dronning
-                        bbBrett.BrikkeType(H, Brikke) = CShort(Svar)
-                        ' Counts are kept in the range 0 to 2. The type-5 count never goes below
-                        ' zero and the chosen type's count stops at 2.
-                        If bbBrett.AntBrikker(H, 5) > 0 Then bbBrett.AntBrikker(H, 5) = bbBrett.AntBrikker(H, 5) - 1
-                        bbBrett.AntBrikker(H, CInt(Svar)) = bbBrett.AntBrikker(H, CInt(Svar)) + 1
-                        If bbBrett.AntBrikker(H, CInt(Svar)) > 2 Then bbBrett.AntBrikker(H, CInt(Svar)) = 2
-                        'Rett Brikkepoengene
-                        bbBrett.Poeng(H) = bbBrett.Poeng(H) - (BrikkePoeng(5) - BrikkePoeng(CInt(Svar)))
-                        If CDbl(Svar) = 2 Then
-                            If (bbBrett.Brikker(ByttFarge(H), 6) And SpringerTabell(Til)) Then
-                                bbBrett.Sjakk = True
-                            End If
-                        End If
-                        If H = 0 Then
-                            OppdaterHBrikkeTrekk(Brikke, CShort(Svar))
-                        Else
-                            OppdaterSBrikkeTrekk(Brikke, CShort(Svar))
-                        End If
-                        BeregnAlleBrikker()
-                    End If
+                    Forvandle(Til, Svar)
                 End If
                 ' This is recorded after the promotion fix, so the counter is keyed on the final
                 ' piece. The slot is Zobrist Mod 100000, and the stored key lets SjekkSlutt tell
@@ -241,6 +210,45 @@ Partial Public Class ufSjakk
         ' Restarted on every path, legal move or not, so the next charge measures from this point.
         Tid1 = My.Computer.Clock.TickCount
         BeregnAlleBrikker()
+    End Sub
+
+    ''' <summary>
+    ''' Turns the queen that Flytt2 left on Til into the piece chosen in Svar ("4" rook, "3"
+    ''' bishop, "2" knight); "5" keeps the queen.
+    ''' </summary>
+    Friend Sub Forvandle(ByVal Til As Byte, ByVal Svar As String)
+        Dim Brikke As Integer
+        Dim H As Byte
+        If CDbl(Svar) <> 5 Then
+            Brikke = bbBrett.RuteBrikkeNr(Til)
+            H = bbBrett.RuteFarge(Til)
+            'Rett Zobrist verdien
+            bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(H, Brikke, 5, Til)
+            bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(H, Brikke, CInt(Svar), Til)
+            'Rett bitboardet
+            bbBrett.Brikker(H, 5) = bbBrett.Brikker(H, 5) Xor (En << Til)
+            bbBrett.Brikker(H, CInt(Svar)) = bbBrett.Brikker(H, CInt(Svar)) Xor (En << Til)
+            'Fra bonde til Dronning
+            bbBrett.BrikkeType(H, Brikke) = CShort(Svar)
+            ' Counts are kept in the range 0 to 2. The type-5 count never goes below
+            ' zero and the chosen type's count stops at 2.
+            If bbBrett.AntBrikker(H, 5) > 0 Then bbBrett.AntBrikker(H, 5) = bbBrett.AntBrikker(H, 5) - 1
+            bbBrett.AntBrikker(H, CInt(Svar)) = bbBrett.AntBrikker(H, CInt(Svar)) + 1
+            If bbBrett.AntBrikker(H, CInt(Svar)) > 2 Then bbBrett.AntBrikker(H, CInt(Svar)) = 2
+            'Rett Brikkepoengene
+            bbBrett.Poeng(H) = bbBrett.Poeng(H) - (BrikkePoeng(5) - BrikkePoeng(CInt(Svar)))
+            If CDbl(Svar) = 2 Then
+                If (bbBrett.Brikker(ByttFarge(H), 6) And SpringerTabell(Til)) Then
+                    bbBrett.Sjakk = True
+                End If
+            End If
+            If H = 0 Then
+                OppdaterHBrikkeTrekk(Brikke, CShort(Svar))
+            Else
+                OppdaterSBrikkeTrekk(Brikke, CShort(Svar))
+            End If
+            BeregnAlleBrikker()
+        End If
     End Sub
 
     Private Sub MaskinFlytt()

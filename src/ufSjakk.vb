@@ -95,7 +95,9 @@ Partial Public Class ufSjakk
     ''' Sleep blocks the thread that calls it. If it is called on the form's thread, the window
     ''' neither repaints nor handles input until the call returns.
     ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliSeconds As Long)
+    Private Sub Sleep(ByVal dwMilliSeconds As Long)
+        System.Threading.Thread.Sleep(CInt(dwMilliSeconds))
+    End Sub
 
     ''' <summary>
     ''' InitializeComponent must run before anything touches a control field. Until it has run,
