@@ -3,7 +3,7 @@
 # standard input, from the test output folder (the program reads and writes its files there).
 set -euo pipefail
 cd "$(dirname "$0")/.."
-dotnet build tests/Sjakk.Tests -c Release -nologo -v q
+dotnet build tests/Sjakk.Tests -c Release -nologo -v q -clp:ErrorsOnly
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd tests/Sjakk.Tests/bin/Release/net48
 export MONO_IOMAP=all
