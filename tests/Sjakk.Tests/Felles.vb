@@ -77,6 +77,8 @@ Friend Module Felles
         f.chbMaskinHvit.Checked = False
         f.chbMaskinSort.Checked = False
         f.chbPermBrain.Checked = False
+        MaskinSpill(0) = False
+        MaskinSpill(1) = False
         f.tbDybden.Text = "2"
         f.SpillStartet = False
         Klikk("cbStartSpill_Click")
