@@ -641,8 +641,10 @@ Partial Public Class ufSjakk
                 ' For example, 36 gives 36,000,000 / 18 = 2,000,000.
                 HashSize = (tbHashSize.Text * 1000 ^ 2) / 18
             End If
-            ' Preserve keeps entries below the new bound, and shrinking drops the rest.
+            ' Preserve keeps entries below the new bound, and shrinking drops the rest. Both tables
+            ' keep the same size, as Load gives them.
             ReDim Preserve TranspTabell(HashSize)
+            ReDim Preserve TranspTabell2(HashSize)
 
         End If
 

@@ -273,6 +273,9 @@ Public Class VinduTester
         f.tbHashSize.Text = "1"
         Assert.Equal(CULng(1000000 / 18), HashSize)
         Assert.Equal(CLng(HashSize) + 1, TranspTabell.LongLength)
+        Klikk("bbSlettHash_Click")
+        f.tbHashSize.Text = "2"
+        Assert.Equal(CLng(HashSize) + 1, TranspTabell2.LongLength)
         f.tbRandom.Text = "3"
         Assert.Equal(6, gRandom)
         f.tbRandom.Text = "0"
