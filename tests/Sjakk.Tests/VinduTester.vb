@@ -223,7 +223,7 @@ Public Class VinduTester
         Assert.Contains("Du har ikke lastet ned åpningsboken", Melding(0))
         Assert.False(f.chbÅpningsBok.Checked)
 
-        File.WriteAllText("Openings.txt", vbCrLf & "E2E4 H7H5 G1F3 " & vbCrLf & "D2D4 D7D5 " & vbCrLf)
+        File.WriteAllText("Openings.txt", vbCrLf & "E2E4 H7H5 G1F3 " & vbCrLf & "D2D4 A7A6 " & vbCrLf)
         ReDim ÅpnBok(10000)
         LesÅpningsBok()
         f.chbÅpningsBok.Checked = True
@@ -236,6 +236,11 @@ Public Class VinduTester
         Flytt("E2", "E4")
         Assert.EndsWith("H7H5", CStr(f.lbTrekk.Items(1)))
         Assert.EndsWith(" Bok", f.tbLinje.Text)
+        ' A new game starts from the whole book again.
+        NyttSpill()
+        f.chbMaskinSort.Checked = True
+        Flytt("D2", "D4")
+        Assert.EndsWith("A7A6", CStr(f.lbTrekk.Items(1)))
         f.chbÅpningsBok.Checked = False
         f.chbMaskinSort.Checked = False
     End Sub
