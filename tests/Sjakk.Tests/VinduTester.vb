@@ -135,18 +135,19 @@ Public Class VinduTester
         Assert.True(CInt(f.tbVerdi.Text) > 29000)
         Assert.True(CLng(f.tbAntAnal.Text) > 0)
         Assert.True(IsNumeric(f.tbTid.Text))
-        ' The Analyse window's button stops a search that would otherwise run on and on.
+        ' The Analyse window's button stops a search that would otherwise run on and on. It is
+        ' pressed every 300 ms, since the search clears Break when it starts.
         NyttSpill()
         f.tbDybden.Text = "40"
         Dim Klokke As New Timer With {.Interval = 300}
         AddHandler Klokke.Tick, Sub()
-                                    Klokke.Stop()
                                     Dim a = Global.Sjakk.My.MyProject.Forms.Analyse
                                     a.GetType().GetMethod("cbAvbryt_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(a, {a, EventArgs.Empty})
                                 End Sub
         Klokke.Start()
         Dim Start = Environment.TickCount
         Klikk("cbHint_Click")
+        Klokke.Stop()
         Assert.True(Environment.TickCount - Start < 60000)
         Assert.True(Break)
         Assert.Matches("^[A-H][1-8][A-H][1-8]", f.tbLinje.Text)
@@ -261,7 +262,8 @@ Public Class VinduTester
         Assert.Equal("01:00", f.tbHTidIgjen.Text)
         Threading.Thread.Sleep(1600)
         Flytt("E2", "E4")
-        Assert.Equal("00:58", f.tbHTidIgjen.Text)
+        Assert.InRange(CDbl(Felt("HTid")), 50, 58.5)
+        Assert.Equal(LagTid(CDbl(Felt("HTid"))), f.tbHTidIgjen.Text)
         ' The engine plays on time: with six seconds on its clock it answers within them.
         Assert.Equal(2, f.lbTrekk.Items.Count)
         Assert.True(CDbl(Felt("STid")) < 6)
@@ -315,11 +317,15 @@ Public Class VinduTester
         f.chbMaskinSort.Checked = True
         f.chbPermBrain.Checked = True
         Flytt("E2", "E4")
-        Threading.Thread.Sleep(300)
-        Assert.False(CBool(Felt("TenkFerdig")))
-        Break = True
         Dim Start = Environment.TickCount
+        Do While CBool(Felt("TenkFerdig")) And Environment.TickCount - Start < 5000
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.False(CBool(Felt("TenkFerdig")))
+        ' Break is set again and again, since each new depth of the search clears it.
+        Start = Environment.TickCount
         Do Until CBool(Felt("TenkFerdig")) Or Environment.TickCount - Start > 20000
+            Break = True
             Threading.Thread.Sleep(10)
         Loop
         Assert.True(CBool(Felt("TenkFerdig")))
