@@ -1083,6 +1083,7 @@ Partial Class ufSjakk
         Me.lMelding.Name = "lMelding"
         Me.lMelding.Size = New System.Drawing.Size(368, 33)
         Me.lMelding.TabIndex = 98
+        Me.lMelding.UseCompatibleTextRendering = True
         Me.lMelding.Text = "                                            "
         '
         'lx1

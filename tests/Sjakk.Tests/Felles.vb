@@ -12,6 +12,8 @@ Friend Module Felles
     ''' The My.Forms default instance that the program starts with, shown once so that Load runs.
     ''' </summary>
     Friend Function Vindu() As ufSjakk
+        ' The program's start turns compatible text rendering off before its window is made.
+        Application.SetCompatibleTextRenderingDefault(False)
         Dim f As ufSjakk = Global.Sjakk.My.MyProject.Forms.ufSjakk
         If Not f.Visible Then
             f.Show()

@@ -60,6 +60,14 @@ Public Class VinduTester
         f.tbDybden.Text = "2"
         Flytt("E2", "E5")
         Assert.Equal("Ulovlig trekk", f.lMelding.Text)
+        ' The message is drawn on the screen, not only set: its box holds dark text pixels.
+        f.Activate()
+        f.Refresh()
+        Application.DoEvents()
+        Using Bilde As New Bitmap(f.lMelding.Width, f.lMelding.Height), g = Graphics.FromImage(Bilde)
+            g.CopyFromScreen(f.lMelding.PointToScreen(Point.Empty), Point.Empty, Bilde.Size)
+            Assert.Contains(Enumerable.Range(0, Bilde.Width * Bilde.Height).Select(Function(i) Bilde.GetPixel(i Mod Bilde.Width, i \ Bilde.Width).GetBrightness()), Function(b) b < 0.3)
+        End Using
         Assert.Equal(0, bbBrett.Trekk)
         Flytt("E2", "E4")
         Assert.Equal(2, f.lbTrekk.Items.Count)
@@ -339,10 +347,11 @@ Public Class VinduTester
         Klikk("cbAlternativer_Click")
         Assert.Equal("Vis alternativer", f.cbAlternativer.Text)
         Assert.Equal(525, f.Width)
+        ' On the 1920-wide screen the advanced panel takes the large layout.
         f.chbAvansert.Checked = True
-        Assert.Equal(732, f.Height)
+        Assert.Equal(1380, f.Width)
         f.chbAvansert.Checked = False
-        Assert.Equal(548, f.Height)
+        Assert.Equal(1200, f.Width)
     End Sub
 
 End Class
