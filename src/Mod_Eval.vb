@@ -1652,10 +1652,11 @@ FeilFarligFriBondeS:
 
     ''' <summary>
     ''' Names the ending from each side's count of pawns, knights, bishops, rooks and queens
-    ''' (H white, S black), as Eval's Select reads it: 1 king against king, 2 king and pawn against
-    ''' king, 3 one bishop each and nothing else but pawns, 4 rook against a knight or bishop with no
-    ''' pawns, 5 one rook each and a single pawn, 6 only pawns, 7 queen against rook, 8 and 9 white
-    ''' or black bishop and pawn against the bare king. 0 is any other position.
+    ''' (H white, S black), as Eval's Select reads it: 1 a bare king on either side where no other
+    ''' number fits, 2 king and pawn against king, 3 one bishop each and nothing else but pawns, 4
+    ''' rook against a knight or bishop with no pawns, 5 one rook each and a single pawn, 6 only
+    ''' pawns, 7 queen against rook, 8 and 9 white or black bishop and pawn against the bare king. 0
+    ''' is any other position.
     ''' </summary>
     Public Function SluttSpillType(ByVal HB As Short, ByVal HS As Short, ByVal HL As Short, ByVal HT As Short, ByVal HD As Short, _
                                    ByVal SB As Short, ByVal SS As Short, ByVal SL As Short, ByVal ST As Short, ByVal SD As Short) As Byte
@@ -1677,6 +1678,7 @@ FeilFarligFriBondeS:
         If HT = 1 And ST = 1 And HOff = 1 And SOff = 1 And HB + SB = 1 Then Return 5
         If HL = 1 And HOff = 1 And HB = 1 And SOff + SB = 0 Then Return 8
         If SL = 1 And SOff = 1 And SB = 1 And HOff + HB = 0 Then Return 9
+        If HOff + HB = 0 Or SOff + SB = 0 Then Return 1
         Return 0
     End Function
 End Module

@@ -237,11 +237,8 @@ Partial Public Class ufSjakk
             If bbBrett.AntBrikker(H, CInt(Svar)) > 2 Then bbBrett.AntBrikker(H, CInt(Svar)) = 2
             'Rett Brikkepoengene
             bbBrett.Poeng(H) = bbBrett.Poeng(H) - (BrikkePoeng(5) - BrikkePoeng(CInt(Svar)))
-            If CDbl(Svar) = 2 Then
-                If (bbBrett.Brikker(ByttFarge(H), 6) And SpringerTabell(Til)) Then
-                    bbBrett.Sjakk = True
-                End If
-            End If
+            ' The new piece gives check or not by itself, whatever the queen did.
+            bbBrett.Sjakk = Not FullSjakkSjekk(bbBrett, bbBrett.BrikkePlass(bbBrett.Tur, 13), bbBrett.Tur)
             If H = 0 Then
                 OppdaterHBrikkeTrekk(Brikke, CShort(Svar))
             Else

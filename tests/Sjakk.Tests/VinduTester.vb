@@ -102,6 +102,20 @@ Public Class VinduTester
         Assert.Equal("Sjakk!!", f.lMelding.Text)
     End Sub
 
+    ''' <summary>
+    ''' A rook or knight gives check or not by itself, not by the queen that Flytt2 put there.
+    ''' </summary>
+    <Theory>
+    <InlineData("lTårn_Click", "Remis - Patt")>
+    <InlineData("lSpringer_Click", "")>
+    Public Sub Underforvandling_gir_sjakk_bare_fra_den_nye_brikken(Knapp As String, Melding As String)
+        Dim f = NyttSpill("8/kPK5/8/1P6/8/8/8/8 w - - 0 1")
+        MedDialog(Sub() Flytt("B7", "B8"),
+                  Sub(d) d.GetType().GetMethod(Knapp, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {d, EventArgs.Empty}))
+        Assert.False(bbBrett.Sjakk)
+        Assert.Equal(Melding, f.lMelding.Text)
+    End Sub
+
     <Theory>
     <InlineData("rnbqkbnr/pppp1ppp/8/4p3/6P1/5P2/PPPPP2P/RNBQKBNR b KQkq - 0 2", "D8", "H4", "Seier til sort")>
     <InlineData("7k/8/8/6Q1/8/8/8/K7 w - - 0 1", "G5", "G6", "Remis - Patt")>
