@@ -1131,6 +1131,7 @@ Fiskerdig:
         Dim Diff2 As Double
         Dim Ok As Boolean
         Dim lVerdi2, tVerdi As Integer
+        Dim lTidHardStop As Long
 
         FinnTrekkbbIterativ = -9999
 
@@ -1281,8 +1282,13 @@ Fiskerdig:
                     Next ii
 
                     ' The depth-1 search seeds the aspiration window. An AntTrekkAnal of 1
-                    ' afterwards ends the search at depth 1 and plays that move at once.
+                    ' afterwards ends the search at depth 1 and plays that move at once. It
+                    ' always runs to its end, so there is a move however little time is left;
+                    ' the hard stop holds from depth 2.
+                    lTidHardStop = TidHardStop
+                    TidHardStop = Long.MaxValue
                     lVerdi = FinnTrekkbb2(lFra, lTil, False, Farge, 1, 1, lTidlTrekk)
+                    TidHardStop = lTidHardStop
 
                     AnalyseListe(1).AntQuis = AntTrekkQuis
                     AnalyseListe(1).AntTrekk = AntTrekkAnal
@@ -2998,7 +3004,8 @@ Feil:
         AntBøker = 0
         For i = 1 To MaxBok
             BokLinje = UCase(Mid(Bok(AktivBok, i), 2, Lengde))
-            If BokLinje = TTrekkListe Then
+            ' An empty slot (nothing past the skipped first character) is no book line.
+            If BokLinje = TTrekkListe And Mid(Bok(AktivBok, i), 2) <> "" Then
                 AntBøker += 1
                 ' Matching lines are copied to the front of the other book row, which becomes
                 ' AktivBok. Without a match, the active row is left as it was and "" is

@@ -264,8 +264,15 @@ Public Class VinduTester
         f.chbMaskinSort.Checked = True
         Flytt("D2", "D4")
         Assert.EndsWith("A7A6", CStr(f.lbTrekk.Items(1)))
-        f.chbÅpningsBok.Checked = False
+        ' The engine as white opens from the book as well.
         f.chbMaskinSort.Checked = False
+        f.chbMaskinHvit.Checked = True
+        f.SpillStartet = False
+        Klikk("cbStartSpill_Click")
+        Assert.Matches("(E2E4|D2D4)$", CStr(f.lbTrekk.Items(0)))
+        Assert.EndsWith(" Bok", f.tbLinje.Text)
+        f.chbMaskinHvit.Checked = False
+        f.chbÅpningsBok.Checked = False
     End Sub
 
     <Fact>
@@ -289,6 +296,16 @@ Public Class VinduTester
         ' The engine plays on time: with six seconds on its clock it answers within them.
         Assert.Equal(2, f.lbTrekk.Items.Count)
         Assert.True(CDbl(Felt("STid")) < 6)
+        ' With no time left, and no earlier search in the hash, the engine still answers with a
+        ' move, then loses on time.
+        f.tbSTotTid.Text = "0"
+        f.SpillStartet = False
+        Klikk("cbStartSpill_Click")
+        Klikk("bbSlettHash_Click")
+        MedDialog(Sub() Flytt("E2", "E4"), Sub(d) d.DialogResult = DialogResult.No)
+        Assert.Equal(2, f.lbTrekk.Items.Count)
+        Assert.Equal(1, bbBrett.RuteFarge(S2Rute(Right(CStr(f.lbTrekk.Items(1)), 2))))
+        Assert.Equal("Seier til hvit", f.lMelding.Text)
         f.obFastDybde.Checked = True
         Assert.Equal("999", f.tbHTotTid.Text)
         f.tbHTrekkTid.Text = "2"
