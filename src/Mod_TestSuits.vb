@@ -300,6 +300,12 @@ Module Mod_TestSuits
             TestSuits(j).Dybde = NåddDybde
             TestSuits(j).Tid = (Slutt - OppgStart) / 1000
 
+            bmLin = ""
+            For i = 1 To TestSuits(j).AntBm
+                bmLin &= TestSuits(j).bm(i) & " "
+            Next
+            bmLin = Mid(bmLin, 1, Len(bmLin) - 1)
+
             If Dybde > 0 Then
                 Dim muligTrekk As String
                 ' Here the move is taken from the analysis list, not from Feilmelding.
@@ -307,12 +313,9 @@ Module Mod_TestSuits
                 TestSuits(j).Svar = Trekk2PGN(CByte(S2Rute(Mid(muligTrekk, 1, 2))), CByte(S2Rute(Mid(muligTrekk, 3, 2))))
 
                 FunnetSvar = False
-                bmLin = ""
                 For i = 1 To TestSuits(j).AntBm
                     If TestSuits(j).Svar = TestSuits(j).bm(i) Then FunnetSvar = True
-                    bmLin &= TestSuits(j).bm(i) & " "
                 Next
-                bmLin = Mid(bmLin, 1, Len(bmLin) - 1)
 
                 If FunnetSvar = True Then
                     TestSuits(j).Treff = True

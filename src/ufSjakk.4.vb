@@ -594,9 +594,8 @@ Partial Public Class ufSjakk
     Private Sub cbSEE_Click(sender As System.Object, e As System.EventArgs) Handles cbSEE.Click
 
         If tbFra.Text = "" Then
-            ' An empty from box passes 64, the value BrikkePlass holds for a piece not on the
-            ' board.
-            MsgBox(SEE(64, S2Rute(tbTil.Text)))
+            ' An empty from box gives the exchange on the piece standing on Til.
+            MsgBox(SEERute(S2Rute(tbTil.Text)))
         Else
 
             Dim i As Long

@@ -525,7 +525,7 @@ Partial Public Class ufSjakk
         Next
 
         ' The depth is converted from the text box as it stands, so non-numeric text fails here.
-        FlyttAlleTrekk(tbDybden.Text, 0)
+        FlyttAlleTrekk(tbDybden.Text, bbBrett.Tur)
 
         StoppTid = My.Computer.Clock.TickCount
 

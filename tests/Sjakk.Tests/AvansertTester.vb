@@ -62,6 +62,9 @@ Public Class AvansertTester
         MedDialog(Sub() Klikk("cbSEE_Click"))
         Assert.Equal(CStr(SEE(S2Rute("E4"), S2Rute("D5"))), f.tbLinje.Text)
         Assert.InRange(CInt(f.tbLinje.Text), 90, 110)
+        ' With no from square it is the exchange on the piece on Til.
+        f.tbFra.Text = ""
+        Assert.Contains(CStr(SEERute(S2Rute("D5"))), MedDialog(Sub() Klikk("cbSEE_Click"))(0))
         f.tbFra.Text = "E4"
         f.tbTil.Text = "D5"
         Assert.Contains("exd5", MedDialog(Sub() Klikk("cbPGNTest_Click"))(0))
@@ -99,6 +102,11 @@ Public Class AvansertTester
         Dim Melding = MedDialog(Sub() Klikk("cbAlleTrekkTest_Click"))
         Assert.Equal(420, AntTrekkAnal)
         Assert.Contains(" 420 ", Melding(0))
+        ' Black to move counts black's moves: the colours swapped give the same counts.
+        NyttSpill("8/4p1p1/8/1r3P1K/kp5R/3P4/2P5/8 b - - 0 1")
+        f.tbDybden.Text = "3"
+        MedDialog(Sub() Klikk("cbAlleTrekkTest_Click"))
+        Assert.Equal(14 + 191 + 2812, AntTrekkAnal)
     End Sub
 
     <Fact>
@@ -134,6 +142,8 @@ Public Class AvansertTester
         Klikk("cbEPDEval_Click")
         Logg = File.ReadAllLines("Oppg.epd.Log")
         Assert.Equal(3, Logg.Length)
+        Assert.Contains(vbTab & "Ra8#" & vbTab, Logg(0))
+        Assert.Contains(vbTab & "Ra1#" & vbTab, Logg(1))
         Assert.Equal(CStr(Eval(bbBrett.Tur)), Logg(2).Split(vbTab).Last())
     End Sub
 
