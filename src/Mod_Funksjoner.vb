@@ -3005,7 +3005,7 @@ Feil:
         For i = 1 To MaxBok
             BokLinje = UCase(Mid(Bok(AktivBok, i), 2, Lengde))
             ' An empty slot (nothing past the skipped first character) is no book line.
-            If BokLinje = TTrekkListe And Mid(Bok(AktivBok, i), 2) <> "" Then
+            If BokLinje = TTrekkListe AndAlso Mid(Bok(AktivBok, i), 2) <> "" Then
                 AntBøker += 1
                 ' Matching lines are copied to the front of the other book row, which becomes
                 ' AktivBok. Without a match, the active row is left as it was and "" is

@@ -8,12 +8,15 @@ Friend Module Felles
 
     Friend Const StartFEN As String = "rnbqkbnr/pppppppp/8/8/8/8/PPPPPPPP/RNBQKBNR w KQkq - 0 1"
 
+    Sub New()
+        ' The program's start turns compatible text rendering off before its window is made.
+        Application.SetCompatibleTextRenderingDefault(False)
+    End Sub
+
     ''' <summary>
     ''' The My.Forms default instance that the program starts with, shown once so that Load runs.
     ''' </summary>
     Friend Function Vindu() As ufSjakk
-        ' The program's start turns compatible text rendering off before its window is made.
-        Application.SetCompatibleTextRenderingDefault(False)
         Dim f As ufSjakk = Global.Sjakk.My.MyProject.Forms.ufSjakk
         If Not f.Visible Then
             f.Show()
