@@ -50,6 +50,8 @@ Module Mod_TestSuits
         LogFilNavn = OppgFilNavn & ".Log"
 
         FilStr = My.Computer.FileSystem.ReadAllText(OppgFilNavn)
+        ' Lines end in CR; a file whose lines end in LF only has each LF read as a CR.
+        If InStr(FilStr, vbCr) = 0 Then FilStr = Replace(FilStr, vbLf, vbCr)
         Lengde = Len(FilStr)
 
         Ant = 1
@@ -218,6 +220,7 @@ Module Mod_TestSuits
         LogFilNavn = OppgFilNavn & ".Log"
 
         FilStr = My.Computer.FileSystem.ReadAllText(OppgFilNavn)
+        If InStr(FilStr, vbCr) = 0 Then FilStr = Replace(FilStr, vbLf, vbCr)
         Lengde = Len(FilStr)
 
         Ant = 1
@@ -352,6 +355,7 @@ Module Mod_TestSuits
         'Hent opp TestSuits-filen
         OppgFilNavn = ufSjakk.tbOppgFilNavn.Text
         FilStr = My.Computer.FileSystem.ReadAllText(OppgFilNavn)
+        If InStr(FilStr, vbCr) = 0 Then FilStr = Replace(FilStr, vbLf, vbCr)
         Lengde = Len(FilStr)
 
 

@@ -107,8 +107,10 @@ Partial Public Class ufSjakk
         For i = 1 To AntSpill
 
             ' Each line is "name|moves", split at the first "|". For example, "Parti|e2e4e7e5"
-            ' gives name "Parti" and moves "e2e4e7e5".
+            ' gives name "Parti" and moves "e2e4e7e5". A line without "|" is a name with no moves,
+            ' so the list stays in step with the arrays.
             PP = InStr(BareSpill(i), "|")
+            If PP = 0 Then PP = Len(BareSpill(i)) + 1
             SpillNavn(i) = Mid(BareSpill(i), 1, PP - 1)
             SpillTrekk(i) = Mid(BareSpill(i), PP + 1)
             combHistorikk.Items.Add(SpillNavn(i))

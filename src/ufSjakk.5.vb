@@ -537,8 +537,9 @@ Partial Public Class ufSjakk
 
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles tbAntMulti.TextChanged
         ' Clamps the value to 1..5. Writing Text here raises this event again, once, with the
-        ' clamped value. Empty or non-numeric text makes CDbl throw, for example when the box is
-        ' cleared.
+        ' clamped value. Empty or non-numeric text, for example while the box is cleared to type
+        ' a new value, leaves AntMulti as it was.
+        If Not IsNumeric(tbAntMulti.Text) Then Exit Sub
         If CDbl(tbAntMulti.Text) > 5 Then tbAntMulti.Text = 5
         If CDbl(tbAntMulti.Text) < 1 Then tbAntMulti.Text = 1
         AntMulti = tbAntMulti.Text
@@ -547,7 +548,9 @@ Partial Public Class ufSjakk
         End If
     End Sub
     Private Sub tbRandom_TextChanged(sender As Object, e As EventArgs) Handles tbRandom.TextChanged
-        ' Stores twice the entered value. Example: 1.5 gives 3. Empty text makes CDbl throw.
+        ' Stores twice the entered value. Example: 1.5 gives 3. Empty or partly typed text leaves
+        ' gRandom as it was.
+        If Not IsNumeric(tbRandom.Text) Then Exit Sub
         gRandom = CDbl(tbRandom.Text) * 2
     End Sub
 

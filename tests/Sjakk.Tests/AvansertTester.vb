@@ -145,6 +145,10 @@ Public Class AvansertTester
         Assert.Contains(vbTab & "Ra8#" & vbTab, Logg(0))
         Assert.Contains(vbTab & "Ra1#" & vbTab, Logg(1))
         Assert.Equal(CStr(Eval(bbBrett.Tur)), Logg(2).Split(vbTab).Last())
+
+        File.WriteAllText("Oppg.epd", File.ReadAllText("Oppg.epd").Replace(vbCrLf, vbLf))
+        Klikk("cbLesOppgaver_Click")
+        Assert.Equal("3", f.tbOppgAnt.Text)
     End Sub
 
     <Fact>

@@ -324,10 +324,15 @@ Public Class VinduTester
         Assert.Equal(CLng(HashSize) + 1, TranspTabell2.LongLength)
         f.tbRandom.Text = "3"
         Assert.Equal(6, gRandom)
+        f.tbRandom.Text = ""
+        Assert.Equal(6, gRandom)
         f.tbRandom.Text = "0"
         f.tbAntMulti.Text = "9"
         Assert.Equal("5", f.tbAntMulti.Text)
         Assert.Equal(5, AntMulti)
+        f.tbAntMulti.Text = ""
+        f.tbAntMulti.Text = "3"
+        Assert.Equal(3, AntMulti)
         f.chbVisMaskin.Checked = False
         Assert.False(VisAnalyse)
         f.chbVisMaskin.Checked = True
