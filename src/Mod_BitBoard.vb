@@ -1353,6 +1353,7 @@ Module Mod_BitBoard
                     bbBrett.TilleggsBPoeng(1) = bbBrett.TilleggsBPoeng(1) - BrikkeEval(1, 1, Til - 8)
                     bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(1, PessentBrikkeNr, 1, (Til - 8))
                     bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(1, PessentBrikkeNr, 1, 64)
+                    bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(1, PessentBrikkeNr, 1, (Til - 8))
                     bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(1, PessentBrikkeNr, 1, 64)
                     bbBrett.RuteFarge(Til - 8) = 2
                     bbBrett.RuteBrikkeNr(Til - 8) = 0
@@ -1387,6 +1388,7 @@ Module Mod_BitBoard
                     bbBrett.TilleggsBPoeng(0) = bbBrett.TilleggsBPoeng(0) - BrikkeEval(0, 1, Til + 8)
                     bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(0, PessentBrikkeNr, 1, (Til + 8))
                     bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(0, PessentBrikkeNr, 1, 64)
+                    bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(0, PessentBrikkeNr, 1, (Til + 8))
                     bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(0, PessentBrikkeNr, 1, 64)
                     bbBrett.RuteFarge(Til + 8) = 2
                     bbBrett.RuteBrikkeNr(Til + 8) = 0

@@ -549,8 +549,8 @@ FeilEnkelEval:
     Public Function HoldeIgjenDronning() As Integer
         Dim Verdi As Integer
 
-        If bbBrett.Brikker(0, 5) > 0 AndAlso (Full(1) Or Full(2)) = 0 Then Verdi -= 8
-        If bbBrett.Brikker(1, 5) > 0 AndAlso (Full(7) Or Full(8)) = 0 Then Verdi += 8
+        If bbBrett.Brikker(0, 5) > 0 AndAlso ((Full(1) Or Full(2)) And bbBrett.Brikker(0, 5)) = 0 Then Verdi -= 8
+        If bbBrett.Brikker(1, 5) > 0 AndAlso ((Full(7) Or Full(8)) And bbBrett.Brikker(1, 5)) = 0 Then Verdi += 8
 
         HoldeIgjenDronning = Verdi
     End Function
@@ -1290,6 +1290,7 @@ FeilFarligFriBondeS:
                 Rute = LedRuteTabell(BHFri)
                 BHFri = BHFri And FjernLedTabell(Rute)
                 Rute2 = bbBrett.BrikkePlass(0, Rute)
+                Rettig1 = False : Rettig2 = False
                 If (RetnSEE(Rute2, Bonde1) = 2) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
                     Rettig2 = True
                 ElseIf (RetnSEE(Rute2, Bonde2) = 2) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
@@ -1338,6 +1339,7 @@ FeilFarligFriBondeS:
                 Rute = LedRuteTabell(BSFri)
                 BSFri = BSFri And FjernLedTabell(Rute)
                 Rute2 = bbBrett.BrikkePlass(1, Rute)
+                Rettig1 = False : Rettig2 = False
                 If (RetnSEE(Rute2, Bonde1) = 1) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
                     Rettig2 = True
                 ElseIf (RetnSEE(Rute2, Bonde2) = 1) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then

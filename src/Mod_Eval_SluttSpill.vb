@@ -327,7 +327,7 @@ LøserUt:
         'Stoppe bønner som kan bli dronninger
         MaksVerdi = 8 'Setter bare i første omgang
         Dim bak As Integer = 0
-        ' HFri is consumed bit by bit: each pass takes the lowest index and clears it, so HFri is
+        ' HFri is consumed bit by bit: each pass takes the highest index and clears it, so HFri is
         ' at most 1 afterwards. Ant2 first holds that piece index, then the move count.
         While HFri > 1
             Ant2 = LedRuteTabell(HFri)
@@ -345,10 +345,11 @@ LøserUt:
             If Rute2X(bbBrett.BrikkePlass(0, 13)) = ActKol And Rute2Y(bbBrett.BrikkePlass(0, 13)) > Ant3 Then Ant2 += 1
             ' With Farge 1 the side needs one step more margin, as in BareEnBonde.
             If Farge = 0 Then '' Han må være den som vinner for at det det er vunnet
-                ' MaksVerdi becomes the rows left to promote. A passer on row 6 gives 2.
-                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(1, 13), 55 + ActKol) Then MaksVerdi = 8 - Ant3
+                ' MaksVerdi becomes the rows left to promote of the fastest such passer. A passer
+                ' on row 6 gives 2.
+                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(1, 13), 55 + ActKol) AndAlso 8 - Ant3 < MaksVerdi Then MaksVerdi = 8 - Ant3
             Else 'Vinner ikke hvis det er han's tur
-                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(1, 13), 55 + ActKol) - 1 Then MaksVerdi = 8 - Ant3
+                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(1, 13), 55 + ActKol) - 1 AndAlso 8 - Ant3 < MaksVerdi Then MaksVerdi = 8 - Ant3
             End If
 
             ' Edge-file passers get 50 when the opponent has no pawns in the masked files and the
@@ -416,9 +417,9 @@ LøserUt:
 
             If Rute2X(bbBrett.BrikkePlass(1, 13)) = ActKol And Rute2Y(bbBrett.BrikkePlass(1, 13)) < Ant3 Then Ant2 += 1
             If Farge = 1 Then '' Han må være den som vinner for at det det er vunnet
-                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(0, 13), ActKol - 1) Then MinVerdi = Ant3 - 1
+                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(0, 13), ActKol - 1) AndAlso Ant3 - 1 < MinVerdi Then MinVerdi = Ant3 - 1
             Else 'Vinner ikke hvis det er han's tur
-                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(0, 13), ActKol - 1) - 1 Then MinVerdi = Ant3 - 1
+                If Ant2 < RuteAvstand(bbBrett.BrikkePlass(0, 13), ActKol - 1) - 1 AndAlso Ant3 - 1 < MinVerdi Then MinVerdi = Ant3 - 1
             End If
 
             Select Case ActKol
