@@ -137,6 +137,8 @@ Module Mod_Backup
             End If
         End If
 
+        ' 64 is no move, until a move beats a. The null-move search above left its own move in x, y.
+        x = 64 : y = 64
         Teller = 0
         Teller1 = 0
         Dim TFra As Byte
@@ -451,7 +453,8 @@ Eoq:
                         End If
                     End If
                     ' h0 is the bound for this node: 2 (upper) until a move beats a, then 1
-                    ' (exact), and 4 once the cutoff has stored a lower bound, which blocks the
+                    ' (exact), 3 (lower) once a move reaches b, so the last move in the list also
+                    ' stores a lower bound, and 4 once the cutoff has stored one, which blocks the
                     ' final write.
                     If HybbVerdi > a Then    'HistHeur
                         t1 = True
@@ -491,6 +494,7 @@ Eoq:
                     End If
                     If a >= b Then
                         VbbVerdi = b
+                        h0 = 3
 
                     End If
                 End If  'IF flytt
@@ -658,6 +662,8 @@ ReturnA:
                 lbrett.TilleggsBPoeng(BFarge) = lbrett.TilleggsBPoeng(BFarge) - BrikkeEval(BFarge, 1, Til)
                 lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(BFarge, BPlass, SlagType, Til)
                 lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(BFarge, BPlass, SlagType, 64)
+            Else
+                lbrett.TilleggsPoeng(BFarge) = lbrett.TilleggsPoeng(BFarge) - BrikkeEval(BFarge, SlagType, Til)
             End If
             ' A captured piece is hashed out at Til and in at square 64, the same off-board value
             ' BrikkePlass gets.
@@ -910,6 +916,8 @@ Eoq:
                         lbrett.TilleggsBPoeng(1) = lbrett.TilleggsBPoeng(1) - BrikkeEval(1, 1, Til - 8)
                         lbrett.Zobrist = lbrett.Zobrist Xor ZBrikke(1, BPlass, 1, Til - 8)
                         lbrett.Zobrist = lbrett.Zobrist Xor ZBrikke(1, BPlass, 1, 64)
+                        lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(1, BPlass, 1, Til - 8)
+                        lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(1, BPlass, 1, 64)
                         lbrett.RuteFarge(Til - 8) = 2
                         lbrett.RuteBrikkeNr(Til - 8) = 0
                         OppdaterSBrikkeTrekk(lbrett, BPlass, 0)
@@ -949,6 +957,8 @@ Eoq:
                         lbrett.TilleggsBPoeng(0) = lbrett.TilleggsBPoeng(0) - BrikkeEval(0, 1, Til + 8)
                         lbrett.Zobrist = lbrett.Zobrist Xor ZBrikke(0, BPlass, 1, Til + 8)
                         lbrett.Zobrist = lbrett.Zobrist Xor ZBrikke(0, BPlass, 1, 64)
+                        lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(0, BPlass, 1, Til + 8)
+                        lbrett.BondeZobrist = lbrett.BondeZobrist Xor ZBrikke(0, BPlass, 1, 64)
                         lbrett.RuteFarge(Til + 8) = 2
                         lbrett.RuteBrikkeNr(Til + 8) = 0
                         OppdaterHBrikkeTrekk(lbrett, BPlass, 0)

@@ -1083,7 +1083,7 @@ LMT:
                 End If
                 ' CShort rounds to even: a Dybde of 2.5 is stored as 2 and 3.5 as 4.
                 SkrivHash(lZobrist, bbBrett.Zobrist, CShort(Dybde), lBFra, lBTil, lv, lSVerdi, HovedTrekk)
-            ElseIf bbBrett.Zobrist <> TranspTabell(Hashnummer).Zobrist Then
+            ElseIf bbBrett.Zobrist <> TranspTabell(lZobrist).Zobrist Then
                 ' If table 1 keeps its entry, this result goes to table 2 instead.
                 SkrivHash2(lZobrist, bbBrett.Zobrist, CShort(Dybde), lBFra, lBTil, lv, lSVerdi, HovedTrekk)
             End If
@@ -1544,9 +1544,9 @@ Fiskerdig:
             Linje = MaxHintDybde
             ' This fallback runs when the chosen move is rejected. It checks AnalyseListe from
             ' MaxHintDybde downwards and stops at the first line whose first move LovligTrekk
-            ' rejects, or at depth 0.
-            Ok = True
-            Do While Linje > 0 And Ok = True
+            ' accepts, or at depth 0.
+            Ok = False
+            Do While Linje > 0 And Ok = False
                 lFra = S2Rute(Left(AnalyseListe(Linje).TrekkListe, 2))
                 lTil = S2Rute(Mid(AnalyseListe(Linje).TrekkListe, 3, 2))
                 FinnTrekkbbIterativ = AnalyseListe(Linje).Verdi
@@ -1554,12 +1554,12 @@ Fiskerdig:
                 Linje = Linje - 1
             Loop
 
-            If Ok = False Then
+            If Ok = True Then
                 TrekkListe = AnalyseListe(Linje + 1).TrekkListe
                 Exit While
             End If
 
-            ' Reached only when the scan ended at depth 0 without a rejected line. Both tables
+            ' Reached only when the scan ended at depth 0 without a legal line. Both tables
             ' are replaced and the whole search is repeated, with the time spent so far
             ' subtracted from lTid.
             TranspTabell = New TranspTabellType(HashSize) {}

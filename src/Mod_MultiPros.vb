@@ -20,6 +20,10 @@ Module Mod_MultiPros
     Private gBestFra As Byte
     Private gBestTil As Byte
     Private gTrekk As Byte
+    ' gLås guards LedigPros and the shared best result, which the workers and FinnTrekkbbMP
+    ' change from different threads. gLest is set once a worker has read gFra, gTil, ga and gb.
+    Private gLås As New Object
+    Private gLest As Boolean
 
     Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliSeconds As Integer)
 
@@ -82,7 +86,7 @@ Module Mod_MultiPros
                 KopierbbBrett(lbrett, aBrett(Trinn))
 
                 ' FinnTrekk reads gFra, gTil, ga and gb into locals when it starts. The next pass
-                ' overwrites these globals for the following move.
+                ' overwrites these globals for the following move, so it waits until they are read.
                 gTrekk = Trinn
                 NesteFra = UtFra2(Trinn)
                 NesteTil = laTil(Trinn)
@@ -94,15 +98,22 @@ Module Mod_MultiPros
                     AntTrekkAnal = AntTrekkAnal + 1
                     AntSlag = AntSlag + 1
 
-                    LedigPros = LedigPros - 1
+                    SyncLock gLås
+                        LedigPros = LedigPros - 1
+                    End SyncLock
+                    gLest = False
                     Thread(Trinn).Start(aBrett(Trinn))
-
+                    Do While Not gLest
+                        Sleep(1)
+                    Loop
+                Else
+                    ' Undone only when Flytt2 refused the move: an accepted move's board is the
+                    ' one its worker is searching.
+                    FlyttTilbake2(aBrett(Trinn), Tilbake)
                 End If
 
                 Sleep(1)
 
-                ' Undone whether or not Flytt2 accepted the move.
-                FlyttTilbake2(aBrett(Trinn), Tilbake)
                 Trinn = Trinn + 1
             Loop
 
@@ -166,25 +177,28 @@ Module Mod_MultiPros
         b = gb
         LaFra = gFra
         LaTil = gTil
+        gLest = True
 
         ' Negamax step: the opponent's score is negated and searched with the window swapped and
         ' negated.
         Maksverdi = -FinnTrekkbb(lbrett, NesteFra, NesteTil, CDbl(Dybde - 1), ByttFarge(lbrett.Tur), -b, -a)
 
         ' Only a move that beats the shared ga updates it, so workers started later search with
-        ' the raised bound.
-        If Maksverdi > ga Then
-            ga = Maksverdi
+        ' the raised bound. One worker at a time tests and sets it.
+        SyncLock gLås
+            If Maksverdi > ga Then
+                ga = Maksverdi
+                gVerdi = Maksverdi
+
+                gBestFra = LaFra
+                gBestTil = LaTil
+            End If
+
+            ' Frees the slot that FinnTrekkbbMP is waiting on.
+            LedigPros = LedigPros + 1
+            gTilbakePros = Pros
             gVerdi = Maksverdi
-
-            gBestFra = LaFra
-            gBestTil = LaTil
-        End If
-
-        ' Frees the slot that FinnTrekkbbMP is waiting on.
-        LedigPros = LedigPros + 1
-        gTilbakePros = Pros
-        gVerdi = Maksverdi
+        End SyncLock
     End Sub
 
     Public Function FinnTrekkbb(ByVal lbrett As bbBrettType, ByRef UtFra As Byte, ByRef UtTil As Byte, ByVal Dybde As Double, ByVal Farge As Byte, Optional ByVal a As Integer = -31000, Optional ByVal b As Integer = 31000) As Integer
