@@ -594,9 +594,11 @@ Partial Public Class ufSjakk
     End Sub
 
     ''' <summary>
-    ''' Runs on every change of the text, so each keystroke shows a puzzle again.
+    ''' Runs on every change of the text, so each keystroke shows a puzzle again. Empty or
+    ''' non-numeric text, as while the box is cleared to type another number, shows none.
     ''' </summary>
     Private Sub tbOppgaveNr_TextChanged(sender As Object, e As EventArgs) Handles tbOppgaveNr.TextChanged
+        If Not IsNumeric(tbOppgaveNr.Text) Then Exit Sub
         Call VisOppgave()
     End Sub
 

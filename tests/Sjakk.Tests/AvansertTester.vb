@@ -119,6 +119,8 @@ Public Class AvansertTester
         Klikk("cbLesOppgaver_Click")
         Assert.Equal("3", f.tbOppgAnt.Text)
         Assert.Equal("Velg 1-3", f.lOppgave.Text)
+        f.tbOppgaveNr.Text = "1"
+        f.tbOppgaveNr.Text = ""
         f.tbOppgaveNr.Text = "2"
         Assert.Equal("Sort", f.tbTur.Text)
         Assert.Equal(4, bbBrett.BrikkeType(1, bbBrett.RuteBrikkeNr(S2Rute("A8"))))
