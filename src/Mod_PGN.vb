@@ -19,6 +19,8 @@ Module Mod_PGN
         FraType = bbBrett.RuteBrikkeNr(Fra)
         ' TilType is the type of the moving piece, not of the piece on Til.
         TilType = bbBrett.BrikkeType(FraFarge, FraType)
+        ' A pawn that changes file captures, also en passant onto an empty square.
+        If TilType = 1 And Rute2X(Fra) <> Rute2X(Til) Then TilFarge = ByttFarge(FraFarge)
         ' Collects every square holding a piece of this colour and type, so we can count how many
         ' of them reach Til.
         Trekk2Tabell(bbBrett.Brikker(FraFarge, TilType), Temp, Teller)
@@ -32,9 +34,8 @@ Module Mod_PGN
         If AntTreff = 0 Then
             Tittel = "Feil"
         ElseIf AntTreff = 1 Then 'Bonde, spring, dronning, konge, Tårn
-            ' TilFarge 2 is written without "x", so it stands for an empty target square; a pawn
-            ' that changes file onto one captures en passant and is written as a capture.
-            If TilFarge = 2 And Not (TilType = 1 And Rute2X(Fra) <> Rute2X(Til)) Then
+            ' TilFarge 2 is written without "x", so it stands for an empty target square.
+            If TilFarge = 2 Then
                 If TilType = 6 Then 'Konge
                     ' A king moving two squares is castling: O-O when Til > Fra, otherwise O-O-O.
                     If RuteAvstand(Fra, Til) = 2 And Til > Fra Then
@@ -69,7 +70,7 @@ Module Mod_PGN
             If AntTreff = 0 Then
                 Tittel = "Feil"
             ElseIf AntTreff = 1 Then
-                If TilFarge = 2 And Not (TilType = 1 And Rute2X(Fra) <> Rute2X(Til)) Then
+                If TilFarge = 2 Then
                     Tittel = Type2Char(TilType) & LCase(Left$(Rute2S(Fra), 1)) & LCase(Rute2S(Til))
                 Else
                     If TilType = 1 Then
