@@ -127,7 +127,7 @@ Module Mod_Backup
             End If
             ' The reply is searched with the window (-b, -b + 1) at Dybde - 1 - R, so with R = 2 a
             ' node of depth 6 is tested at depth 3. Only whether the score reaches b counts.
-            HybbVerdi = -FinnTrekkbb2(x, y, False, ByttFarge(Farge), lBrett, Dybde - 1 - R, MaxDybde, HForsteSort, -b, -b + 1, 64, False, False, False, RDybde + 1)
+            HybbVerdi = -FinnTrekkbb2(x, y, False, ByttFarge(Farge), lBrett, Dybde - 1 - R, MaxDybde, TidlTrekk, -b, -b + 1, 64, False, False, False, RDybde + 1)
             ' Tur and the key are flipped back before any return so lBrett leaves as it came.
             lBrett.Tur = ByttFarge(lBrett.Tur)
             lBrett.Zobrist = (lBrett.Zobrist Xor 1UL)
@@ -238,12 +238,12 @@ Module Mod_Backup
                         HybbVerdiSort(Teller1) = 7990
                         BSort(Teller1) = NyFra
                         BIkkeSort(Teller1) = NyTil
-                    ElseIf NyFra = MaxKillerFra2(RDybde, 1) And NyTil = MaxKillerTil(RDybde, 1) Then
+                    ElseIf NyFra = MaxKillerFra2(RDybde, 1) And NyTil = MaxKillerTil2(RDybde, 1) Then
                         Teller1 += 1
                         HybbVerdiSort(Teller1) = 7985
                         BSort(Teller1) = NyFra
                         BIkkeSort(Teller1) = NyTil
-                    ElseIf NyFra = MaxKillerFra2(RDybde, 2) And NyTil = MaxKillerTil(RDybde, 2) Then
+                    ElseIf NyFra = MaxKillerFra2(RDybde, 2) And NyTil = MaxKillerTil2(RDybde, 2) Then
                         Teller1 += 1
                         HybbVerdiSort(Teller1) = 7984
                         BSort(Teller1) = NyFra
@@ -339,14 +339,6 @@ Eoq:
                 End If
                 FPoeng = 0
                 If Flytt2(lBrett, FraH, TilH, FlyttInfo) Then
-
-                    ' At the root this records the nodes counted since the previous legal root
-                    ' move was made. The root ordering above reads it on a later root search.
-                    If RDybde = 0 Then
-                        SubTre(FraH, TilH) = AntTrekkAnal - OldAntTrekkAnal
-                        OldAntTrekkAnal = AntTrekkAnal
-                    End If
-
                     HForsteSort(RDybde + 1) = lBrett.Zobrist
                     AntTrekkAnal += 1
                     AntLovlige += 1
@@ -452,6 +444,13 @@ Eoq:
                             End If
                         End If
                     End If
+                    ' At the root this records the nodes counted under this move, since the
+                    ' previous root move was searched. The root ordering above reads it on a
+                    ' later root search.
+                    If RDybde = 0 Then
+                        SubTre(FraH, TilH) = AntTrekkAnal - OldAntTrekkAnal
+                        OldAntTrekkAnal = AntTrekkAnal
+                    End If
                     ' h0 is the bound for this node: 2 (upper) until a move beats a, then 1
                     ' (exact), 3 (lower) once a move reaches b, so the last move in the list also
                     ' stores a lower bound, and 4 once the cutoff has stored one, which blocks the
@@ -479,8 +478,8 @@ Eoq:
                                 MaxKiller(RDybde, 1) = HistKiller(RDybde, FraH, TilH)
                                 MaxKillerFra(RDybde, 1) = FraH
                                 MaxKillerTil(RDybde, 1) = TilH
-                                MaxKillerFra2(RDybde, 2) = MaxKillerFra(RDybde, 1)
-                                MaxKillerTil2(RDybde, 2) = MaxKillerTil(RDybde, 1)
+                                MaxKillerFra2(RDybde, 2) = MaxKillerFra2(RDybde, 1)
+                                MaxKillerTil2(RDybde, 2) = MaxKillerTil2(RDybde, 1)
                                 MaxKillerFra2(RDybde, 1) = FraH
                                 MaxKillerTil2(RDybde, 1) = TilH
                             ElseIf HistKiller(RDybde, FraH, TilH) > MaxKiller(RDybde, 2) Then

@@ -596,6 +596,9 @@ NesteTrekk:
                 If lVerdi1 >= b Then
                     Return b
                 End If
+                ' The null-move child's best move is the opponent's, not a move for this node.
+                lBFra = 64
+                lBTil = 64
             End If
 
             iAntSlag = 0
@@ -679,7 +682,7 @@ NesteTrekk:
                             ' already picked gets its score back so it is picked later, and
                             ' the IID move's slot is blocked. VerdiX is raised to 18000. An
                             ' IID move that sits in the unscored list is not swapped in.
-                            If AspFra <> Temp And AspTil <> ltemp3 And AspFra <> 64 And AspTil <> 64 And AspFra <> AspTil Then
+                            If (AspFra <> Temp Or AspTil <> ltemp3) And AspFra <> 64 And AspTil <> 64 And AspFra <> AspTil Then
                                 SVerdi(Temp2) = VerdiX
                                 Temp3 = FinnTrekkPlass(SFraTrekk, STilTrekk, AspFra, AspTil, iAntSlag)
                                 If Temp3 > 0 Then
@@ -1597,13 +1600,13 @@ Feil:
         'Dette er Q-søket, som bare ser på slag og forvandlinger
         Dim lFlytt As UFlyttType
         Dim Ant, sFra, sTil As Byte
-        Dim lZFra(16) As Byte
+        Dim lZFra(90) As Byte
         Dim ii, jj, y As Byte
         Dim k As Integer
         Dim A2 As Byte
         Dim AntTrekk As Double
-        Dim ZTil(16) As Byte
-        Dim VerdiX(16) As Integer
+        Dim ZTil(90) As Byte
+        Dim VerdiX(90) As Integer
         On Error GoTo Feil
 
         ' Lazy cut: when both sides are above 16350 and not in check, a fast material plus
@@ -1665,7 +1668,7 @@ Feil:
                 Next jj
             Next ii
 
-            ' Lists of at most 16 entries each. BBSort2 puts the highest score first.
+            ' Lists of at most 90 entries each, as for all moves. BBSort2 puts the highest score first.
             If Ant > 1 Then
                 BBSort2(lZFra, ZTil, VerdiX, Ant)
             End If
@@ -1699,8 +1702,10 @@ Feil:
             Return AntTrekk 'Stopper dyptgående Q-søk
         End If
         Exit Function
-' Any runtime error ends here and the function returns 0.
+' Any runtime error ends here. It is logged, and the best score so far is returned.
 Feil:
+        LogWrite(My.Computer.Clock.LocalTime & " Quis: On error feil ved trekk " & bbBrett.Trekk)
+        Quis = a
     End Function
 
     ''' <summary>
@@ -1712,11 +1717,11 @@ Feil:
         Dim k As Integer
         Dim lFlytt As UFlyttType
         Dim Ant, sFra, sTil As Byte
-        Dim lZFra(16) As Byte
+        Dim lZFra(90) As Byte
         Dim ii, x, y, Temp As Byte
         Dim AntTrekk As Double
-        Dim ZTil(16) As Byte
-        Dim VerdiX(16) As Integer
+        Dim ZTil(90) As Byte
+        Dim VerdiX(90) As Integer
 
         AntTrekk = bbbrett.Poeng(0) - bbbrett.Poeng(1)
         If Farge = 1 Then
@@ -1737,7 +1742,7 @@ Feil:
                 y = bbbrett.BrikkePlass(Farge, BrikkerIgjen(Farge, ii))
                 For x = 1 To bbbrett.AntTrekk(Farge, BrikkerIgjen(Farge, ii))
                     Temp = bbbrett.LovligTabell(Farge, BrikkerIgjen(Farge, ii)).Tabell(x)
-
+                    If bbbrett.RuteFarge(Temp) <> 2 And bbbrett.RuteFarge(Temp) <> Farge Then k = SEE(y, Temp)
                     If bbbrett.RuteFarge(Temp) <> 2 And bbbrett.RuteFarge(Temp) <> Farge AndAlso k > -50 Then
                         Ant += 1
                         VerdiX(Ant) = k

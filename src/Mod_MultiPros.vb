@@ -392,14 +392,14 @@ Module Mod_MultiPros
                         FraTrekk(AntSlag) = FraRute
                         TilTrekk(AntSlag) = TilRuten
 
-                    ElseIf (FraRute = MaxKillerFra2(RDybde, 1)) And (TilRuten = MaxKillerTil(RDybde, 1)) Then
+                    ElseIf (FraRute = MaxKillerFra2(RDybde, 1)) And (TilRuten = MaxKillerTil2(RDybde, 1)) Then
                         AntSlag = AntSlag + 1
                         SorterVerdi(AntSlag) = 7985  'Divert
                         FraTrekk(AntSlag) = FraRute
                         TilTrekk(AntSlag) = TilRuten
 
                         'Killer trekk
-                    ElseIf (FraRute = MaxKillerFra2(RDybde, 2)) And (TilRuten = MaxKillerTil(RDybde, 2)) Then
+                    ElseIf (FraRute = MaxKillerFra2(RDybde, 2)) And (TilRuten = MaxKillerTil2(RDybde, 2)) Then
                         AntSlag = AntSlag + 1
                         SorterVerdi(AntSlag) = 7984  'Divert
 
