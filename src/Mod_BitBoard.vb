@@ -383,7 +383,6 @@ Module Mod_BitBoard
     ''' does not matter.
     ''' </summary>
     Public Sub BeregnAlleBrikker()
-        Dim FarX As Short
         Dim BrikkeNr As Byte
         Dim BrikkeTeller As Byte
 
@@ -433,7 +432,6 @@ Module Mod_BitBoard
     ''' fills the indexed move list.
     ''' </summary>
     Public Sub OppdaterHBondeTrekk(ByVal BrikkeNr As Short)
-        Dim Rett2Brikke As ULong
         Dim RettBrikke As ULong
         Dim Rett2Felt As ULong
         Dim RettFelt As ULong
@@ -476,7 +474,6 @@ Module Mod_BitBoard
         Call Trekk2Tabell(bbBrett.Lovlig(0, BrikkeNr), bbBrett.LovligTabell(0, BrikkeNr).Tabell, bbBrett.AntTrekk(0, BrikkeNr))
     End Sub
     Public Sub OppdaterSBondeTrekk(ByVal BrikkeNr As Short)
-        Dim Rett2Brikke As ULong
         Dim RettBrikke As ULong
         Dim Rett2Felt As ULong
         Dim RettFelt As ULong
@@ -538,8 +535,6 @@ Module Mod_BitBoard
     ''' into check. Castling adds target square 6 or 2.
     ''' </summary>
     Public Sub OppdaterHKongeTrekk(ByVal BrikkeNr As Short)
-        Dim SortBrikker2 As ULong
-        SortBrikker2 = (IkkeHvit Xor bbBrett.Brikker(1, 0))
         Dim RuteNr As Short
         RuteNr = bbBrett.BrikkePlass(0, BrikkeNr)
 
@@ -591,7 +586,6 @@ Module Mod_BitBoard
         bbBrett.Lovlig(1, BrikkeNr) = IkkeSort And KongeFlyttTabell(RuteNr)
         bbBrett.Berørte(1, BrikkeNr) = KongeFlyttTabell(RuteNr)
         bbBrett.Truer(1, BrikkeNr) = bbBrett.Berørte(1, BrikkeNr)
-        Dim Rokade As Short
 
         Select Case bbBrett.Rokade(1)
             Case 1 ‘kortrokade
@@ -830,7 +824,6 @@ Module Mod_BitBoard
         Dim PosDiag2 As ULong
         Dim PosRad As ULong
         Dim PosKol As ULong
-        Dim Diag2Rad As ULong
         PosKol = (bbBrett.Brikker(0, 0) Or bbBrett.Brikker(1, 0))
 
         PosKol = PosKol >> RadSkift(lRute)
@@ -863,7 +856,6 @@ Module Mod_BitBoard
         Dim PosDiag2 As ULong
         Dim PosRad As ULong
         Dim PosKol As ULong
-        Dim Diag2Rad As ULong
         PosKol = (bbBrett.Brikker(0, 0) Or bbBrett.Brikker(1, 0))
 
         PosKol = PosKol >> RadSkift(lRute)
@@ -956,24 +948,15 @@ Module Mod_BitBoard
     ''' bbBrett.Sjakk tells whether the side now to move is in check.
     ''' </summary>
     Public Function Flytt(ByVal Fra As Byte, ByVal Til As Byte, ByRef lUFlytt As UFlyttType) As Boolean
-        Dim Test As Byte
-        Dim TestFelt As ULong
         Dim Sjakk As Boolean
         Dim Kontroll As Boolean
-        Dim AsKongeRute As Byte
-        Dim bbBrettSjakk(1) As Boolean
         lUFlytt.Fra = Fra
         lUFlytt.Til = Til
         Dim FlyttFelt As ULong
-        Dim BrikkeFelt As ULong
-        Dim Felt2 As ULong
         Dim Fant As Boolean
         Dim RuteNr As Byte
 
-        Dim FraFelt As ULong
         Dim TilFelt As ULong
-        Dim Ok As Boolean
-        FraFelt = En << Fra
         TilFelt = En << Til
 
         bbBrett.Trekk = bbBrett.Trekk + 1
@@ -1001,7 +984,6 @@ Module Mod_BitBoard
 
         Dim FraRuteTeller As Byte
         Dim FraRuteTeller2 As Byte
-        Dim TilRuteTeller As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
@@ -1671,25 +1653,12 @@ Slutt2:
     ''' white king is not attacked afterwards, and the board stays changed on False as well.
     ''' </summary>
     Public Function FlyttHSpringer(ByVal Fra As Byte, ByVal Til As Byte, ByRef lUFlytt As UFlyttType) As Boolean
-        Dim Test As Byte
         Dim TestFelt As ULong
-        Dim Sjakk As Boolean
         Dim Kontroll As Boolean
-        Dim AsKongeRute As Byte
-        Dim bbBrettSjakk(1) As Boolean
         lUFlytt.Fra = Fra
         lUFlytt.Til = Til
-        Dim FlyttFelt As ULong
-        Dim BrikkeFelt As ULong
-        Dim Felt2 As ULong
         Dim Fant As Boolean
-        Dim RuteNr As Byte
 
-        Dim FraFelt As ULong
-        Dim TilFelt As ULong
-        Dim Ok As Boolean
-        FraFelt = En << Fra
-        TilFelt = En << Til
 
         bbBrett.Trekk = bbBrett.Trekk + 1
         lUFlytt.Trekk50 = bbBrett.Trekk50
@@ -1712,21 +1681,16 @@ Slutt2:
 
         Dim FraRuteTeller As Byte
         Dim FraRuteTeller2 As Byte
-        Dim TilRuteTeller As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
         Dim FraBrikkeType As Byte
         Dim TilBrikkeNr As Byte
         Dim TilBrikkeType As Byte
-        Dim RokadeNr As Byte
         Dim Fiende As Byte
-        Dim PessentBrikkeNr As Byte
         Dim KongeRute As Byte
         Dim RetnGenerell As Byte
         Dim Rute As Byte
-        Dim PessentRute As Byte
-        Dim PessentFelt As ULong
         Dim Brikke90Felt As ULong
         Dim Brikke90FeltNy As ULong
         Dim BrikkeDiag1Felt As ULong
@@ -1737,7 +1701,6 @@ Slutt2:
         Dim Rad1 As ULong
         Dim Diag2 As ULong
 
-        FlyttFelt = (En << Fra) Or (En << Til)
         FraRuteTeller = bbBrett.RuteFarge(Fra)
         FraRuteTeller2 = bbBrett.RuteBrikkeNr(Fra)
         FraBrikkeType = bbBrett.BrikkeType(FraRuteTeller, FraRuteTeller2)
@@ -1951,25 +1914,12 @@ kontrollslutt:
     ''' are saved, so only FlyttTilbakeSSpringer may take this move back.
     ''' </summary>
     Public Function FlyttSSpringer(ByVal Fra As Byte, ByVal Til As Byte, ByRef lUFlytt As UFlyttType) As Boolean
-        Dim Test As Byte
         Dim TestFelt As ULong
-        Dim Sjakk As Boolean
         Dim Kontroll As Boolean
-        Dim AsKongeRute As Byte
-        Dim bbBrettSjakk(1) As Boolean
         lUFlytt.Fra = Fra
         lUFlytt.Til = Til
-        Dim FlyttFelt As ULong
-        Dim BrikkeFelt As ULong
-        Dim Felt2 As ULong
         Dim Fant As Boolean
-        Dim RuteNr As Byte
 
-        Dim FraFelt As ULong
-        Dim TilFelt As ULong
-        Dim Ok As Boolean
-        FraFelt = En << Fra
-        TilFelt = En << Til
 
         bbBrett.Trekk = bbBrett.Trekk + 1
         lUFlytt.Trekk50 = bbBrett.Trekk50
@@ -1991,21 +1941,16 @@ kontrollslutt:
 
         Dim FraRuteTeller As Byte
         Dim FraRuteTeller2 As Byte
-        Dim TilRuteTeller As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
         Dim FraBrikkeType As Byte
         Dim TilBrikkeNr As Byte
         Dim TilBrikkeType As Byte
-        Dim RokadeNr As Byte
         Dim Fiende As Byte
-        Dim PessentBrikkeNr As Byte
         Dim KongeRute As Byte
         Dim RetnGenerell As Byte
         Dim Rute As Byte
-        Dim PessentRute As Byte
-        Dim PessentFelt As ULong
         Dim Brikke90Felt As ULong
         Dim Brikke90FeltNy As ULong
         Dim BrikkeDiag1Felt As ULong
@@ -2016,7 +1961,6 @@ kontrollslutt:
         Dim Rad1 As ULong
         Dim Diag2 As ULong
 
-        FlyttFelt = (En << Fra) Or (En << Til)
         FraRuteTeller = bbBrett.RuteFarge(Fra)
         FraRuteTeller2 = bbBrett.RuteBrikkeNr(Fra)
         FraBrikkeType = bbBrett.BrikkeType(FraRuteTeller, FraRuteTeller2)
@@ -2226,8 +2170,6 @@ kontrollslutt:
     ''' board the move left.
     ''' </summary>
     Public Sub FlyttTilbake(ByVal lUFlytt As UFlyttType)
-        Dim TilBrikkeNr As Byte
-        Dim TilBrikkeNrNy As Byte
         Dim TilBrikkeType As Byte
         Dim Til As Byte
         Dim TilRuteFarge As Byte
@@ -2236,10 +2178,8 @@ kontrollslutt:
         Dim NyBrikkeType As Byte
         Dim NyBrikkeFarge As Byte
         Dim Fra As Byte
-        Dim PessentBrikkeNr As Byte
         Dim PBrikkeFelt As ULong
 
-        Dim Temp As ULong
         Dim FromTo As ULong
 
         Til = lUFlytt.Til
@@ -2424,18 +2364,11 @@ kontrollslutt:
     ''' saved.
     ''' </summary>
     Public Sub FlyttTilbakeHSpringer(ByVal lUFlytt As UFlyttType)
-        Dim TilBrikkeNr As Byte
-        Dim TilBrikkeNrNy As Byte
-        Dim TilBrikkeType As Byte
         Dim Til As Byte
-        Dim TilRuteFarge As Byte
         Dim TilRuteNr As Byte
         Dim NyBrikkeNr As Byte
         Dim NyBrikkeType As Byte
         Dim Fra As Byte
-        Dim PessentBrikkeNr As Byte
-        Dim PBrikkeFelt As ULong
-        Dim Temp As ULong
         Dim FromTo As ULong
 
 
@@ -2492,18 +2425,11 @@ kontrollslutt:
     ''' rights and white pawn scores are restored.
     ''' </summary>
     Public Sub FlyttTilbakeSSpringer(ByVal lUFlytt As UFlyttType)
-        Dim TilBrikkeNr As Byte
-        Dim TilBrikkeNrNy As Byte
-        Dim TilBrikkeType As Byte
         Dim Til As Byte
-        Dim TilRuteFarge As Byte
         Dim TilRuteNr As Byte
         Dim NyBrikkeNr As Byte
         Dim NyBrikkeType As Byte
         Dim Fra As Byte
-        Dim PessentBrikkeNr As Byte
-        Dim PBrikkeFelt As ULong
-        Dim Temp As ULong
         Dim FromTo As ULong
 
 
@@ -2606,7 +2532,6 @@ feil:
     ''' enemy piece behind it on that line; that square is returned in Spidder.
     ''' </summary>
     Public Function KSpidd(ByVal bbbrett As bbBrettType, ByVal Rute As Byte, ByRef Spidder As Byte) As Boolean
-        Dim Fiende As Byte
         Dim lFarge As Byte
         Dim KongeRute As Byte
         Dim RetnGenerell As Byte
@@ -2677,7 +2602,6 @@ KSslutt:
     ''' </summary>
     Public Sub Trekk2Tabell(ByVal lTrekk As ULong, ByRef lTabell() As Short, ByRef Ant As Byte)
         Dim t As Short
-        Dim te As Short
         Ant = Null
         While lTrekk
             If lTrekk >> 48 Then ‘Sjekker om rute er større enn 65535

@@ -48,11 +48,6 @@ Module Mod_Eval
 
     Public Function Eval(ByVal Farge As Byte) As Integer
         Dim Verdi As Integer
-        Dim BVerdi(1) As Integer
-        Dim Rute As Byte
-        Dim BrikkeNr As Byte
-        Dim bbRute As ULong
-        Dim tRute As Byte
 
         ' These fields are module state that the endgame helpers change. They must be reset before
         ' the endgame dispatch, or a value from the previous position would carry over.
@@ -199,10 +194,8 @@ Module Mod_Eval
             BareKongeEval = 0
             EvalSlutt = True
         Else
-            Dim Rute As Byte
             Dim Radius As Byte
             Dim Diameter As Byte
-            Dim YAvstand As Byte
 
             BareKongeEval = bbBrett.Poeng(0) - bbBrett.Poeng(1) + _
                               bbBrett.TilleggsBPoeng(0) - bbBrett.TilleggsBPoeng(1)
@@ -341,13 +334,10 @@ FeilEnkelEval:
     ''' before it. It writes KSikkerhet for both colours.
     ''' </summary>
     Public Function KongeSikkerhetEval() As Integer
-        Dim BP As Boolean
         Dim i As Byte
-        Dim BrikkePlass As Byte
         Dim BrikkePos As Byte
         Dim Verdi As Short
         Dim KongeVerdi As Integer
-        Dim BrikkeNr As Byte
 
         For i = 0 To 1
             BrikkePos = bbBrett.BrikkePlass(i, 13)
@@ -393,10 +383,7 @@ FeilEnkelEval:
     ''' </summary>
     Public Function KongeSikkerhetEvalFarge(ByVal Farge As Byte) As Integer
         Dim i As Byte
-        Dim BrikkePos As Byte
         Dim Verdi As Short
-        Dim KongeVerdi As Integer
-        Dim BrikkeNr As Byte
 
         ' Sjekk bønder midt på
         Verdi = 0
@@ -433,13 +420,9 @@ FeilEnkelEval:
         Dim Farge As Byte
         Dim Type As Byte
         Dim BrikkeNr As Byte
-        Dim Nr As Byte
         Dim KonStart As Byte
         Dim bbRuter As ULong
-        Dim BrikkeRute As Byte
-        Dim Verdi As Integer
         Dim Posisjon As Byte
-        Dim bbRute As ULong
         Dim Rute As Byte
         Dim tRute(9) As Short
         Dim AntRet As Byte
@@ -676,7 +659,6 @@ FeilEnkelEval:
     Public Function Spidd() As Integer
         Dim Rute As Byte
         Dim AntRuter As Byte
-        Dim bbRuter As ULong
         Dim SårbarRute As Byte
         Dim Verdi As Integer
         Dim TrekkTab(4) As Short
@@ -820,7 +802,6 @@ FeilEnkelEval:
         Dim Verdi As Integer
         Dim bbHelFiende0 As ULong
         Dim bbHelFiende1 As ULong
-        Dim Total As Integer
 
         bbHelFiende0 = ((bbBrett.Brikker(0, 1) And Not FullY(8)) << 9)
         bbHelFiende0 = bbHelFiende0 Or ((bbBrett.Brikker(0, 1) And Not FullY(1)) << 7)
@@ -875,7 +856,6 @@ FeilEnkelEval:
         Dim SVerdi As Integer
         Dim bbHelFiende0 As ULong
         Dim bbHelFiende1 As ULong
-        Dim Total As Integer
 
         bbHelFiende0 = ((bbBrett.Brikker(0, 1) And Not FullY(8)) << 9)
         bbHelFiende0 = bbHelFiende0 Or ((bbBrett.Brikker(0, 1) And Not FullY(1)) << 7)
@@ -1084,31 +1064,16 @@ Slutt:
     Public Function FarligFriBondeH(ByVal Rute As Byte) As Integer
         ' On a runtime error the result is 0 unless the final assignment has already run.
         On Error GoTo FeilFarligFriBondeH
-        Dim IngenTrusel As Boolean
         Dim MinUtfoer As Byte
         Dim bbRute As ULong
-        Dim AntForsvarere As Byte
         Dim BrikkeHer As Byte
         Dim BrikkeDer As Byte
         Dim MinFiende1 As Short
         Dim MinUtfoer1 As Short
-        Dim MinFiende2 As Byte
 
         If Rute > 31 Then
-            Dim Brikke As Byte
-            Dim bbSlagruter1 As ULong
-            Dim bbSlagruter2 As ULong
-            Dim bbLovligeTrekk As ULong
-            Dim TrekkListe1 As ULong
-            Dim TrekkListe2 As ULong
             Dim bbRutePos As Byte
-            Dim bbRuteNr As Integer
-            Dim Rute4 As Byte
-            Dim MinFiendeNr As Byte
             Dim Avstand As Short
-            Dim BFri As ULong
-            Dim Retn As Byte
-            Dim bbRutePos1 As Byte
             Dim MinFiende As Byte
 
             MinUtfoer = 6
@@ -1177,29 +1142,13 @@ FeilFarligFriBondeH:
         If Rute < 32 Then
             Dim MinFiende As Byte
             On Error GoTo FeilFarligFriBondeS
-            Dim IngenTrusel As Boolean
             Dim MinUtfoer As Byte
             Dim bbRute As ULong
-            Dim AntForsvarere As Byte
             Dim BrikkeHer As Byte
-            Dim BrikkeDer As Byte
             Dim MinFiende1 As Short
             Dim MinUtfoer1 As Short
-            Dim MinFiende2 As Byte
-            Dim Brikke As Byte
-            Dim bbSlagruter1 As ULong
-            Dim bbSlagruter2 As ULong
-            Dim bbLovligeTrekk As ULong
-            Dim TrekkListe1 As ULong
-            Dim TrekkListe2 As ULong
             Dim bbRutePos As Byte
-            Dim bbRuteNr As Integer
-            Dim Rute4 As Byte
-            Dim MinFiendeNr As Byte
             Dim Avstand As Short
-            Dim BFri As ULong
-            Dim Retn As Byte
-            Dim bbRutePos1 As Byte
 
             MinUtfoer = 6
             MinFiende = 6
@@ -1267,17 +1216,10 @@ FeilFarligFriBondeS:
         Dim Rute As Byte
         Dim Rute2 As Byte
         Dim Verdi As Integer
-        Dim bbDrost1 As ULong
-        Dim bbDrost2 As ULong
-        Dim bbDrost3 As ULong
-        Dim bbDrost4 As ULong
         Dim Bonde1 As Byte
         Dim Bonde2 As Byte
-        Dim tBonde As Byte
         Dim Rettig1 As Boolean
         Dim Rettig2 As Boolean
-        Dim Ikkerett1 As Boolean
-        Dim Ikkerett2 As Boolean
 
         Rettig2 = False
         Rettig1 = False
@@ -1316,17 +1258,10 @@ FeilFarligFriBondeS:
         Dim Rute As Byte
         Dim Rute2 As Byte
         Dim Verdi As Integer
-        Dim bbDrost1 As ULong
-        Dim bbDrost2 As ULong
-        Dim bbDrost3 As ULong
-        Dim bbDrost4 As ULong
         Dim Bonde1 As Byte
         Dim Bonde2 As Byte
-        Dim tBonde As Byte
         Dim Rettig1 As Boolean
         Dim Rettig2 As Boolean
-        Dim Ikkerett1 As Boolean
-        Dim Ikkerett2 As Boolean
 
         Rettig2 = False
         Rettig1 = False
@@ -1369,7 +1304,6 @@ FeilFarligFriBondeS:
         Dim bbDrost As ULong
         Dim DobbelBonde As Boolean
         Dim Isolert As Boolean
-        Dim VektAntBønder As Single
         Dim Vekt(1) As Single
 
         ' HFri and SFri are module state that is ORed into below, so they must start at 0 on every

@@ -273,7 +273,6 @@ NesteTrekk:
         Dim ii, j, Temp As Byte
         Dim lTemp As Byte
         Dim SEETemp As Integer
-        Dim SjekkGodeTrekk As Boolean = True
         Ant = 0
         AntSlag = 0
         For ii = 1 To AntBrikkerIgjen(Farge)
@@ -287,33 +286,28 @@ NesteTrekk:
                     FraTrekk(AntSlag) = Temp
                     TilTrekk(AntSlag) = lTemp
                     bPVS = True
-                    SjekkGodeTrekk = False
                 ElseIf Temp = zFra2 And lTemp = ZTil2 Then 'Hash-trekk fra tabell 2
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 20000
                     FraTrekk(AntSlag) = Temp
                     TilTrekk(AntSlag) = lTemp
                     bPVS = True
-                    SjekkGodeTrekk = False
                 ElseIf Temp = AspFra And lTemp = AspTil Then 'IID trekk
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 20000
                     FraTrekk(AntSlag) = Temp
                     TilTrekk(AntSlag) = lTemp
                     bPVS = True
-                    SjekkGodeTrekk = False
                 ElseIf RDybde = 0 And GodeTrekk(0, Temp, lTemp) > 0 Then  'Tatte trekk
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 11000 + GodeTrekk(0, Temp, lTemp)
                     FraTrekk(AntSlag) = Temp
                     TilTrekk(AntSlag) = lTemp
-                    SjekkGodeTrekk = False
                 ElseIf RDybde = 0 And SubTre(Temp, lTemp) > 0 Then  'Subtre-trekk
                     AntSlag += 1
                     SorterVerdi(AntSlag) = Math.Round(SubTre(Temp, lTemp) * 500 / AntTrekkAnal) + 10000
                     FraTrekk(AntSlag) = Temp
                     TilTrekk(AntSlag) = lTemp
-                    SjekkGodeTrekk = False
                 Else
                     SEETemp = 0
 
@@ -325,7 +319,6 @@ NesteTrekk:
                                 SorterVerdi(AntSlag) = 9000
                                 FraTrekk(AntSlag) = Temp
                                 TilTrekk(AntSlag) = lTemp
-                                SjekkGodeTrekk = False
                                 GoTo NesteTrekk
                             End If
                         End If
@@ -337,7 +330,6 @@ NesteTrekk:
                                 SorterVerdi(AntSlag) = 9000
                                 FraTrekk(AntSlag) = Temp
                                 TilTrekk(AntSlag) = lTemp
-                                SjekkGodeTrekk = False
                                 GoTo NesteTrekk
                             End If
                         End If
@@ -355,7 +347,6 @@ NesteTrekk:
                             If SEETemp > 50 Then
                                 bPVS = True
                             End If
-                            SjekkGodeTrekk = False
                             GoTo NesteTrekk
                         End If
                     End If
@@ -456,7 +447,6 @@ NesteTrekk:
         Dim LzTrekk As Boolean
         Dim AspFra, AspTil As Byte
         Dim AntTrekk, i, iAntSlag, lFra, lTil As Byte
-        Dim gTid As Single
         Dim lSlagtrekk2 As Boolean
         Dim lv As Integer
         Dim Position As Boolean
@@ -464,7 +454,7 @@ NesteTrekk:
         Dim SVerdi(90) As Integer
         Dim Spilt, GodtSlag, SpiltSearchPv As Boolean
         Dim ii, jj As Byte
-        Dim lMaxi, lMaxiB As Integer
+        Dim lMaxi As Integer
         Dim lBFra, lBTil, Temp, ltemp3 As Byte
         Dim Hashnummer, lZobrist As ULong
         Dim lInnMatt As Boolean
@@ -627,7 +617,6 @@ NesteTrekk:
             ' This keeps this node's own table slot. Hashnummer is overwritten with the
             ' child's slot further down, but the store after the loop must use this slot.
             lZobrist = Hashnummer
-            gTid = 0
 
             Position = True
             ii = 1
@@ -910,7 +899,6 @@ NesteTrekk:
                                     ' the full-window search below.
                                     If lFramskyndet And RDybde = 0 And Dybde > 2 And Nodetype = 1 And gPVSOK Then
                                         lMaxi = a
-                                        lMaxiB = b
                                         lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 - lBDCount + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         If lVerdi1 > a Then
                                             Nodetype = 0
@@ -933,7 +921,6 @@ NesteTrekk:
                                         ' Zero-window test first. Only a move that beats a is
                                         ' searched again with the full window.
                                         lMaxi = a
-                                        lMaxiB = b
                                         lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         If lVerdi1 > a Then
                                             Nodetype = 0
@@ -1122,13 +1109,10 @@ Fiskerdig:
         Dim lFTid As Double
         Dim lXTid, lVerdi As Integer
         Dim AntAktivBrikker As Byte
-        Dim Dybde2 As Integer
-        Dim FraLinje As String
         Dim Breaktester, fps As Boolean
         Dim lXVerdi, Linje, ii, jj, kk As Integer
         Dim Zob As ULong
         Dim SjakkFlag As Byte
-        Dim lFar As Integer
         Dim Start, Start2, lBahia As Double
         Dim lTidlTrekk(50) As ULong
         Dim Diff2 As Double
@@ -1221,13 +1205,11 @@ Fiskerdig:
                     fps = True
                 Else
                     BokFerdig = True
-                    Dybde2 = bbBrett.Trekk
                 End If
             End If
 
             If bbBrett.Trekk >= 20 And BokFerdig = False Then
                 BokFerdig = True
-                Dybde2 = bbBrett.Trekk
             End If
 
             'Hvis boka ikke gir noe trekk
@@ -1262,8 +1244,6 @@ Fiskerdig:
 
                 Linje = 0 'Antall trekk i kombinasjon
                 SjakkFlag = 0
-                FraLinje = ""
-                lFar = Farge
                 Zob = bbBrett.Zobrist Mod HashSize
                 ' lVerdi keeps its value across passes of the outer While. A score of 29000 or
                 ' more from an earlier pass skips the search.
@@ -1861,8 +1841,6 @@ Feil:
         Dim Hash As ULong
         Dim FraLinje As String
         Dim Flyttx(50) As UFlyttType
-        Dim lType, Fra, Til, Dybde As Byte
-        Dim Verdi As Integer
         Dim ExitWhile As Boolean = False
 
         lLinje = 0
@@ -1871,11 +1849,6 @@ Feil:
         Hash = bbBrett.Zobrist Mod HashSize
 
         While lLinje < 50 And bbBrett.Zobrist = TranspTabell(Hash).Zobrist And ExitWhile = False And TranspTabell(Hash).Type = 1
-            lType = TranspTabell(Hash).Type
-            Fra = TranspTabell(Hash).Fra
-            Til = TranspTabell(Hash).Til
-            Dybde = TranspTabell(Hash).Dybde
-            Verdi = TranspTabell(Hash).Verdi
             If TranspTabell(Hash).Fra < 64 And Not (TranspTabell(Hash).Fra = 0 And TranspTabell(Hash).Til = 0) Then
                 FraLinje += Rute2S(TranspTabell(Hash).Fra) & Rute2S(TranspTabell(Hash).Til) & " "
                 ' gFraLinje/gTilLinje keep the line square by square for other users. Only the
@@ -1991,7 +1964,6 @@ Feil:
     Sub bbSorterSlagTrekk(ByRef Fra() As Byte, ByRef Til() As Byte, ByRef Diff() As Integer, ByVal Ant As Byte)
         'Sorterer trekkene etter differansen, størst først.
         Dim i, j As Integer
-        Dim Temp2 As String
         Dim MinsteDiff As Double
         Dim TrekkTatt(Ant) As Boolean
         Dim MaxFra(Ant) As Byte, MaxTil(Ant) As Byte
@@ -2000,8 +1972,6 @@ Feil:
         For i = 1 To Ant
             TrekkTatt(i) = True
         Next i
-
-        Temp2 = ""
 
         For i = 1 To Ant
             MinsteDiff = -30000

@@ -579,8 +579,6 @@ Friend Module Mod_Init
 
     Public Sub InitierZTabeller()
         Dim c As Integer, b As Integer, a As Integer, loopx As Integer, sum As ULong
-        Dim MaxPot As ULong = 31
-        Dim Pot1 As ULong = 32
         Dim Pot2 As ULong = 16
         Dim Mask1 As ULong = 15
         Dim BaseTo As ULong = 2

@@ -1,9 +1,6 @@
 Imports Sjakk.Mod_BitBoard
-Imports Sjakk.Mod_HøyeNivå
 Imports Sjakk.Mod_Funksjoner
 Imports Sjakk.Mod_Init
-Imports Sjakk.Mod_Billed
-Imports Sjakk.Mod_Figur
 Imports Sjakk.Mod_Spill
 Imports Sjakk.Mod_FEN
 Imports Sjakk.Mod_Eval
@@ -249,27 +246,19 @@ Partial Public Class ufSjakk
 
         Type = bbBrett.BrikkeType(Farge, Brikke)
 
-        Dim t As Double
-        Dim t2 As Double
-
 
         ' Colour 0 is the side shown as "Hvit".
         If Farge = 0 Then
 
-            ' t and t2 bracket the update for timing.
-            t = My.Computer.Clock.TickCount
             For PatternMatchBrikkene = 1 To 1
                 OppdaterHBrikkeTrekk(Brikke, Type)
             Next
-            t2 = My.Computer.Clock.TickCount
             Trekk2Tabell(bbBrett.Lovlig(Farge, Brikke), Linje, AntTrekk)
         Else
 
-            t = My.Computer.Clock.TickCount
             For PatternMatchBrikkene = 1 To 1
                 OppdaterSBrikkeTrekk(Brikke, Type)
             Next
-            t2 = My.Computer.Clock.TickCount
             Trekk2Tabell(bbBrett.Lovlig(Farge, Brikke), Linje, AntTrekk)
         End If
 
@@ -312,13 +301,9 @@ Partial Public Class ufSjakk
             OppdaterHBrikkeTrekk(Brikke, Type)
             Trekk2Tabell(bbBrett.Berørte(Farge, Brikke), Linje, AntTrekk)
         Else
-            Dim t As Double
-            Dim t2 As Double
-            t = My.Computer.Clock.TickCount
 
             OppdaterSBrikkeTrekk(Brikke, Type)
 
-            t2 = My.Computer.Clock.TickCount
             Trekk2Tabell(bbBrett.Berørte(Farge, Brikke), Linje, AntTrekk)
         End If
 
@@ -330,15 +315,11 @@ Partial Public Class ufSjakk
     Private Sub bbFlytt_Click(sender As System.Object, e As System.EventArgs) Handles bbFlytt.Click
 
         Dim i As Long
-        Dim t As Double
-        Dim t2 As Double
         Dim Fra As Byte
         Dim Til As Byte
 
         Fra = S2Rute(tbFra.Text)
         Til = S2Rute(tbTil.Text)
-
-        t = My.Computer.Clock.TickCount
 
         For i = 1 To 1
             ' The same lUflytt is handed to FlyttTilbake2 in bbUFlytt_Click.
@@ -352,8 +333,6 @@ Partial Public Class ufSjakk
         Else
             tbTur.Text = "Sort"
         End If
-
-        t2 = My.Computer.Clock.TickCount
 
         SlettbbBrett()
         TegnbbBrett()

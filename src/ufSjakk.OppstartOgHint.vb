@@ -248,7 +248,6 @@ Partial Public Class ufSjakk
         Dim T1 As Integer
         Dim Notasjon As String
         Dim Trekk As Double
-        Dim hiloThread As New Threading.Thread(AddressOf HintThread)
 
         ' These counters are zeroed so each hint starts its counts from zero.
         gAntSEE = 0
@@ -257,8 +256,6 @@ Partial Public Class ufSjakk
 
         tbLinje.Text = ""
         Break = False
-
-        Dim hiloStart As Double = My.Computer.Clock.TickCount
 
         If tbTur.Text = "Hvit" Or tbTur.Text = "" Then
             T1 = 0
@@ -305,8 +302,6 @@ Partial Public Class ufSjakk
         End If
 
         Analyse.Close()
-
-        Dim hiloEnd As Double = My.Computer.Clock.TickCount
 
         ' Time and counts are read from the entry of the deepest finished iteration, MaxHintDybde.
         tbTid.Text = Format(AnalyseListe(MaxHintDybde).Tid, "0.00")

@@ -491,8 +491,6 @@ Partial Public Class ufSjakk
     ''' </summary>
     Private Sub cbAlleTrekkTest_Click(sender As Object, e As EventArgs) Handles cbAlleTrekkTest.Click
 
-        Dim lRute As Byte
-        Dim lBrikke As Byte
         Dim lAnt As Byte
         Dim startTid As Double
         Dim StoppTid As Double
@@ -615,7 +613,6 @@ Partial Public Class ufSjakk
         Dim lDybde As Byte
         Dim FilNavn As String
         Dim tmpArray As String
-        Dim ltDybde As Byte
 
         ' CByte fails on text that is not a whole number from 0 to 255.
         lDybde = CByte(tbOppgDybde.Text)

@@ -68,7 +68,7 @@ Partial Public Class ufSjakk
     Public Function FinnSisteTrekk(ByVal Farge As Byte) As String
         'Skal peke på det forrige trekket
         'c = 0 foregående trekk hvit; c = 1 foregående trekk sort
-        Dim T, T1 As String, A, C As Integer
+        Dim T As String, A, C As Integer
         A = lbTrekk.Items.Count
         ' Items alternate, with side 0 at index 0. With 5 items, Farge 0 gives index 4 and Farge 1
         ' gives index 3. With 4 items they give 2 and 3. When there are too few moves, "" is
