@@ -12,14 +12,14 @@ Module Mod_Backup
         Dim x As Byte
         Dim y As Byte
         Dim FlyttInfo As UFlyttType
-        Dim h0 As Byte
+        Dim lSVerdi As Byte
         Dim Fra As Byte
         Dim Til As Byte
         Dim NyFra As Byte
         Dim NyTil As Byte
-        Dim HybbVerdi As Integer
-        Dim VbbVerdi As Integer
-        Dim Zbb As ULong
+        Dim lVerdi1 As Integer
+        Dim lv As Integer
+        Dim Hashnummer As ULong
         Dim Teller As Byte
         Dim Teller1 As Byte
         Dim Teller2 As Integer
@@ -32,52 +32,52 @@ Module Mod_Backup
         Dim TidlForste As Integer
         Dim MattSann As Boolean
         Dim lsjakk As Boolean
-        Dim Hforste As ULong
+        Dim lZobrist As ULong
         Dim ByttATillat As Boolean
         Dim ByttB As Boolean
         Dim Ekte As Boolean
         Dim Sav As Integer
         Dim FraH As Byte
         Dim TilH As Byte
-        Dim BSort(90) As Byte
+        Dim SFraTrekk(90) As Byte
         Dim BSort1(90) As Boolean
-        Dim BIkkeSort(90) As Byte
-        Dim HForsteSort(50) As ULong
-        Dim HybbVerdiSort(90) As Integer
+        Dim STilTrekk(90) As Byte
+        Dim lTidlTrekk(50) As ULong
+        Dim SVerdi(90) As Integer
 
-        VbbVerdi = -9999
-        HybbVerdi = -31500
-        Zbb = lBrett.Zobrist Mod HashSize
+        lv = -9999
+        lVerdi1 = -31500
+        Hashnummer = lBrett.Zobrist Mod HashSize
 
         'Transpositions tabell:
-        If TranspTabell(Zbb).Zobrist = lBrett.Zobrist And Dybde <= TranspTabell(Zbb).Dybde And RDybde > 1 Then
-            If TranspTabell(Zbb).Type = 1 And TranspTabell(Zbb).Verdi >= a And TranspTabell(Zbb).Verdi <= b Then
-                VbbVerdi = TranspTabell(Zbb).Verdi
-                BFra = TranspTabell(Zbb).Fra
-                BTil = TranspTabell(Zbb).Til
+        If TranspTabell(Hashnummer).Zobrist = lBrett.Zobrist And Dybde <= TranspTabell(Hashnummer).Dybde And RDybde > 1 Then
+            If TranspTabell(Hashnummer).Type = 1 And TranspTabell(Hashnummer).Verdi >= a And TranspTabell(Hashnummer).Verdi <= b Then
+                lv = TranspTabell(Hashnummer).Verdi
+                BFra = TranspTabell(Hashnummer).Fra
+                BTil = TranspTabell(Hashnummer).Til
                 GoTo ReturnA
             End If
-            If TranspTabell(Zbb).Type = 2 And TranspTabell(Zbb).Verdi <= a Then
-                VbbVerdi = TranspTabell(Zbb).Verdi
-                BFra = TranspTabell(Zbb).Fra
-                BTil = TranspTabell(Zbb).Til
+            If TranspTabell(Hashnummer).Type = 2 And TranspTabell(Hashnummer).Verdi <= a Then
+                lv = TranspTabell(Hashnummer).Verdi
+                BFra = TranspTabell(Hashnummer).Fra
+                BTil = TranspTabell(Hashnummer).Til
                 GoTo ReturnA
             End If
-            If TranspTabell(Zbb).Type = 3 And TranspTabell(Zbb).Verdi >= b Then
-                VbbVerdi = TranspTabell(Zbb).Verdi
-                BFra = TranspTabell(Zbb).Fra
-                BTil = TranspTabell(Zbb).Til
+            If TranspTabell(Hashnummer).Type = 3 And TranspTabell(Hashnummer).Verdi >= b Then
+                lv = TranspTabell(Hashnummer).Verdi
+                BFra = TranspTabell(Hashnummer).Fra
+                BTil = TranspTabell(Hashnummer).Til
                 GoTo ReturnA
             End If
         End If
 
         'Kalle QSearch
         If Dybde < 0.5 Or RDybde = 49 Then
-            VbbVerdi = Quis(16, Farge, lBrett, a, b, BFra, BTil)
+            lv = Quis(16, Farge, lBrett, a, b, BFra, BTil)
             GoTo ReturnA
         End If
 
-        h0 = 2
+        lSVerdi = 2
 
         Fra = BFra
         Til = BTil
@@ -88,21 +88,21 @@ Module Mod_Backup
         If False And Dybde = 1 And lsjakk = False And lSlagtrekk = False Then
             Sav = Eval(lBrett, Farge)
             If Sav + 151 < a Then
-                VbbVerdi = Sav
+                lv = Sav
                 GoTo ReturnA
             End If
         End If
         If False And Dybde = 2 And lsjakk = False And lSlagtrekk = False Then
             Sav = Eval(lBrett, Farge)
             If Sav + 301 < a Then
-                VbbVerdi = Sav
+                lv = Sav
                 GoTo ReturnA
             End If
         End If
         If False And Dybde = 3 And lsjakk = False And lSlagtrekk = False Then
             Sav = Eval(lBrett, Farge)
             If Sav + 501 < a Then
-                VbbVerdi = Sav
+                lv = Sav
                 GoTo ReturnA
             End If
         End If
@@ -127,12 +127,12 @@ Module Mod_Backup
             End If
             ' The reply is searched with the window (-b, -b + 1) at Dybde - 1 - R, so with R = 2 a
             ' node of depth 6 is tested at depth 3. Only whether the score reaches b counts.
-            HybbVerdi = -FinnTrekkbb2(x, y, False, ByttFarge(Farge), lBrett, Dybde - 1 - R, MaxDybde, TidlTrekk, -b, -b + 1, 64, False, False, False, RDybde + 1)
+            lVerdi1 = -FinnTrekkbb2(x, y, False, ByttFarge(Farge), lBrett, Dybde - 1 - R, MaxDybde, TidlTrekk, -b, -b + 1, 64, False, False, False, RDybde + 1)
             ' Tur and the key are flipped back before any return so lBrett leaves as it came.
             lBrett.Tur = ByttFarge(lBrett.Tur)
             lBrett.Zobrist = (lBrett.Zobrist Xor 1UL)
-            If HybbVerdi >= b Then
-                VbbVerdi = b
+            If lVerdi1 >= b Then
+                lv = b
                 GoTo ReturnA
             End If
         End If
@@ -145,9 +145,9 @@ Module Mod_Backup
         Dim TTil As Byte
         ' The table move is taken only when the full key matches, type 4 entries included, so a
         ' slot shared with another position gives no move.
-        If lBrett.Zobrist = TranspTabell(Zbb).Zobrist Then
-            TFra = TranspTabell(Zbb).Fra
-            TTil = TranspTabell(Zbb).Til
+        If lBrett.Zobrist = TranspTabell(Hashnummer).Zobrist Then
+            TFra = TranspTabell(Hashnummer).Fra
+            TTil = TranspTabell(Hashnummer).Til
         Else
             TFra = 64 : TTil = 64
         End If
@@ -171,9 +171,9 @@ Module Mod_Backup
                     For Teller2 = AktivMulti To AntMulti
                         If NyFra = nFra(Teller2) And NyTil = nTil(Teller2) Then
                             Teller1 += 1
-                            HybbVerdiSort(Teller1) = 9000 + (10 - Teller2) * 100
-                            BSort(Teller1) = NyFra
-                            BIkkeSort(Teller1) = NyTil
+                            SVerdi(Teller1) = 9000 + (10 - Teller2) * 100
+                            SFraTrekk(Teller1) = NyFra
+                            STilTrekk(Teller1) = NyTil
                             BSort1(Teller1) = True
                             GoTo Eoq
                         End If
@@ -184,23 +184,23 @@ Module Mod_Backup
                 ' Moves that match none stay unscored and go after all scored ones.
                 If NyFra = TFra And NyTil = TTil Then    'Trekket fra Transpisjonstablellen
                     Teller1 += 1
-                    HybbVerdiSort(Teller1) = 10000
-                    BSort(Teller1) = NyFra
-                    BIkkeSort(Teller1) = NyTil
+                    SVerdi(Teller1) = 10000
+                    SFraTrekk(Teller1) = NyFra
+                    STilTrekk(Teller1) = NyTil
                     BSort1(Teller1) = True
                 ElseIf NyFra = Fra And NyTil = Til Then    'Trekket fra forrige iterasjon
                     Teller1 += 1
-                    HybbVerdiSort(Teller1) = 9990
-                    BSort(Teller1) = NyFra
-                    BIkkeSort(Teller1) = NyTil
+                    SVerdi(Teller1) = 9990
+                    SFraTrekk(Teller1) = NyFra
+                    STilTrekk(Teller1) = NyTil
                     BSort1(Teller1) = True
                 ElseIf RDybde = 0 AndAlso SubTre(NyFra, NyTil) > 0 Then
                     Teller1 += 1
                     ' Per-mille share of all counted nodes: SubTre 20000 with AntTrekkAnal at
                     ' 80000 scores 250.
-                    HybbVerdiSort(Teller1) = CInt(CDbl(CDbl((SubTre(NyFra, NyTil)) * CDbl(1000)) / CDbl(AntTrekkAnal)))
-                    BSort(Teller1) = NyFra
-                    BIkkeSort(Teller1) = NyTil
+                    SVerdi(Teller1) = CInt(CDbl(CDbl((SubTre(NyFra, NyTil)) * CDbl(1000)) / CDbl(AntTrekkAnal)))
+                    SFraTrekk(Teller1) = NyFra
+                    STilTrekk(Teller1) = NyTil
                 Else
                     ' RuteFarge 2 marks an empty square. SEE 100 gives 8050, above both killers,
                     ' while SEE 0 gives 7950, below the killers of this ply and of RDybde + 2.
@@ -209,9 +209,9 @@ Module Mod_Backup
                         Sav = SEE(lBrett, NyFra, NyTil, 64)
                         If Sav > -50 Then
                             Teller1 += 1
-                            HybbVerdiSort(Teller1) = Sav + 7950
-                            BSort(Teller1) = NyFra
-                            BIkkeSort(Teller1) = NyTil
+                            SVerdi(Teller1) = Sav + 7950
+                            SFraTrekk(Teller1) = NyFra
+                            STilTrekk(Teller1) = NyTil
                             If Sav > 50 Then
                                 BSort1(Teller1) = True
                             End If
@@ -220,49 +220,49 @@ Module Mod_Backup
                     End If
                     If NyFra = MaxKillerFra(RDybde, 1) And NyTil = MaxKillerTil(RDybde, 1) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 8001
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 8001
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf NyFra = MaxKillerFra(RDybde, 2) And NyTil = MaxKillerTil(RDybde, 2) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 8000
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 8000
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf NyFra = MaxKillerFra(RDybde + 2, 1) And NyTil = MaxKillerTil(RDybde + 2, 1) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 7991
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 7991
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf NyFra = MaxKillerFra(RDybde + 2, 2) And NyTil = MaxKillerTil(RDybde + 2, 2) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 7990
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 7990
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf NyFra = MaxKillerFra2(RDybde, 1) And NyTil = MaxKillerTil2(RDybde, 1) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 7985
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 7985
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf NyFra = MaxKillerFra2(RDybde, 2) And NyTil = MaxKillerTil2(RDybde, 2) Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = 7984
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = 7984
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf HistHeur(NyFra, NyTil) / (HistHeur(0, 0) + 1) > 0 Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = CInt((CDbl(HistHeur(NyFra, NyTil)) / CDbl(HistHeur(0, 0))) * CDbl(1000)) + 2000
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = CInt((CDbl(HistHeur(NyFra, NyTil)) / CDbl(HistHeur(0, 0))) * CDbl(1000)) + 2000
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf HistKiller(RDybde, NyFra, NyTil) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = CInt((CDbl(HistKiller(RDybde, NyFra, NyTil)) / CDbl(HistKiller(RDybde, 0, 0))) * CDbl(1000)) + 1
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = CInt((CDbl(HistKiller(RDybde, NyFra, NyTil)) / CDbl(HistKiller(RDybde, 0, 0))) * CDbl(1000)) + 1
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     ElseIf False And GodeTrekk(RDybde, NyFra, NyTil) <> 0 Then
                         Teller1 += 1
-                        HybbVerdiSort(Teller1) = GodeTrekk(RDybde, NyFra, NyTil) - 5500
-                        BSort(Teller1) = NyFra
-                        BIkkeSort(Teller1) = NyTil
+                        SVerdi(Teller1) = GodeTrekk(RDybde, NyFra, NyTil) - 5500
+                        SFraTrekk(Teller1) = NyFra
+                        STilTrekk(Teller1) = NyTil
                     Else
                         Teller += 1
                         bbFra(Teller) = NyFra
@@ -275,14 +275,14 @@ Eoq:
 
         '*Blir trekk fra/til bordet sortert*
         If Teller1 > 1 Then
-            BBSort2(BSort, BIkkeSort, HybbVerdiSort, Teller1)
+            BBSort2(SFraTrekk, STilTrekk, SVerdi, Teller1)
         End If
 
         ' Unscored moves are appended after the sorted ones in generation order, so the sort never
         ' moves them ahead.
         For Ant1 = 1 To Teller
-            BSort(Teller1 + Ant1) = bbFra(Ant1)
-            BIkkeSort(Teller1 + Ant1) = bbTil(Ant1)
+            SFraTrekk(Teller1 + Ant1) = bbFra(Ant1)
+            STilTrekk(Teller1 + Ant1) = bbTil(Ant1)
         Next
         AntLovlige = 0
 
@@ -292,14 +292,14 @@ Eoq:
         FPoeng = 0
         t1 = False
 
-        ' HForsteSort carries one position key per ply from the root. Slot RDybde + 1 is filled
+        ' lTidlTrekk carries one position key per ply from the root. Slot RDybde + 1 is filled
         ' with each child key before the child search, so the child sees the whole path.
         For Ant1 = 1 To RDybde
-            HForsteSort(Ant1) = TidlTrekk(Ant1)
+            lTidlTrekk(Ant1) = TidlTrekk(Ant1)
         Next
-        ' Zbb is reused below for each child position, so this node's own table slot is kept here
+        ' Hashnummer is reused below for each child position, so this node's own table slot is kept here
         ' for the cutoff write and the final write.
-        Hforste = Zbb
+        lZobrist = Hashnummer
         TidlForste = b
 
         For Ant1 = 1 To Teller1 + Teller
@@ -307,25 +307,25 @@ Eoq:
             ' whatever handlers run do so in the middle of this loop.
             If RDybde <= 1 And MaxDybde > 6 And ufSjakk.chbVisMaskin.Checked Then
                 If RDybde = 0 Then
-                    ufSjakk.tbDybdeTmp.Text = CStr(MaxDybde) & " - " & CStr(Ant1) & "/" & CStr(Teller1 + Teller) & " " & Rute2S(BSort(Ant1)) & Rute2S(BIkkeSort(Ant1))
+                    ufSjakk.tbDybdeTmp.Text = CStr(MaxDybde) & " - " & CStr(Ant1) & "/" & CStr(Teller1 + Teller) & " " & Rute2S(SFraTrekk(Ant1)) & Rute2S(STilTrekk(Ant1))
                     ufSjakk.tbDybdeTmp.Refresh()
                     System.Windows.Forms.Application.DoEvents()
                 Else
-                    ufSjakk.tbDybdeTmp2.Text = CStr(MaxDybde - 1) & " - " & CStr(Ant1) & "/" & CStr(Teller1 + Teller) & " " & Rute2S(BSort(Ant1)) & Rute2S(BIkkeSort(Ant1))
+                    ufSjakk.tbDybdeTmp2.Text = CStr(MaxDybde - 1) & " - " & CStr(Ant1) & "/" & CStr(Teller1 + Teller) & " " & Rute2S(SFraTrekk(Ant1)) & Rute2S(STilTrekk(Ant1))
                     ufSjakk.tbDybdeTmp2.Refresh()
                     System.Windows.Forms.Application.DoEvents()
                 End If
             End If
 
-            FraH = BSort(Ant1)
-            TilH = BIkkeSort(Ant1)
+            FraH = SFraTrekk(Ant1)
+            TilH = STilTrekk(Ant1)
 
             ByttATillat = False
             ByttB = False
-            ' HybbVerdi holds the last child score. Its start of -31500 makes sure the first move
+            ' lVerdi1 holds the last child score. Its start of -31500 makes sure the first move
             ' is searched. Once a child reaches b, every later move goes to the Else branch, which
             ' stores a lower bound once.
-            If HybbVerdi < b Then
+            If lVerdi1 < b Then
                 If lBrett.RuteFarge(TilH) <> 2 Then
                     ByttATillat = True
                 End If
@@ -339,7 +339,7 @@ Eoq:
                 End If
                 FPoeng = 0
                 If Flytt2(lBrett, FraH, TilH, FlyttInfo) Then
-                    HForsteSort(RDybde + 1) = lBrett.Zobrist
+                    lTidlTrekk(RDybde + 1) = lBrett.Zobrist
                     AntTrekkAnal += 1
                     AntLovlige += 1
 
@@ -348,25 +348,25 @@ Eoq:
                     ' store.
                     BFra = &H40
                     BTil = &H40
-                    Zbb = lBrett.Zobrist Mod HashSize
+                    Hashnummer = lBrett.Zobrist Mod HashSize
                     Ekte = False
                     ' A position equal to one on the current path, or matching the full key held
                     ' in SpilteTrekk at slot key Mod 100000, scores 0 without a search.
                     For Ant2 = 1 To RDybde
-                        If lBrett.Zobrist = HForsteSort(Ant2) Then
+                        If lBrett.Zobrist = lTidlTrekk(Ant2) Then
                             Ekte = True
                         End If
                     Next
                     If Ekte Or SpilteTrekk(CInt(lBrett.Zobrist Mod 100000)).Zobrist = lBrett.Zobrist Then
-                        HybbVerdi = 0
-                    ElseIf False And TranspTabell(Zbb).Zobrist = lBrett.Zobrist And TranspTabell(Zbb).Dybde >= Dybde And TranspTabell(Zbb).Type = 1 Then
-                        HybbVerdi = TranspTabell(Zbb).Verdi
+                        lVerdi1 = 0
+                    ElseIf False And TranspTabell(Hashnummer).Zobrist = lBrett.Zobrist And TranspTabell(Hashnummer).Dybde >= Dybde And TranspTabell(Hashnummer).Type = 1 Then
+                        lVerdi1 = TranspTabell(Hashnummer).Verdi
                     Else
                         ' A capture that answers a capture on the same square (InnRute), scores
                         ' above 7930 and is searched first gets 0.2 extra depth.
                         If lSlagtrekk = True Then
                             If ByttATillat Then
-                                If HybbVerdiSort(Ant1) > 7930 AndAlso InnRute = BIkkeSort(Ant1) Then 'Forsterk god reply
+                                If SVerdi(Ant1) > 7930 AndAlso InnRute = STilTrekk(Ant1) Then 'Forsterk god reply
                                     If Ant1 = 1 Then
                                         FPoeng = FPoeng + 0.2
                                     End If
@@ -393,54 +393,54 @@ Eoq:
 
                         'LMR
                         If Dybde >= 3 AndAlso (Ant1 > Teller1 OrElse Ant1 > 3) AndAlso Ant1 > 1 AndAlso lsjakk = False AndAlso ByttATillat = False Then
-                            Dim Hpp As Single
-                            Hpp = 1
+                            Dim LMRReduksjon As Single
+                            LMRReduksjon = 1
                             If RDybde < 3 AndAlso MattSann = True Then
                                 TidlForste = a
-                                VbbVerdi = a + 1
+                                lv = a + 1
 
-                                HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - Hpp + FPoeng, MaxDybde, HForsteSort, -VbbVerdi, -TidlForste, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
-                                If HybbVerdi > a AndAlso HybbVerdi < b Then
-                                    HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - Hpp + FPoeng, MaxDybde, HForsteSort, -b, -a, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - LMRReduksjon + FPoeng, MaxDybde, lTidlTrekk, -lv, -TidlForste, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                If lVerdi1 > a AndAlso lVerdi1 < b Then
+                                    lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - LMRReduksjon + FPoeng, MaxDybde, lTidlTrekk, -b, -a, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
                                 End If
                             Else
-                                HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - Hpp + FPoeng, MaxDybde, HForsteSort, -b, -a, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 - LMRReduksjon + FPoeng, MaxDybde, lTidlTrekk, -b, -a, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
                             End If
                             ' The child's slot stores the move it returned as type 4, so later
                             ' visits try that move first without using the score for a cutoff.
                             ' CShort rounds half to even: 2.34 stores 2, 2.5 stores 2 and 3.5
                             ' stores 4.
-                            If Dybde + FPoeng - 1 > TranspTabell(Zbb).Dybde Then
-                                TranspTabell(Zbb).Dybde = CShort(Dybde + FPoeng - 1)
-                                TranspTabell(Zbb).Zobrist = lBrett.Zobrist
-                                TranspTabell(Zbb).Fra = BFra
-                                TranspTabell(Zbb).Til = BTil
-                                TranspTabell(Zbb).Type = 4
+                            If Dybde + FPoeng - 1 > TranspTabell(Hashnummer).Dybde Then
+                                TranspTabell(Hashnummer).Dybde = CShort(Dybde + FPoeng - 1)
+                                TranspTabell(Hashnummer).Zobrist = lBrett.Zobrist
+                                TranspTabell(Hashnummer).Fra = BFra
+                                TranspTabell(Hashnummer).Til = BTil
+                                TranspTabell(Hashnummer).Type = 4
                             End If
                         Else
                             ' a + 1 makes the test below pass, so a move that was not reduced
                             ' always gets the full-depth search.
-                            HybbVerdi = a + 1
+                            lVerdi1 = a + 1
                         End If
                         ' A reduced search that beats a, or returns a mate-range score beyond
                         ' 29000 either way, is searched again at full depth.
-                        If HybbVerdi > a OrElse Math.Abs(HybbVerdi) > 29000 Then
+                        If lVerdi1 > a OrElse Math.Abs(lVerdi1) > 29000 Then
                             If t1 = True AndAlso MattSann = True AndAlso RDybde < 5 AndAlso MaxDybde > 5 Then
                                 TidlForste = a
-                                VbbVerdi = a + 1
-                                HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, HForsteSort, -VbbVerdi, -TidlForste, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
-                                If HybbVerdi > a AndAlso HybbVerdi < b Then
-                                    HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, HForsteSort, -b, -a, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                lv = a + 1
+                                lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, lTidlTrekk, -lv, -TidlForste, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                If lVerdi1 > a AndAlso lVerdi1 < b Then
+                                    lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, lTidlTrekk, -b, -a, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
                                 End If
                             Else
-                                HybbVerdi = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, HForsteSort, -b, -a, BIkkeSort(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
+                                lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), lBrett, Dybde - 1 + FPoeng, MaxDybde, lTidlTrekk, -b, -a, STilTrekk(Ant1), ByttATillat, lsjakk, VarSjakk1, RDybde + 1)
                             End If
-                            If Dybde + FPoeng - 1 > TranspTabell(Zbb).Dybde Then
-                                TranspTabell(Zbb).Dybde = CShort(Dybde + FPoeng - 1)
-                                TranspTabell(Zbb).Zobrist = lBrett.Zobrist
-                                TranspTabell(Zbb).Fra = BFra
-                                TranspTabell(Zbb).Til = BTil
-                                TranspTabell(Zbb).Type = 4
+                            If Dybde + FPoeng - 1 > TranspTabell(Hashnummer).Dybde Then
+                                TranspTabell(Hashnummer).Dybde = CShort(Dybde + FPoeng - 1)
+                                TranspTabell(Hashnummer).Zobrist = lBrett.Zobrist
+                                TranspTabell(Hashnummer).Fra = BFra
+                                TranspTabell(Hashnummer).Til = BTil
+                                TranspTabell(Hashnummer).Type = 4
                             End If
                         End If
                     End If
@@ -451,14 +451,14 @@ Eoq:
                         SubTre(FraH, TilH) = AntTrekkAnal - OldAntTrekkAnal
                         OldAntTrekkAnal = AntTrekkAnal
                     End If
-                    ' h0 is the bound for this node: 2 (upper) until a move beats a, then 1
+                    ' lSVerdi is the bound for this node: 2 (upper) until a move beats a, then 1
                     ' (exact), 3 (lower) once a move reaches b, so the last move in the list also
                     ' stores a lower bound, and 4 once the cutoff has stored one, which blocks the
                     ' final write.
-                    If HybbVerdi > a Then    'HistHeur
+                    If lVerdi1 > a Then    'HistHeur
                         t1 = True
-                        h0 = 1
-                        a = HybbVerdi
+                        lSVerdi = 1
+                        a = lVerdi1
                         x = FraH
                         y = TilH
 
@@ -492,8 +492,8 @@ Eoq:
                         End If
                     End If
                     If a >= b Then
-                        VbbVerdi = b
-                        h0 = 3
+                        lv = b
+                        lSVerdi = 3
 
                     End If
                 End If  'IF flytt
@@ -512,14 +512,14 @@ Eoq:
                 ' Replacement compares stored depth plus its Trekk with Dybde plus HovedTrekk:
                 ' depth 6 stored at move 10 (16) gives way to depth 5 at move 12 (17). The cutoff
                 ' stores b as a type 3 lower bound with no move.
-                If h0 < 4 AndAlso CShort(TranspTabell(Hforste).Dybde + TranspTabell(Hforste).Trekk) <= Dybde + HovedTrekk Then
-                    SkrivHash(Hforste, lBrett.Zobrist, CShort(Dybde), &H40, &H40, b, 3, HovedTrekk)
-                    h0 = 4
+                If lSVerdi < 4 AndAlso CShort(TranspTabell(lZobrist).Dybde + TranspTabell(lZobrist).Trekk) <= Dybde + HovedTrekk Then
+                    SkrivHash(lZobrist, lBrett.Zobrist, CShort(Dybde), &H40, &H40, b, 3, HovedTrekk)
+                    lSVerdi = 4
                 End If
             End If
 
         Next Ant1
-        VbbVerdi = a
+        lv = a
 
         ' No legal move. In check the score is -30000 + RDybde, so a mate at ply 3 gives -29997
         ' and the negated score favours the shorter mate. Otherwise 0. BFra returns &H40 for the
@@ -527,24 +527,24 @@ Eoq:
         If AntLovlige = 0 Then
             If Farge = 0 Then
                 If lBrett.Sjakk = True Then
-                    VbbVerdi = -30000 + RDybde
+                    lv = -30000 + RDybde
                     x = &H40
                 Else
-                    VbbVerdi = 0
+                    lv = 0
                     x = &H41
                 End If
             Else
                 If lBrett.Sjakk = True Then
-                    VbbVerdi = -30000 + RDybde
+                    lv = -30000 + RDybde
                     x = &H40
                 Else
-                    VbbVerdi = 0
+                    lv = 0
                     x = &H41
                 End If
             End If
         End If
-        If CShort(TranspTabell(Hforste).Dybde + TranspTabell(Hforste).Trekk) <= Dybde + HovedTrekk AndAlso h0 < 4 Then
-            SkrivHash(Hforste, lBrett.Zobrist, CShort(Dybde), x, y, VbbVerdi, h0, HovedTrekk)
+        If CShort(TranspTabell(lZobrist).Dybde + TranspTabell(lZobrist).Trekk) <= Dybde + HovedTrekk AndAlso lSVerdi < 4 Then
+            SkrivHash(lZobrist, lBrett.Zobrist, CShort(Dybde), x, y, lv, lSVerdi, HovedTrekk)
         End If
         BFra = x
         BTil = y
@@ -556,7 +556,7 @@ ReturnA:
                 Break = True
             End If
         End If
-        Return VbbVerdi
+        Return lv
     End Function
 
 

@@ -982,8 +982,6 @@ Module Mod_BitBoard
         lUFlytt.TilleggsBPoeng0 = bbBrett.TilleggsBPoeng(0)
         lUFlytt.TilleggsBPoeng1 = bbBrett.TilleggsBPoeng(1)
 
-        Dim FraRuteTeller As Byte
-        Dim FraRuteTeller2 As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
@@ -1006,9 +1004,9 @@ Module Mod_BitBoard
         Dim BrikkeDiag2FeltNy As ULong
 
         FlyttFelt = (En << Fra) Or (En << Til)
-        FraRuteTeller = bbBrett.RuteFarge(Fra)
-        FraRuteTeller2 = bbBrett.RuteBrikkeNr(Fra)
-        FraBrikkeType = bbBrett.BrikkeType(FraRuteTeller, FraRuteTeller2)
+        FraRuteFarge = bbBrett.RuteFarge(Fra)
+        FraRuteNr = bbBrett.RuteBrikkeNr(Fra)
+        FraBrikkeType = bbBrett.BrikkeType(FraRuteFarge, FraRuteNr)
         lUFlytt.BrikkeType = FraBrikkeType
         TilRuteFarge = bbBrett.RuteFarge(Til)
 
@@ -1025,20 +1023,20 @@ Module Mod_BitBoard
 
         ' BrikkePlass is updated first because the own-king test below reads the king's square
         ' from it; after a king move that test therefore already sees the destination.
-        bbBrett.BrikkePlass(FraRuteTeller, FraRuteTeller2) = Til
+        bbBrett.BrikkePlass(FraRuteFarge, FraRuteNr) = Til
         ' Each XOR pair moves the piece's bit from Fra to Til in both its type board and its
         ' color's union board (index 0).
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Til)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Til)
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Til)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Til)
         ' Only the Fra bit of the rotated occupancy copies is cleared here. On a capture Til stays
         ' occupied, so its bit must not be toggled; the non-capture branch below toggles it.
         bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
         bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
         bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Fra)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Fra)
 
         ' Anything but 2 on Til is an enemy piece, so this branch is a capture; it resets Trekk50.
         If TilRuteFarge <> 2 Then
@@ -1090,8 +1088,8 @@ Module Mod_BitBoard
             lUFlytt.BrikkeNrTil = 0
         End If
 
-        bbBrett.RuteBrikkeNr(Til) = FraRuteTeller2
-        bbBrett.RuteFarge(Til) = FraRuteTeller
+        bbBrett.RuteBrikkeNr(Til) = FraRuteNr
+        bbBrett.RuteFarge(Til) = FraRuteFarge
         bbBrett.RuteBrikkeNr(Fra) = 0
         bbBrett.RuteFarge(Fra) = 2
         lUFlytt.Rokering = 0
@@ -1100,47 +1098,47 @@ Module Mod_BitBoard
         ' which starts on square 0 or 56, clears bit 2; rook 16, which starts on square 7 or 63,
         ' clears bit 1. Each change XORs the old ZRokade entry out and the new one in, so the key
         ' matches the new rights.
-        If bbBrett.Rokade(ByttFarge(FraRuteTeller)) > 0 Then
+        If bbBrett.Rokade(ByttFarge(FraRuteFarge)) > 0 Then
             Select Case TilBrikkeNr
                 Case 9 ‘Tårn
 
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 1
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 1
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
 
                 Case 16 ‘Tårn
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 2
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 2
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
             End Select
         End If
 
         ' Moving one's own rook 9 or 16 clears the matching right the same way, and moving the
         ' king (number 13) clears both rights.
-        If bbBrett.Rokade(FraRuteTeller) > 0 Then
-            Select Case FraRuteTeller2
+        If bbBrett.Rokade(FraRuteFarge) > 0 Then
+            Select Case FraRuteNr
                 Case 9 ‘Tårn
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
-                    bbBrett.Rokade(FraRuteTeller) = bbBrett.Rokade(FraRuteTeller) And 1
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
+                    bbBrett.Rokade(FraRuteFarge) = bbBrett.Rokade(FraRuteFarge) And 1
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
                 Case 16 ‘Tårn
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
-                    bbBrett.Rokade(FraRuteTeller) = bbBrett.Rokade(FraRuteTeller) And 2
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
+                    bbBrett.Rokade(FraRuteFarge) = bbBrett.Rokade(FraRuteFarge) And 2
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
                 ' This block runs only while rights remain, so FlyttFelt equal to both squares of
                 ' a two-square king step can only mean castling.
                 Case 13 ‘Konge
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
-                    bbBrett.Rokade(FraRuteTeller) = Null
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteTeller, bbBrett.Rokade(FraRuteTeller))
-                    If FraRuteTeller = 0 Then ‘Konge Hvit rokerer
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
+                    bbBrett.Rokade(FraRuteFarge) = Null
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(FraRuteFarge, bbBrett.Rokade(FraRuteFarge))
+                    If FraRuteFarge = 0 Then ‘Konge Hvit rokerer
                         ' 20 is squares 2 and 4: the king goes from 4 to 2, so rook 9 goes from 0
                         ' to 3. Rokering and Rokert become 2.
                         If FlyttFelt = 20 Then ‘rokade til kort Hvit
                             lUFlytt.Rokering = 2
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
-                            bbBrett.Rokert(FraRuteTeller) = 2
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
+                            bbBrett.Rokert(FraRuteFarge) = 2
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
                             bbBrett.BrikkePlass(0, 9) = 3
                             Brikke90Felt = En << Mask90(0)
                             Brikke90FeltNy = En << Mask90(3)
@@ -1151,8 +1149,8 @@ Module Mod_BitBoard
                             ' The rook's bits are toggled on square 0 and square 3 in the rook
                             ' board and the white union board. Each rotated copy toggles the old
                             ' and the new square.
-                            bbBrett.Brikker(FraRuteTeller, 4) = bbBrett.Brikker(FraRuteTeller, 4) Xor ((En << 0) Or (En << 3))
-                            bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor ((En << 0) Or (En << 3))
+                            bbBrett.Brikker(FraRuteFarge, 4) = bbBrett.Brikker(FraRuteFarge, 4) Xor ((En << 0) Or (En << 3))
+                            bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor ((En << 0) Or (En << 3))
                             bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
                             bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
                             bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
@@ -1168,9 +1166,9 @@ Module Mod_BitBoard
                             ' 80 is squares 4 and 6: the king goes from 4 to 6, so rook 16 goes
                             ' from 7 to 5. Rokering and Rokert become 1.
                             lUFlytt.Rokering = 1
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
-                            bbBrett.Rokert(FraRuteTeller) = 1
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
+                            bbBrett.Rokert(FraRuteFarge) = 1
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
                             bbBrett.BrikkePlass(0, 16) = 5
                             Brikke90Felt = En << Mask90(7)
                             Brikke90FeltNy = En << Mask90(5)
@@ -1178,8 +1176,8 @@ Module Mod_BitBoard
                             BrikkeDiag1FeltNy = En << MaskDiag1(5)
                             BrikkeDiag2Felt = En << MaskDiag2(7)
                             BrikkeDiag2FeltNy = En << MaskDiag2(5)
-                            bbBrett.Brikker(FraRuteTeller, 4) = bbBrett.Brikker(FraRuteTeller, 4) Xor ((En << 7) Or (En << 5))
-                            bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor ((En << 7) Or (En << 5))
+                            bbBrett.Brikker(FraRuteFarge, 4) = bbBrett.Brikker(FraRuteFarge, 4) Xor ((En << 7) Or (En << 5))
+                            bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor ((En << 7) Or (En << 5))
                             bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
                             bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
                             bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
@@ -1196,9 +1194,9 @@ Module Mod_BitBoard
                         ' to 59, with value 2.
                         If FlyttFelt = (En << 58 Or En << 60) Then ‘rokade til kort sort
                             lUFlytt.Rokering = 2
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
-                            bbBrett.Rokert(FraRuteTeller) = 2
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
+                            bbBrett.Rokert(FraRuteFarge) = 2
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
                             bbBrett.BrikkePlass(1, 9) = 59
                             Brikke90Felt = En << Mask90(56)
                             Brikke90FeltNy = En << Mask90(59)
@@ -1207,8 +1205,8 @@ Module Mod_BitBoard
                             BrikkeDiag2Felt = En << MaskDiag2(56)
                             BrikkeDiag2FeltNy = En << MaskDiag2(59)
 
-                            bbBrett.Brikker(FraRuteTeller, 4) = bbBrett.Brikker(FraRuteTeller, 4) Xor ((En << 56) Or (En << 59))
-                            bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor ((En << 56) Or (En << 59))
+                            bbBrett.Brikker(FraRuteFarge, 4) = bbBrett.Brikker(FraRuteFarge, 4) Xor ((En << 56) Or (En << 59))
+                            bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor ((En << 56) Or (En << 59))
                             bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
                             bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
                             bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
@@ -1224,9 +1222,9 @@ Module Mod_BitBoard
                             ' Squares 60 and 62: the king goes from 60 to 62, so rook 16 goes from
                             ' 63 to 61, with value 1.
                             lUFlytt.Rokering = 1
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
-                            bbBrett.Rokert(FraRuteTeller) = 1
-                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteTeller, bbBrett.Rokert(FraRuteTeller))
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
+                            bbBrett.Rokert(FraRuteFarge) = 1
+                            bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokert(FraRuteFarge, bbBrett.Rokert(FraRuteFarge))
                             bbBrett.BrikkePlass(1, 16) = 61
                             Brikke90Felt = En << Mask90(63)
                             Brikke90FeltNy = En << Mask90(61)
@@ -1235,8 +1233,8 @@ Module Mod_BitBoard
                             BrikkeDiag2Felt = En << MaskDiag2(63)
                             BrikkeDiag2FeltNy = En << MaskDiag2(61)
 
-                            bbBrett.Brikker(FraRuteTeller, 4) = bbBrett.Brikker(FraRuteTeller, 4) Xor ((En << 61) Or (En << 63))
-                            bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor ((En << 61) Or (En << 63))
+                            bbBrett.Brikker(FraRuteFarge, 4) = bbBrett.Brikker(FraRuteFarge, 4) Xor ((En << 61) Or (En << 63))
+                            bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor ((En << 61) Or (En << 63))
                             bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
                             bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
                             bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
@@ -1253,7 +1251,7 @@ Module Mod_BitBoard
         End If
 
         ‘Dronningoppgradering hvis bonde til bunnrekka
-        If FraRuteTeller = 0 Then ‘Bonde blir dronning Hvit
+        If FraRuteFarge = 0 Then ‘Bonde blir dronning Hvit
             ' A white pawn reaching rank 8 (Full(8), squares 56 to 63) always becomes a queen. Its
             ' bit moves from the pawn board to the queen board, and its piece number stays the
             ' same but now carries type 5. Material rises by 975 - 100 = 875.
@@ -1261,7 +1259,7 @@ Module Mod_BitBoard
                 lUFlytt.NyDronning = True
                 bbBrett.Brikker(0, 1) = bbBrett.Brikker(0, 1) Xor TilFelt
                 bbBrett.Brikker(0, 5) = bbBrett.Brikker(0, 5) Xor TilFelt
-                bbBrett.BrikkeType(0, FraRuteTeller2) = 5
+                bbBrett.BrikkeType(0, FraRuteNr) = 5
 
                 bbBrett.Poeng(0) = bbBrett.Poeng(0) + BrikkePoeng(5) - BrikkePoeng(1)
                 bbBrett.AntBrikker(0, 1) = bbBrett.AntBrikker(0, 1) - 1
@@ -1280,7 +1278,7 @@ Module Mod_BitBoard
                 lUFlytt.NyDronning = True
                 bbBrett.Brikker(1, 1) = bbBrett.Brikker(1, 1) Xor TilFelt
                 bbBrett.Brikker(1, 5) = bbBrett.Brikker(1, 5) Xor TilFelt
-                bbBrett.BrikkeType(1, FraRuteTeller2) = 5
+                bbBrett.BrikkeType(1, FraRuteNr) = 5
                 bbBrett.Poeng(1) = bbBrett.Poeng(1) + BrikkePoeng(5) - BrikkePoeng(1)
                 bbBrett.AntBrikker(1, 1) = bbBrett.AntBrikker(1, 1) - 1
                 bbBrett.AntBrikker(1, 5) = bbBrett.AntBrikker(1, 5) + 1
@@ -1290,7 +1288,7 @@ Module Mod_BitBoard
             End If
         End If
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Til)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Til)
         ' The old en passant key must be XORed out before Pessent is cleared, and the new key goes
         ' in after the pawn logic. With no file on either side, ZPessent(0) is XORed twice and
         ' cancels.
@@ -1301,7 +1299,7 @@ Module Mod_BitBoard
         If bbBrett.Pessent > 0 Then bbBrett.Pessent = Null
         If FraBrikkeType = 1 Then ‘Bondeutvikling
             bbBrett.Trekk50 = 0
-            If FraRuteTeller = 0 Then ‘Hvit bonde flyttes
+            If FraRuteFarge = 0 Then ‘Hvit bonde flyttes
                 ' After a double step, Pessent is set to the pawn's file (1 to 8) only when an
                 ' enemy pawn stands directly beside Til, so a file is recorded only when en
                 ' passant is possible. The checks RuteNr > 1 and RuteNr < 8 stop Til - 1 and Til +
@@ -1388,12 +1386,12 @@ Module Mod_BitBoard
         ' scored in TilleggsBPoeng and hashed in BondeZobrist; all other types are scored in
         ' TilleggsPoeng.
         If FraBrikkeType = 1 Then
-            bbBrett.TilleggsBPoeng(FraRuteTeller) = bbBrett.TilleggsBPoeng(FraRuteTeller) + BrikkeEval(FraRuteTeller, FraBrikkeType, Til) - BrikkeEval(FraRuteTeller, FraBrikkeType, Fra)
+            bbBrett.TilleggsBPoeng(FraRuteFarge) = bbBrett.TilleggsBPoeng(FraRuteFarge) + BrikkeEval(FraRuteFarge, FraBrikkeType, Til) - BrikkeEval(FraRuteFarge, FraBrikkeType, Fra)
 
-            bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Fra)
-            bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Til)
+            bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Fra)
+            bbBrett.BondeZobrist = bbBrett.BondeZobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Til)
         Else
-            bbBrett.TilleggsPoeng(FraRuteTeller) = bbBrett.TilleggsPoeng(FraRuteTeller) + BrikkeEval(FraRuteTeller, FraBrikkeType, Til) - BrikkeEval(FraRuteTeller, FraBrikkeType, Fra)
+            bbBrett.TilleggsPoeng(FraRuteFarge) = bbBrett.TilleggsPoeng(FraRuteFarge) + BrikkeEval(FraRuteFarge, FraBrikkeType, Til) - BrikkeEval(FraRuteFarge, FraBrikkeType, Fra)
         End If
 
         ' Recomputed after every board change, including a castling rook and an en passant pawn.
@@ -1411,9 +1409,9 @@ Module Mod_BitBoard
         ' when the king itself (number 13) moved. In every other case only a line through Fra can
         ' newly expose the king.
         Kontroll = True
-        KongeRute = bbBrett.BrikkePlass(FraRuteTeller, 13)
-        If bbBrett.Sjakk Or lUFlytt.SPessent Or FraRuteTeller2 = 13 Then
-            Kontroll = FullSjakkSjekk(bbBrett, KongeRute, FraRuteTeller)
+        KongeRute = bbBrett.BrikkePlass(FraRuteFarge, 13)
+        If bbBrett.Sjakk Or lUFlytt.SPessent Or FraRuteNr = 13 Then
+            Kontroll = FullSjakkSjekk(bbBrett, KongeRute, FraRuteFarge)
             ' An illegal move leaves at once and skips the opponent check test, so bbBrett.Sjakk
             ' keeps its old value until the move is taken back.
             If Not Kontroll Then GoTo Slutt2
@@ -1434,7 +1432,7 @@ Module Mod_BitBoard
                 While Not Fant
                     If bbBrett.RuteFarge(Rute) < 2 Then
                         Fiende = bbBrett.BrikkeType(bbBrett.RuteFarge(Rute), bbBrett.RuteBrikkeNr(Rute))
-                        If Not bbBrett.RuteFarge(Rute) = FraRuteTeller Then
+                        If Not bbBrett.RuteFarge(Rute) = FraRuteFarge Then
                             If RetnGenerell < 5 Then
                                 If Fiende = 4 Or Fiende = 5 Then
                                     Kontroll = False
@@ -1463,11 +1461,11 @@ Module Mod_BitBoard
 slutt:
         ' From here the question is whether the move checks the opponent's king, and KongeRute is
         ' now that king's square.
-        KongeRute = bbBrett.BrikkePlass(ByttFarge(FraRuteTeller), 13)
+        KongeRute = bbBrett.BrikkePlass(ByttFarge(FraRuteFarge), 13)
         Sjakk = False
         Select Case FraBrikkeType
             Case 1  ‘Bonde
-                If FraRuteTeller = 0 Then ‘Hvit
+                If FraRuteFarge = 0 Then ‘Hvit
                     ' A white pawn with Til > 55 is now a queen, so it gives check along any clear
                     ' line to the king.
                     If Til > 55 Then
@@ -1532,7 +1530,7 @@ slutt:
             ' stands on 59 after the king goes to 58, otherwise on 61.
             Case 6 ‘Kan være rokadetårn som flyttes til sjakk
                 If lUFlytt.Rokering > 0 Then
-                    If FraRuteTeller = 0 Then
+                    If FraRuteFarge = 0 Then
                         If Til = 2 Then
                             RokadeNr = 3
                         Else
@@ -1577,7 +1575,7 @@ slutt:
                 While Not Fant
                     If bbBrett.RuteFarge(Rute) < 2 Then
                         FraBrikkeType = bbBrett.BrikkeType(bbBrett.RuteFarge(Rute), bbBrett.RuteBrikkeNr(Rute))
-                        If Not bbBrett.RuteFarge(Rute) = ByttFarge(FraRuteTeller) Then
+                        If Not bbBrett.RuteFarge(Rute) = ByttFarge(FraRuteFarge) Then
                             If RetnGenerell < 5 Then
                                 If FraBrikkeType = 4 Or FraBrikkeType = 5 Then
                                     bbBrett.Sjakk = True
@@ -1603,7 +1601,7 @@ kontrollslutt:
             ' En passant empties a second square, the captured pawn's, so that square gets the
             ' same discovered-check walk.
             If lUFlytt.SPessent Then
-                If FraRuteTeller = 0 Then
+                If FraRuteFarge = 0 Then
                     PessentRute = Til - 8
                 Else
                     PessentRute = Til + 8
@@ -1616,7 +1614,7 @@ kontrollslutt:
                     While Not Fant
                         If bbBrett.RuteFarge(Rute) < 2 Then
                             FraBrikkeType = bbBrett.BrikkeType(bbBrett.RuteFarge(Rute), bbBrett.RuteBrikkeNr(Rute))
-                            If Not bbBrett.RuteFarge(Rute) = ByttFarge(FraRuteTeller) Then
+                            If Not bbBrett.RuteFarge(Rute) = ByttFarge(FraRuteFarge) Then
                                 If RetnGenerell < 5 Then
                                     If FraBrikkeType = 4 Or FraBrikkeType = 5 Then
                                         bbBrett.Sjakk = True
@@ -1679,8 +1677,6 @@ Slutt2:
         lUFlytt.TilleggsPoeng1 = bbBrett.TilleggsPoeng(1)
         lUFlytt.TilleggsBPoeng1 = bbBrett.TilleggsBPoeng(1)
 
-        Dim FraRuteTeller As Byte
-        Dim FraRuteTeller2 As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
@@ -1701,9 +1697,9 @@ Slutt2:
         Dim Rad1 As ULong
         Dim Diag2 As ULong
 
-        FraRuteTeller = bbBrett.RuteFarge(Fra)
-        FraRuteTeller2 = bbBrett.RuteBrikkeNr(Fra)
-        FraBrikkeType = bbBrett.BrikkeType(FraRuteTeller, FraRuteTeller2)
+        FraRuteFarge = bbBrett.RuteFarge(Fra)
+        FraRuteNr = bbBrett.RuteBrikkeNr(Fra)
+        FraBrikkeType = bbBrett.BrikkeType(FraRuteFarge, FraRuteNr)
         lUFlytt.BrikkeType = FraBrikkeType
         TilRuteFarge = bbBrett.RuteFarge(Til)
 
@@ -1716,16 +1712,16 @@ Slutt2:
         BrikkeDiag2Felt = En << MaskDiag2(Fra)
         BrikkeDiag2FeltNy = En << MaskDiag2(Til)
 
-        bbBrett.BrikkePlass(FraRuteTeller, FraRuteTeller2) = Til
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Til)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Til)
+        bbBrett.BrikkePlass(FraRuteFarge, FraRuteNr) = Til
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Til)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Til)
         bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
         bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
         bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Fra)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Fra)
 
         If TilRuteFarge <> 2 Then
             bbBrett.Trekk50 = 0
@@ -1760,27 +1756,27 @@ Slutt2:
             lUFlytt.BrikkeNrTil = 0
         End If
 
-        bbBrett.RuteBrikkeNr(Til) = FraRuteTeller2
-        bbBrett.RuteFarge(Til) = FraRuteTeller
+        bbBrett.RuteBrikkeNr(Til) = FraRuteNr
+        bbBrett.RuteFarge(Til) = FraRuteFarge
         bbBrett.RuteBrikkeNr(Fra) = 0
         bbBrett.RuteFarge(Fra) = 2
 
-        If bbBrett.Rokade(ByttFarge(FraRuteTeller)) > 0 Then
+        If bbBrett.Rokade(ByttFarge(FraRuteFarge)) > 0 Then
             Select Case TilBrikkeNr
                 Case 9 ‘Tårn
 
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 1
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 1
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
 
                 Case 16 ‘Tårn
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 2
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 2
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
             End Select
         End If
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Til)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Til)
 
 
         ' A knight move always clears the en passant file; the key changes only when a file was
@@ -1791,7 +1787,7 @@ Slutt2:
             bbBrett.Zobrist = bbBrett.Zobrist Xor ZPessent(bbBrett.Pessent)
         End If
 
-        bbBrett.TilleggsPoeng(FraRuteTeller) = bbBrett.TilleggsPoeng(FraRuteTeller) + BrikkeEval(FraRuteTeller, FraBrikkeType, Til) - BrikkeEval(FraRuteTeller, FraBrikkeType, Fra)
+        bbBrett.TilleggsPoeng(FraRuteFarge) = bbBrett.TilleggsPoeng(FraRuteFarge) + BrikkeEval(FraRuteFarge, FraBrikkeType, Til) - BrikkeEval(FraRuteFarge, FraBrikkeType, Fra)
 
         IkkeSort = FulltBrett Xor bbBrett.Brikker(1, 0)
         IkkeHvit = FulltBrett Xor bbBrett.Brikker(0, 0)
@@ -1939,8 +1935,6 @@ kontrollslutt:
 
         lUFlytt.TilleggsBPoeng0 = bbBrett.TilleggsBPoeng(0)
 
-        Dim FraRuteTeller As Byte
-        Dim FraRuteTeller2 As Byte
         Dim TilRuteFarge As Byte
         Dim FraRuteFarge As Byte
         Dim FraRuteNr As Byte
@@ -1961,9 +1955,9 @@ kontrollslutt:
         Dim Rad1 As ULong
         Dim Diag2 As ULong
 
-        FraRuteTeller = bbBrett.RuteFarge(Fra)
-        FraRuteTeller2 = bbBrett.RuteBrikkeNr(Fra)
-        FraBrikkeType = bbBrett.BrikkeType(FraRuteTeller, FraRuteTeller2)
+        FraRuteFarge = bbBrett.RuteFarge(Fra)
+        FraRuteNr = bbBrett.RuteBrikkeNr(Fra)
+        FraBrikkeType = bbBrett.BrikkeType(FraRuteFarge, FraRuteNr)
         lUFlytt.BrikkeType = FraBrikkeType
         TilRuteFarge = bbBrett.RuteFarge(Til)
 
@@ -1976,16 +1970,16 @@ kontrollslutt:
         BrikkeDiag2Felt = En << MaskDiag2(Fra)
         BrikkeDiag2FeltNy = En << MaskDiag2(Til)
 
-        bbBrett.BrikkePlass(FraRuteTeller, FraRuteTeller2) = Til
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Fra)
-        bbBrett.Brikker(FraRuteTeller, FraBrikkeType) = bbBrett.Brikker(FraRuteTeller, FraBrikkeType) Xor (En << Til)
-        bbBrett.Brikker(FraRuteTeller, 0) = bbBrett.Brikker(FraRuteTeller, 0) Xor (En << Til)
+        bbBrett.BrikkePlass(FraRuteFarge, FraRuteNr) = Til
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Fra)
+        bbBrett.Brikker(FraRuteFarge, FraBrikkeType) = bbBrett.Brikker(FraRuteFarge, FraBrikkeType) Xor (En << Til)
+        bbBrett.Brikker(FraRuteFarge, 0) = bbBrett.Brikker(FraRuteFarge, 0) Xor (En << Til)
         bbBrett.Brikker90 = bbBrett.Brikker90 Xor Brikke90Felt
         bbBrett.BrikkerDiag1 = bbBrett.BrikkerDiag1 Xor BrikkeDiag1Felt
         bbBrett.BrikkerDiag2 = bbBrett.BrikkerDiag2 Xor BrikkeDiag2Felt
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Fra)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Fra)
 
         If TilRuteFarge <> 2 Then
             bbBrett.Trekk50 = 0
@@ -2020,27 +2014,27 @@ kontrollslutt:
             lUFlytt.BrikkeNrTil = 0
         End If
 
-        bbBrett.RuteBrikkeNr(Til) = FraRuteTeller2
-        bbBrett.RuteFarge(Til) = FraRuteTeller
+        bbBrett.RuteBrikkeNr(Til) = FraRuteNr
+        bbBrett.RuteFarge(Til) = FraRuteFarge
         bbBrett.RuteBrikkeNr(Fra) = 0
         bbBrett.RuteFarge(Fra) = 2
 
-        If bbBrett.Rokade(ByttFarge(FraRuteTeller)) > 0 Then
+        If bbBrett.Rokade(ByttFarge(FraRuteFarge)) > 0 Then
             Select Case TilBrikkeNr
                 Case 9 ‘Tårn
 
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 1
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 1
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
 
                 Case 16 ‘Tårn
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
-                    bbBrett.Rokade(ByttFarge(FraRuteTeller)) = bbBrett.Rokade(ByttFarge(FraRuteTeller)) And 2
-                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteTeller), bbBrett.Rokade(ByttFarge(FraRuteTeller)))
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
+                    bbBrett.Rokade(ByttFarge(FraRuteFarge)) = bbBrett.Rokade(ByttFarge(FraRuteFarge)) And 2
+                    bbBrett.Zobrist = bbBrett.Zobrist Xor ZRokade(ByttFarge(FraRuteFarge), bbBrett.Rokade(ByttFarge(FraRuteFarge)))
             End Select
         End If
 
-        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteTeller, FraRuteTeller2, FraBrikkeType, Til)
+        bbBrett.Zobrist = bbBrett.Zobrist Xor ZBrikke(FraRuteFarge, FraRuteNr, FraBrikkeType, Til)
 
 
         If bbBrett.Pessent > 0 Then
@@ -2049,7 +2043,7 @@ kontrollslutt:
             bbBrett.Zobrist = bbBrett.Zobrist Xor ZPessent(bbBrett.Pessent)
         End If
 
-        bbBrett.TilleggsPoeng(FraRuteTeller) = bbBrett.TilleggsPoeng(FraRuteTeller) + BrikkeEval(FraRuteTeller, FraBrikkeType, Til) - BrikkeEval(FraRuteTeller, FraBrikkeType, Fra)
+        bbBrett.TilleggsPoeng(FraRuteFarge) = bbBrett.TilleggsPoeng(FraRuteFarge) + BrikkeEval(FraRuteFarge, FraBrikkeType, Til) - BrikkeEval(FraRuteFarge, FraBrikkeType, Fra)
 
         IkkeSort = FulltBrett Xor bbBrett.Brikker(1, 0)
         IkkeHvit = FulltBrett Xor bbBrett.Brikker(0, 0)
@@ -2180,7 +2174,7 @@ kontrollslutt:
         Dim Fra As Byte
         Dim PBrikkeFelt As ULong
 
-        Dim FromTo As ULong
+        Dim FlyttFelt As ULong
 
         Til = lUFlytt.Til
         Fra = lUFlytt.Fra
@@ -2188,7 +2182,7 @@ kontrollslutt:
         bbBrett.Trekk50 = lUFlytt.Trekk50
         bbBrett.Tur = ByttFarge(bbBrett.Tur)
 
-        FromTo = (En << Til) Or (En << Fra)
+        FlyttFelt = (En << Til) Or (En << Fra)
 
         ' Read before Til is cleared: the piece on Til is the one that moved, and after a
         ' promotion its type is already 5.
@@ -2213,8 +2207,8 @@ kontrollslutt:
         ' For a promotion this moves the queen bit from Til to Fra, and the NyDronning block below
         ' turns the queen bit at Fra back into a pawn bit. Example, pawn 52 to 60: the queen board
         ' gains 52 here and loses it below, while the pawn board gains 52.
-        bbBrett.Brikker(TilRuteFarge, TilBrikkeType) = bbBrett.Brikker(TilRuteFarge, TilBrikkeType) Xor FromTo
-        bbBrett.Brikker(TilRuteFarge, 0) = bbBrett.Brikker(TilRuteFarge, 0) Xor FromTo
+        bbBrett.Brikker(TilRuteFarge, TilBrikkeType) = bbBrett.Brikker(TilRuteFarge, TilBrikkeType) Xor FlyttFelt
+        bbBrett.Brikker(TilRuteFarge, 0) = bbBrett.Brikker(TilRuteFarge, 0) Xor FlyttFelt
         bbBrett.RuteBrikkeNr(Fra) = TilRuteNr
         bbBrett.RuteFarge(Fra) = TilRuteFarge
 
@@ -2326,7 +2320,7 @@ kontrollslutt:
                 bbBrett.RuteBrikkeNr(Til - 8) = lUFlytt.PBrikkeNr
             Else
                 PBrikkeFelt = (En << (Til + Åtte))
-                FromTo = FromTo Or PBrikkeFelt
+                FlyttFelt = FlyttFelt Or PBrikkeFelt
                 bbBrett.Brikker(0, 0) = bbBrett.Brikker(0, 0) Xor PBrikkeFelt
                 bbBrett.Brikker(0, 1) = bbBrett.Brikker(0, 1) Xor PBrikkeFelt
                 bbBrett.BrikkePlass(0, lUFlytt.PBrikkeNr) = Til + 8
@@ -2369,7 +2363,7 @@ kontrollslutt:
         Dim NyBrikkeNr As Byte
         Dim NyBrikkeType As Byte
         Dim Fra As Byte
-        Dim FromTo As ULong
+        Dim FlyttFelt As ULong
 
 
         Til = lUFlytt.Til
@@ -2379,7 +2373,7 @@ kontrollslutt:
         ' The taken-back move was always white's.
         bbBrett.Tur = 0
 
-        FromTo = (En << Til) Or (En << Fra)
+        FlyttFelt = (En << Til) Or (En << Fra)
         TilRuteNr = bbBrett.RuteBrikkeNr(Til)
 
         bbBrett.TilleggsPoeng(0) = lUFlytt.TilleggsPoeng0
@@ -2392,8 +2386,8 @@ kontrollslutt:
         bbBrett.BondeZobrist = lUFlytt.BondeZobrist
 
         bbBrett.BrikkePlass(0, TilRuteNr) = Fra
-        bbBrett.Brikker(0, 2) = bbBrett.Brikker(0, 2) Xor FromTo
-        bbBrett.Brikker(0, 0) = bbBrett.Brikker(0, 0) Xor FromTo
+        bbBrett.Brikker(0, 2) = bbBrett.Brikker(0, 2) Xor FlyttFelt
+        bbBrett.Brikker(0, 0) = bbBrett.Brikker(0, 0) Xor FlyttFelt
         bbBrett.RuteBrikkeNr(Fra) = TilRuteNr
         bbBrett.RuteFarge(Fra) = 0
 
@@ -2430,7 +2424,7 @@ kontrollslutt:
         Dim NyBrikkeNr As Byte
         Dim NyBrikkeType As Byte
         Dim Fra As Byte
-        Dim FromTo As ULong
+        Dim FlyttFelt As ULong
 
 
         Til = lUFlytt.Til
@@ -2439,7 +2433,7 @@ kontrollslutt:
         bbBrett.Trekk50 = lUFlytt.Trekk50
         bbBrett.Tur = 1
 
-        FromTo = (En << Til) Or (En << Fra)
+        FlyttFelt = (En << Til) Or (En << Fra)
         TilRuteNr = bbBrett.RuteBrikkeNr(Til)
 
         bbBrett.TilleggsPoeng(0) = lUFlytt.TilleggsPoeng0
@@ -2453,8 +2447,8 @@ kontrollslutt:
         bbBrett.BondeZobrist = lUFlytt.BondeZobrist
 
         bbBrett.BrikkePlass(1, TilRuteNr) = Fra
-        bbBrett.Brikker(1, 2) = bbBrett.Brikker(1, 2) Xor FromTo
-        bbBrett.Brikker(1, 0) = bbBrett.Brikker(1, 0) Xor FromTo
+        bbBrett.Brikker(1, 2) = bbBrett.Brikker(1, 2) Xor FlyttFelt
+        bbBrett.Brikker(1, 0) = bbBrett.Brikker(1, 0) Xor FlyttFelt
         bbBrett.RuteBrikkeNr(Fra) = TilRuteNr
         bbBrett.RuteFarge(Fra) = 1
 
@@ -2490,35 +2484,35 @@ kontrollslutt:
         ' callers read as an attacked king.
         On Error GoTo feil
         Dim TestFelt As ULong
-        Dim Brikke90Felt As ULong
-        Dim Diag2Rad As ULong
-        Dim Rad1 As ULong
-        Dim Diag2 As ULong
+        Dim PosRad As ULong
+        Dim PosKol As ULong
+        Dim PosDiag1 As ULong
+        Dim PosDiag2 As ULong
         Dim BrikkeFarge As Byte
         BrikkeFarge = ByttFarge(lFarge)
         TestFelt = (bbbrett.Brikker(0, 0) Or bbbrett.Brikker(1, 0))
         TestFelt >>= RadSkift(KRute)
         TestFelt = TestFelt And &H3F
-        Brikke90Felt = RadTabell(KRute, TestFelt)
+        PosRad = RadTabell(KRute, TestFelt)
         TestFelt = bbbrett.Brikker90 >> KolSkift(KRute)
         TestFelt = TestFelt And &H3F
-        Diag2Rad = KolTabell(KRute, TestFelt)
+        PosKol = KolTabell(KRute, TestFelt)
         TestFelt = bbbrett.BrikkerDiag1 >> Diag1Skift(KRute)
         TestFelt = TestFelt And &H3F
-        Rad1 = Diag1Tabell(KRute, TestFelt)
+        PosDiag1 = Diag1Tabell(KRute, TestFelt)
         TestFelt = bbbrett.BrikkerDiag2 >> Diag2Skift(KRute)
         TestFelt = TestFelt And &H3F
-        Diag2 = Diag2Tabell(KRute, SnuddSisteLinje(TestFelt))
+        PosDiag2 = Diag2Tabell(KRute, SnuddSisteLinje(TestFelt))
         If lFarge = 0 Then ‘Hvit konge
             ' An enemy pawn attacks KRute exactly when it stands where a white pawn on KRute would
             ' capture, hence white's diagonal table for the white king.
-            If (SpringerTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 2)) > 0 Or (KongeFlyttTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 6)) > 0 Or (BondeTabellHSkrå(KRute) And bbbrett.Brikker(BrikkeFarge, 1)) > 0 Or ((Brikke90Felt Or Diag2Rad) And (bbbrett.Brikker(BrikkeFarge, 4) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Or ((Rad1 Or Diag2) And (bbbrett.Brikker(BrikkeFarge, 3) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Then
+            If (SpringerTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 2)) > 0 Or (KongeFlyttTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 6)) > 0 Or (BondeTabellHSkrå(KRute) And bbbrett.Brikker(BrikkeFarge, 1)) > 0 Or ((PosRad Or PosKol) And (bbbrett.Brikker(BrikkeFarge, 4) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Or ((PosDiag1 Or PosDiag2) And (bbbrett.Brikker(BrikkeFarge, 3) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Then
                 Return False
             Else
                 Return True
             End If
         Else  ‘Sort konge
-            If (SpringerTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 2)) > 0 Or (KongeFlyttTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 6)) > 0 Or (BondeTabellSSkrå(KRute) And bbbrett.Brikker(BrikkeFarge, 1)) > 0 Or ((Brikke90Felt Or Diag2Rad) And (bbbrett.Brikker(BrikkeFarge, 4) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Or ((Rad1 Or Diag2) And (bbbrett.Brikker(BrikkeFarge, 3) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Then
+            If (SpringerTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 2)) > 0 Or (KongeFlyttTabell(KRute) And bbbrett.Brikker(BrikkeFarge, 6)) > 0 Or (BondeTabellSSkrå(KRute) And bbbrett.Brikker(BrikkeFarge, 1)) > 0 Or ((PosRad Or PosKol) And (bbbrett.Brikker(BrikkeFarge, 4) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Or ((PosDiag1 Or PosDiag2) And (bbbrett.Brikker(BrikkeFarge, 3) Or bbbrett.Brikker(BrikkeFarge, 5))) > 0 Then
                 Return False
             Else
                 Return True

@@ -418,9 +418,9 @@ FeilEnkelEval:
     ''' </summary>
     Public Function KongeAngrep() As Integer
         Dim Farge As Byte
-        Dim Type As Byte
         Dim BrikkeNr As Byte
-        Dim KonStart As Byte
+        Dim MotFarge As Byte
+        Dim KongeRute As Byte
         Dim bbRuter As ULong
         Dim Posisjon As Byte
         Dim Rute As Byte
@@ -429,20 +429,20 @@ FeilEnkelEval:
         Dim AntAngrep As Integer
 
         For Farge = 0 To 1
-            KonStart = bbBrett.BrikkePlass(Farge, 13)
-            bbRuter = KongeFlyttTabell(KonStart)
+            KongeRute = bbBrett.BrikkePlass(Farge, 13)
+            bbRuter = KongeFlyttTabell(KongeRute)
             AntAngrep = 0
-            ' BrikkeNr here is the attacking colour, the opposite of Farge.
-            If Farge = 0 Then BrikkeNr = 1 Else BrikkeNr = 0
-            For Type = 9 To 16
-                If bbBrett.BrikkeType(BrikkeNr, Type) > 1 Then ' Sjekk alle bortsett fra bonder
-                    Trekk2Tabell(bbBrett.Truer(BrikkeNr, Type) And bbRuter, tRute, AntRet)
+            ' MotFarge is the attacking colour, the opposite of Farge.
+            If Farge = 0 Then MotFarge = 1 Else MotFarge = 0
+            For BrikkeNr = 9 To 16
+                If bbBrett.BrikkeType(MotFarge, BrikkeNr) > 1 Then ' Sjekk alle bortsett fra bonder
+                    Trekk2Tabell(bbBrett.Truer(MotFarge, BrikkeNr) And bbRuter, tRute, AntRet)
                     If AntRet > 0 Then
                         For Rute = 1 To AntRet
                             ' Each attacked square counts once through AntRet below, plus 1 more
                             ' (2 for type 5) when SEEBrikkeBak holds for that square.
-                            If SEEBrikkeBak(bbBrett.BrikkePlass(BrikkeNr, Type), tRute(Rute)) Then
-                                If bbBrett.BrikkeType(BrikkeNr, Type) = 5 Then
+                            If SEEBrikkeBak(bbBrett.BrikkePlass(MotFarge, BrikkeNr), tRute(Rute)) Then
+                                If bbBrett.BrikkeType(MotFarge, BrikkeNr) = 5 Then
                                     AntAngrep += 2
                                 Else
                                     AntAngrep += 1
@@ -451,12 +451,12 @@ FeilEnkelEval:
                         Next
                     End If
                     AntAngrep += AntRet
-                    Posisjon = bbBrett.BrikkePlass(BrikkeNr, Type)
+                    Posisjon = bbBrett.BrikkePlass(MotFarge, BrikkeNr)
                     ' Positions of 64 or more are skipped. Pieces within RuteAvstand 3 add 4 minus
                     ' the distance, for example 3 at distance 1.
                     If Posisjon < 64 Then
-                        If RuteAvstand(KonStart, Posisjon) < 4 Then
-                            AntAngrep += (4 - RuteAvstand(KonStart, Posisjon))
+                        If RuteAvstand(KongeRute, Posisjon) < 4 Then
+                            AntAngrep += (4 - RuteAvstand(KongeRute, Posisjon))
                         End If
                     End If
                 End If
@@ -1057,77 +1057,77 @@ Slutt:
     End Function
 
     ''' <summary>
-    ''' Only pawns on squares 32..63 are scored. MinFiende1 counts White's helpers and MinUtfoer1
-    ''' counts Black's pieces bearing on the path, each capped at 5. MinUtfoer ends as the smallest
-    ''' type found, or 6 if there is none.
+    ''' Only pawns on squares 32..63 are scored. AntHvite counts White's helpers and AntSorte
+    ''' counts Black's pieces bearing on the path, each capped at 5. MinSortType ends as the
+    ''' smallest type found, or 6 if there is none.
     ''' </summary>
     Public Function FarligFriBondeH(ByVal Rute As Byte) As Integer
         ' On a runtime error the result is 0 unless the final assignment has already run.
         On Error GoTo FeilFarligFriBondeH
-        Dim MinUtfoer As Byte
+        Dim MinSortType As Byte
         Dim bbRute As ULong
         Dim BrikkeHer As Byte
         Dim BrikkeDer As Byte
-        Dim MinFiende1 As Short
-        Dim MinUtfoer1 As Short
+        Dim AntHvite As Short
+        Dim AntSorte As Short
 
         If Rute > 31 Then
-            Dim bbRutePos As Byte
+            Dim KongeRute As Byte
             Dim Avstand As Short
-            Dim MinFiende As Byte
+            Dim MinHvitType As Byte
 
-            MinUtfoer = 6
-            MinFiende = 6
+            MinSortType = 6
+            MinHvitType = 6
             bbRute = En << Rute
-            bbRutePos = bbBrett.BrikkePlass(0, 13)
-            Avstand = RuteAvstand(Rute, bbRutePos)
-            If Avstand = 1 And bbRutePos > Rute - 2 And bbRutePos <> Rute + 8 Then MinFiende1 += 1
-            If Avstand = 1 Or (Avstand = 2 And bbRutePos > Rute - 3) Or (FriBonde(0, Rute) And bbBrett.Brikker(0, 6)) Then MinFiende1 += 1 ' NyBonde
+            KongeRute = bbBrett.BrikkePlass(0, 13)
+            Avstand = RuteAvstand(Rute, KongeRute)
+            If Avstand = 1 And KongeRute > Rute - 2 And KongeRute <> Rute + 8 Then AntHvite += 1
+            If Avstand = 1 Or (Avstand = 2 And KongeRute > Rute - 3) Or (FriBonde(0, Rute) And bbBrett.Brikker(0, 6)) Then AntHvite += 1 ' NyBonde
             Avstand = RuteAvstand(Rute, bbBrett.BrikkePlass(1, 13))
-            If Avstand = 1 Or (Avstand = 2 And bbBrett.BrikkePlass(1, 13) > Rute - 3) Or (FriBonde(0, Rute) And bbBrett.Brikker(1, 6)) Then MinUtfoer1 += 1
+            If Avstand = 1 Or (Avstand = 2 And bbBrett.BrikkePlass(1, 13) > Rute - 3) Or (FriBonde(0, Rute) And bbBrett.Brikker(1, 6)) Then AntSorte += 1
             BrikkeHer = bbBrett.BrikkePlass(0, 12)
             If BrikkeHer < 64 Then
                 Avstand = RuteAvstand(Rute, BrikkeHer)
-                If Avstand = 1 And BrikkeHer > Rute - 2 And BrikkeHer <> Rute + 8 Then MinFiende1 += 1
+                If Avstand = 1 And BrikkeHer > Rute - 2 And BrikkeHer <> Rute + 8 Then AntHvite += 1
                 If bbBrett.Truer(0, 12) And (ForanBonde(0, Rute) Or bbRute) Then
-                    MinFiende1 += 1 ' Dronning
-                    MinFiende = 5
+                    AntHvite += 1 ' Dronning
+                    MinHvitType = 5
                 End If
             End If
 
             ' Rooks count only on the pawn square and the one in front. Other pieces count on the
             ' pawn square or anywhere in ForanBonde.
-            If bbBrett.Truer(0, 9) And (bbRute Or (En << Rute + 8)) Then MinFiende1 += 1 : MinFiende = 4 ' Tårn
-            If bbBrett.Truer(0, 16) And (bbRute Or (En << Rute + 8)) Then MinFiende1 += 1 : MinFiende = 4 ' Tårn
-            If bbBrett.Truer(0, 11) And (ForanBonde(0, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 3 ' Løper
-            If bbBrett.Truer(0, 14) And (ForanBonde(0, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 3 ' Løper
-            If bbBrett.Truer(0, 10) And (ForanBonde(0, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 2 ' Springer
-            If bbBrett.Truer(0, 15) And (ForanBonde(0, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 2 ' Springer
+            If bbBrett.Truer(0, 9) And (bbRute Or (En << Rute + 8)) Then AntHvite += 1 : MinHvitType = 4 ' Tårn
+            If bbBrett.Truer(0, 16) And (bbRute Or (En << Rute + 8)) Then AntHvite += 1 : MinHvitType = 4 ' Tårn
+            If bbBrett.Truer(0, 11) And (ForanBonde(0, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 3 ' Løper
+            If bbBrett.Truer(0, 14) And (ForanBonde(0, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 3 ' Løper
+            If bbBrett.Truer(0, 10) And (ForanBonde(0, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 2 ' Springer
+            If bbBrett.Truer(0, 15) And (ForanBonde(0, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 2 ' Springer
 
             BrikkeDer = AntTrekk(BondeStøtte(Rute) And bbBrett.Brikker(0, 1))
             If BrikkeDer > 0 Then
-                MinFiende1 += BrikkeDer
-                MinFiende = 1 'Bondestøtte
+                AntHvite += BrikkeDer
+                MinHvitType = 1 'Bondestøtte
             End If
 
-            If bbBrett.Truer(1, 12) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 5 ' Dronning
-            If bbBrett.Truer(1, 9) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 4 ' Tårn
-            If bbBrett.Truer(1, 16) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 4 ' Tårn
-            If bbBrett.Truer(1, 11) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 3 ' Løper
-            If bbBrett.Truer(1, 14) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 3 ' Løper
-            If bbBrett.Truer(1, 10) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 2 ' Springer
-            If bbBrett.Truer(1, 15) And (ForanBonde(0, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 2 ' Springer
+            If bbBrett.Truer(1, 12) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 5 ' Dronning
+            If bbBrett.Truer(1, 9) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 4 ' Tårn
+            If bbBrett.Truer(1, 16) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 4 ' Tårn
+            If bbBrett.Truer(1, 11) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 3 ' Løper
+            If bbBrett.Truer(1, 14) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 3 ' Løper
+            If bbBrett.Truer(1, 10) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 2 ' Springer
+            If bbBrett.Truer(1, 15) And (ForanBonde(0, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 2 ' Springer
 
             ' Every Black piece standing in ForanBonde adds one more.
-            MinUtfoer1 += AntTrekk(ForanBonde(0, Rute) And bbBrett.Brikker(1, 0))
+            AntSorte += AntTrekk(ForanBonde(0, Rute) And bbBrett.Brikker(1, 0))
 
-            If MinUtfoer1 > 5 Then MinUtfoer1 = 5
-            If MinFiende1 > 5 Then MinFiende1 = 5
+            If AntSorte > 5 Then AntSorte = 5
+            If AntHvite > 5 Then AntHvite = 5
 
             ' FarligFriBondeVerdi gets the pawn owner's count second, the opponent's count third
             ' and the opponent's cheapest type fourth. FarligFriBondeS passes them in the same
             ' roles.
-            FarligFriBondeH = FarligFriBondeVerdi(Rute2Y(Rute) - 5, MinFiende1, MinUtfoer1, MinUtfoer)
+            FarligFriBondeH = FarligFriBondeVerdi(Rute2Y(Rute) - 5, AntHvite, AntSorte, MinSortType)
         Else
             Return 0
         End If
@@ -1140,63 +1140,63 @@ FeilFarligFriBondeH:
 
     Public Function FarligFriBondeS(ByVal Rute As Byte) As Integer
         If Rute < 32 Then
-            Dim MinFiende As Byte
+            Dim MinHvitType As Byte
             On Error GoTo FeilFarligFriBondeS
-            Dim MinUtfoer As Byte
+            Dim MinSortType As Byte
             Dim bbRute As ULong
             Dim BrikkeHer As Byte
-            Dim MinFiende1 As Short
-            Dim MinUtfoer1 As Short
-            Dim bbRutePos As Byte
+            Dim AntHvite As Short
+            Dim AntSorte As Short
+            Dim KongeRute As Byte
             Dim Avstand As Short
 
-            MinUtfoer = 6
-            MinFiende = 6
+            MinSortType = 6
+            MinHvitType = 6
             bbRute = En << Rute
-            bbRutePos = bbBrett.BrikkePlass(1, 13)
-            Avstand = RuteAvstand(Rute, bbRutePos)
-            If Avstand = 1 And bbRutePos < Rute + 2 And bbRutePos <> Rute - 8 Then MinUtfoer1 += 1
-            If Avstand = 1 Or (Avstand = 2 And bbRutePos < Rute + 3) Or (FriBonde(1, Rute) And bbBrett.Brikker(1, 6)) Then MinUtfoer1 += 1 ' NyBonde
+            KongeRute = bbBrett.BrikkePlass(1, 13)
+            Avstand = RuteAvstand(Rute, KongeRute)
+            If Avstand = 1 And KongeRute < Rute + 2 And KongeRute <> Rute - 8 Then AntSorte += 1
+            If Avstand = 1 Or (Avstand = 2 And KongeRute < Rute + 3) Or (FriBonde(1, Rute) And bbBrett.Brikker(1, 6)) Then AntSorte += 1 ' NyBonde
             Avstand = RuteAvstand(Rute, bbBrett.BrikkePlass(0, 13))
-            If Avstand = 1 Or (Avstand = 2 And bbBrett.BrikkePlass(0, 13) < Rute + 3) Or (FriBonde(1, Rute) And bbBrett.Brikker(0, 6)) Then MinFiende1 += 1
+            If Avstand = 1 Or (Avstand = 2 And bbBrett.BrikkePlass(0, 13) < Rute + 3) Or (FriBonde(1, Rute) And bbBrett.Brikker(0, 6)) Then AntHvite += 1
             BrikkeHer = bbBrett.BrikkePlass(1, 12)
             If BrikkeHer < 64 Then
                 Avstand = RuteAvstand(Rute, BrikkeHer)
-                If Avstand = 1 And BrikkeHer < Rute + 2 And BrikkeHer <> Rute - 8 Then MinUtfoer1 += 1
+                If Avstand = 1 And BrikkeHer < Rute + 2 And BrikkeHer <> Rute - 8 Then AntSorte += 1
                 If bbBrett.Truer(1, 12) And (ForanBonde(1, Rute) Or bbRute) Then
-                    MinUtfoer1 += 1 ' Dronning
-                    MinUtfoer = 5
+                    AntSorte += 1 ' Dronning
+                    MinSortType = 5
                 End If
             End If
-            If bbBrett.Truer(1, 9) And (bbRute Or (En << Rute - 8)) Then MinUtfoer1 += 1 : MinUtfoer = 4 ' Tårn
-            If bbBrett.Truer(1, 16) And (bbRute Or (En << Rute - 8)) Then MinUtfoer1 += 1 : MinUtfoer = 4 ' Tårn
-            If bbBrett.Truer(1, 11) And (ForanBonde(1, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 3 ' Løper
-            If bbBrett.Truer(1, 14) And (ForanBonde(1, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 3 ' Løper
-            If bbBrett.Truer(1, 10) And (ForanBonde(1, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 2 ' Springer
-            If bbBrett.Truer(1, 15) And (ForanBonde(1, Rute) Or bbRute) Then MinUtfoer1 += 1 : MinUtfoer = 2 ' Springer
+            If bbBrett.Truer(1, 9) And (bbRute Or (En << Rute - 8)) Then AntSorte += 1 : MinSortType = 4 ' Tårn
+            If bbBrett.Truer(1, 16) And (bbRute Or (En << Rute - 8)) Then AntSorte += 1 : MinSortType = 4 ' Tårn
+            If bbBrett.Truer(1, 11) And (ForanBonde(1, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 3 ' Løper
+            If bbBrett.Truer(1, 14) And (ForanBonde(1, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 3 ' Løper
+            If bbBrett.Truer(1, 10) And (ForanBonde(1, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 2 ' Springer
+            If bbBrett.Truer(1, 15) And (ForanBonde(1, Rute) Or bbRute) Then AntSorte += 1 : MinSortType = 2 ' Springer
 
             BrikkeHer = AntTrekk(BondeStøtte(Rute) And bbBrett.Brikker(1, 1))
             If BrikkeHer > 0 Then
-                MinUtfoer1 += BrikkeHer
-                MinUtfoer = 1 'Bondestøtte
+                AntSorte += BrikkeHer
+                MinSortType = 1 'Bondestøtte
             End If
 
-            If bbBrett.Truer(0, 12) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 5 ' Dronning
-            If bbBrett.Truer(0, 9) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 4 ' Tårn
-            If bbBrett.Truer(0, 16) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 4 ' Tårn
-            If bbBrett.Truer(0, 11) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 3 ' Løper
-            If bbBrett.Truer(0, 14) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 3 ' Løper
-            If bbBrett.Truer(0, 10) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 2 ' Springer
-            If bbBrett.Truer(0, 15) And (ForanBonde(1, Rute) Or bbRute) Then MinFiende1 += 1 : MinFiende = 2 ' Springer
+            If bbBrett.Truer(0, 12) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 5 ' Dronning
+            If bbBrett.Truer(0, 9) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 4 ' Tårn
+            If bbBrett.Truer(0, 16) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 4 ' Tårn
+            If bbBrett.Truer(0, 11) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 3 ' Løper
+            If bbBrett.Truer(0, 14) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 3 ' Løper
+            If bbBrett.Truer(0, 10) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 2 ' Springer
+            If bbBrett.Truer(0, 15) And (ForanBonde(1, Rute) Or bbRute) Then AntHvite += 1 : MinHvitType = 2 ' Springer
 
-            MinFiende1 += AntTrekk(ForanBonde(1, Rute) And bbBrett.Brikker(0, 0))
+            AntHvite += AntTrekk(ForanBonde(1, Rute) And bbBrett.Brikker(0, 0))
 
-            If MinUtfoer1 > 5 Then MinUtfoer1 = 5
-            If MinFiende1 > 5 Then MinFiende1 = 5
+            If AntSorte > 5 Then AntSorte = 5
+            If AntHvite > 5 Then AntHvite = 5
 
             ' 4 - Rute2Y equals (9 - Rute2Y) - 5, so Black's rank is mirrored onto the same scale
             ' White uses.
-            FarligFriBondeS = FarligFriBondeVerdi(4 - Rute2Y(Rute), MinUtfoer1, MinFiende1, MinFiende)
+            FarligFriBondeS = FarligFriBondeVerdi(4 - Rute2Y(Rute), AntSorte, AntHvite, MinHvitType)
         Else
             Return 0
         End If
@@ -1216,36 +1216,36 @@ FeilFarligFriBondeS:
         Dim Rute As Byte
         Dim Rute2 As Byte
         Dim Verdi As Integer
-        Dim Bonde1 As Byte
-        Dim Bonde2 As Byte
-        Dim Rettig1 As Boolean
-        Dim Rettig2 As Boolean
+        Dim Tårn1 As Byte
+        Dim Tårn2 As Byte
+        Dim TårnBak As Boolean
+        Dim TårnForan As Boolean
 
-        Rettig2 = False
-        Rettig1 = False
+        TårnForan = False
+        TårnBak = False
 
-        Bonde1 = bbBrett.BrikkePlass(0, 9)
-        Bonde2 = bbBrett.BrikkePlass(0, 16)
+        Tårn1 = bbBrett.BrikkePlass(0, 9)
+        Tårn2 = bbBrett.BrikkePlass(0, 16)
 
-        If (Bonde1 < 64 Or Bonde2 < 64) Then
+        If (Tårn1 < 64 Or Tårn2 < 64) Then
             Do While BHFri > 1
                 Rute = LedRuteTabell(BHFri)
                 BHFri = BHFri And FjernLedTabell(Rute)
                 Rute2 = bbBrett.BrikkePlass(0, Rute)
-                Rettig1 = False : Rettig2 = False
-                If (RetnSEE(Rute2, Bonde1) = 2) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig2 = True
-                ElseIf (RetnSEE(Rute2, Bonde2) = 2) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig2 = True
+                TårnBak = False : TårnForan = False
+                If (RetnSEE(Rute2, Tårn1) = 2) And ((BImellom(Rute2, Tårn1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnForan = True
+                ElseIf (RetnSEE(Rute2, Tårn2) = 2) And ((BImellom(Rute2, Tårn2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnForan = True
                 End If
-                If (RetnSEE(Rute2, Bonde1) = 1) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig1 = True
-                ElseIf (RetnSEE(Rute2, Bonde2) = 1) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig1 = True
+                If (RetnSEE(Rute2, Tårn1) = 1) And ((BImellom(Rute2, Tårn1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnBak = True
+                ElseIf (RetnSEE(Rute2, Tårn2) = 1) And ((BImellom(Rute2, Tårn2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnBak = True
                 End If
-                If Rettig1 Then
+                If TårnBak Then
                     Verdi += TårnBakBondeVerdi(0, Rute2)
-                ElseIf Rettig2 Then
+                ElseIf TårnForan Then
                     Verdi -= TårnBakBondeVerdi(0, Rute2) * 2
                 End If
             Loop
@@ -1258,36 +1258,36 @@ FeilFarligFriBondeS:
         Dim Rute As Byte
         Dim Rute2 As Byte
         Dim Verdi As Integer
-        Dim Bonde1 As Byte
-        Dim Bonde2 As Byte
-        Dim Rettig1 As Boolean
-        Dim Rettig2 As Boolean
+        Dim Tårn1 As Byte
+        Dim Tårn2 As Byte
+        Dim TårnBak As Boolean
+        Dim TårnForan As Boolean
 
-        Rettig2 = False
-        Rettig1 = False
+        TårnForan = False
+        TårnBak = False
 
-        Bonde1 = bbBrett.BrikkePlass(1, 9)
-        Bonde2 = bbBrett.BrikkePlass(1, 16)
+        Tårn1 = bbBrett.BrikkePlass(1, 9)
+        Tårn2 = bbBrett.BrikkePlass(1, 16)
 
-        If (Bonde1 < 64 Or Bonde2 < 64) Then
+        If (Tårn1 < 64 Or Tårn2 < 64) Then
             Do While BSFri > 1
                 Rute = LedRuteTabell(BSFri)
                 BSFri = BSFri And FjernLedTabell(Rute)
                 Rute2 = bbBrett.BrikkePlass(1, Rute)
-                Rettig1 = False : Rettig2 = False
-                If (RetnSEE(Rute2, Bonde1) = 1) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig2 = True
-                ElseIf (RetnSEE(Rute2, Bonde2) = 1) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig2 = True
+                TårnBak = False : TårnForan = False
+                If (RetnSEE(Rute2, Tårn1) = 1) And ((BImellom(Rute2, Tårn1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnForan = True
+                ElseIf (RetnSEE(Rute2, Tårn2) = 1) And ((BImellom(Rute2, Tårn2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnForan = True
                 End If
-                If (RetnSEE(Rute2, Bonde1) = 2) And ((BImellom(Rute2, Bonde1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig1 = True
-                ElseIf (RetnSEE(Rute2, Bonde2) = 2) And ((BImellom(Rute2, Bonde2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
-                    Rettig1 = True
+                If (RetnSEE(Rute2, Tårn1) = 2) And ((BImellom(Rute2, Tårn1) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnBak = True
+                ElseIf (RetnSEE(Rute2, Tårn2) = 2) And ((BImellom(Rute2, Tårn2) And ((bbBrett.Brikker(0, 0) Or (bbBrett.Brikker(1, 0))))) = 0) Then
+                    TårnBak = True
                 End If
-                If Rettig1 Then
+                If TårnBak Then
                     Verdi += TårnBakBondeVerdi(1, Rute2)
-                ElseIf Rettig2 Then
+                ElseIf TårnForan Then
                     Verdi -= TårnBakBondeVerdi(1, Rute2) * 2
                 End If
             Loop
@@ -1301,7 +1301,7 @@ FeilFarligFriBondeS:
 
         Dim Verdi As Integer
         Dim Rute As Byte
-        Dim bbDrost As ULong
+        Dim bbBonde As ULong
         Dim DobbelBonde As Boolean
         Dim Isolert As Boolean
         Dim Vekt(1) As Single
@@ -1319,12 +1319,12 @@ FeilFarligFriBondeS:
             If bbBrett.BrikkeType(0, Rute) = 1 Then
                 ' Verdi is Integer, so each line's Single result is rounded when stored.
                 Verdi = Verdi + BondeVerdi(0, bbBrett.BrikkePlass(0, Rute)) * Vekt(0) + BondeVerdiSlutt(0, bbBrett.BrikkePlass(0, Rute)) * (1 - Vekt(0))
-                bbDrost = En << bbBrett.BrikkePlass(0, Rute)
+                bbBonde = En << bbBrett.BrikkePlass(0, Rute)
                 DobbelBonde = False
                 ' And binds tighter than Xor, so this gives the own pawns on this file with this
                 ' pawn's bit removed; any left means the pawn is doubled. Both pawns of a pair
                 ' pay, so the pair costs 4 times the table value.
-                If (bbBrett.Brikker(0, 1) And FullY(Rute2X(bbBrett.BrikkePlass(0, Rute))) Xor bbDrost) <> 0 Then
+                If (bbBrett.Brikker(0, 1) And FullY(Rute2X(bbBrett.BrikkePlass(0, Rute))) Xor bbBonde) <> 0 Then
                     DobbelBonde = True
                     Verdi -= 2 * DobbelBondeJusteringAntBønder(bbBrett.AntBrikker(0, 1) + bbBrett.AntBrikker(1, 1))
                 End If
@@ -1381,9 +1381,9 @@ FeilFarligFriBondeS:
 
             If bbBrett.BrikkeType(1, Rute) = 1 Then
                 Verdi = Verdi - BondeVerdi(1, bbBrett.BrikkePlass(1, Rute)) * Vekt(1) - BondeVerdiSlutt(1, bbBrett.BrikkePlass(1, Rute)) * (1 - Vekt(1))
-                bbDrost = En << bbBrett.BrikkePlass(1, Rute)
+                bbBonde = En << bbBrett.BrikkePlass(1, Rute)
                 DobbelBonde = False
-                If (bbBrett.Brikker(1, 1) And FullY(Rute2X(bbBrett.BrikkePlass(1, Rute))) Xor bbDrost) <> 0 Then
+                If (bbBrett.Brikker(1, 1) And FullY(Rute2X(bbBrett.BrikkePlass(1, Rute))) Xor bbBonde) <> 0 Then
                     DobbelBonde = True
                     Verdi += 2 * DobbelBondeJusteringAntBønder(bbBrett.AntBrikker(0, 1) + bbBrett.AntBrikker(1, 1))
                 End If

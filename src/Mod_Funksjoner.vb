@@ -73,8 +73,7 @@ Module Mod_Funksjoner
     Public TrekkListe(1, 50) As Byte
 
     ''' <summary>
-    ''' In the shown code only index 0 is read, holding the last depth at which a root move was
-    ''' best.
+    ''' Only index 0 counts: it holds the last depth at which a root move was best.
     ''' </summary>
     Public GodeTrekk(50, 64, 64) As Integer 'Trekk som er funnet best ved tidligere dybder
 
@@ -443,22 +442,22 @@ NesteTrekk:
         Dim bPVS As Boolean
         Dim VerdiX As Integer
         Dim TilbakeFlyttType As UFlyttType
-        Dim Ordlengde As Byte
+        Dim SlåttType As Byte
         Dim LzTrekk As Boolean
         Dim AspFra, AspTil As Byte
         Dim AntTrekk, i, iAntSlag, lFra, lTil As Byte
         Dim lSlagtrekk2 As Boolean
         Dim lv As Integer
-        Dim Position As Boolean
+        Dim FlereTrekk As Boolean
         Dim SFraTrekk(90), STilTrekk(90), SFraTrekk2(90), STilTrekk2(90) As Byte
         Dim SVerdi(90) As Integer
-        Dim Spilt, GodtSlag, SpiltSearchPv As Boolean
+        Dim ListeLaget, GodtSlag, ErSlag As Boolean
         Dim ii, jj As Byte
         Dim lMaxi As Integer
-        Dim lBFra, lBTil, Temp, ltemp3 As Byte
+        Dim lBFra, lBTil, TrekkFra, TrekkTil As Byte
         Dim Hashnummer, lZobrist As ULong
         Dim lInnMatt As Boolean
-        Dim lBDCount As Single
+        Dim LMRReduksjon As Single
         Dim lPVS As Boolean
         Dim Nodetype As Byte
         Dim lSEEVerdi As Integer
@@ -467,11 +466,11 @@ NesteTrekk:
         Dim lVerdi1 As Integer
         Dim Reduksjon As Byte
         Dim lFramskyndet As Boolean
-        Dim lMatt As Boolean
+        Dim lRepetisjon As Boolean
         Dim Extend As Single
         Dim zFra, ZTil, zFra2, ZTil2 As Byte
-        Dim Temp2, Temp3 As Byte
-        Dim IIDa, IIDb, Temp4 As Integer
+        Dim TrekkPlass, IIDPlass As Byte
+        Dim IIDa, IIDb, IIDVerdi As Integer
 
         ' -9999 is the value returned when Break cuts the search before any score is set. A
         ' parent negates it, which is why callers test Math.Abs(value) = 9999 and, in
@@ -498,17 +497,17 @@ NesteTrekk:
                 lv = TranspTabell(Hashnummer).Verdi   'Vi har fått PVS
                 BFra = TranspTabell(Hashnummer).Fra
                 BTil = TranspTabell(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             ElseIf TranspTabell(Hashnummer).Type = 2 And TranspTabell(Hashnummer).Verdi <= a Then
                 lv = TranspTabell(Hashnummer).Verdi   'Vi har fått All
                 BFra = TranspTabell(Hashnummer).Fra
                 BTil = TranspTabell(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             ElseIf TranspTabell(Hashnummer).Type = 3 And TranspTabell(Hashnummer).Verdi >= b Then
                 lv = TranspTabell(Hashnummer).Verdi   'Vi har fått cut
                 BFra = TranspTabell(Hashnummer).Fra
                 BTil = TranspTabell(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             End If
         ElseIf TranspTabell2(Hashnummer).Zobrist = bbBrett.Zobrist And Dybde <= TranspTabell2(Hashnummer).Dybde And RDybde >= 0.5 Then
             ' The second table is read only when the first one gave no usable entry for this
@@ -517,17 +516,17 @@ NesteTrekk:
                 lv = TranspTabell2(Hashnummer).Verdi   'Vi har fått PVS
                 BFra = TranspTabell2(Hashnummer).Fra
                 BTil = TranspTabell2(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             ElseIf TranspTabell2(Hashnummer).Type = 2 And TranspTabell2(Hashnummer).Verdi <= a Then
                 lv = TranspTabell2(Hashnummer).Verdi   'Vi har fått All
                 BFra = TranspTabell2(Hashnummer).Fra
                 BTil = TranspTabell2(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             ElseIf TranspTabell2(Hashnummer).Type = 3 And TranspTabell2(Hashnummer).Verdi >= b Then
                 lv = TranspTabell2(Hashnummer).Verdi   'Vi har fått cut
                 BFra = TranspTabell2(Hashnummer).Fra
                 BTil = TranspTabell2(Hashnummer).Til
-                GoTo Fiskerdig
+                GoTo Ferdig
             End If
         End If
 
@@ -611,21 +610,21 @@ NesteTrekk:
                 ZTil2 = 64
             End If
 
-            Spilt = False
+            ListeLaget = False
             i = 0
             lFramskyndet = False
             ' This keeps this node's own table slot. Hashnummer is overwritten with the
             ' child's slot further down, but the store after the loop must use this slot.
             lZobrist = Hashnummer
 
-            Position = True
+            FlereTrekk = True
             ii = 1
-            While Position
-                SpiltSearchPv = False
+            While FlereTrekk
+                ErSlag = False
                 GodtSlag = False
                 If lVerdi1 < b Then
                     'Lager trekklisten
-                    If Spilt = False Then
+                    If ListeLaget = False Then
                         ' The move lists are built once per node into local arrays, because
                         ' each child runs BeregnAlleBrikker again and rebuilds bbBrett's
                         ' tables. Both branches make the same call.
@@ -635,7 +634,7 @@ NesteTrekk:
                         Else
                             FinnAlleTrekk(Farge, RDybde, zFra, ZTil, zFra2, ZTil2, lFra, lTil, bPVS, SFraTrekk, STilTrekk, SFraTrekk2, STilTrekk2, SVerdi, AntTrekk, iAntSlag, LzTrekk)
                         End If
-                        Spilt = True
+                        ListeLaget = True
                     End If
 
                     'Henter beste trekk
@@ -643,15 +642,15 @@ NesteTrekk:
                         ' Scored moves are taken first by selection, and unscored ones
                         ' afterwards in generation order. For example, with 6 scored moves, ii
                         ' = 8 reads slot 2 of the second list.
-                        Temp = SFraTrekk2(ii - iAntSlag)
-                        ltemp3 = STilTrekk2(ii - iAntSlag)
+                        TrekkFra = SFraTrekk2(ii - iAntSlag)
+                        TrekkTil = STilTrekk2(ii - iAntSlag)
                     Else
                         ' FinnNesteTrekk sets the chosen score to -30000 so the same slot is
                         ' not picked again. VerdiX keeps the score for the capture, futility
                         ' and killer tests below.
-                        Temp2 = FinnNesteTrekk(1, iAntSlag, SVerdi, VerdiX)
-                        Temp = SFraTrekk(Temp2)
-                        ltemp3 = STilTrekk(Temp2)
+                        TrekkPlass = FinnNesteTrekk(1, iAntSlag, SVerdi, VerdiX)
+                        TrekkFra = SFraTrekk(TrekkPlass)
+                        TrekkTil = STilTrekk(TrekkPlass)
                         ' Internal iterative deepening runs only for the first move when
                         ' nothing scored 18000 or more, that is, when there was no hash or IID
                         ' move. It is skipped inside an IID search (bIID), and bIID = True
@@ -662,48 +661,48 @@ NesteTrekk:
                             IIDa = a
                             IIDb = b
                             If iNodeType = 0 Then
-                                Temp4 = -FinnTrekkbb2(AspFra, AspTil, False, Farge, Dybde - 3, CInt(Dybde - 3), lTidlTrekk, IIDa, IIDb, 64, 64, False, False, False, RDybde + 1, 0, True, lInnMatt, True)
+                                IIDVerdi = -FinnTrekkbb2(AspFra, AspTil, False, Farge, Dybde - 3, CInt(Dybde - 3), lTidlTrekk, IIDa, IIDb, 64, 64, False, False, False, RDybde + 1, 0, True, lInnMatt, True)
                             Else
-                                Temp4 = -FinnTrekkbb2(AspFra, AspTil, False, Farge, 2, 2, lTidlTrekk, IIDa, IIDb, 64, 64, False, False, False, RDybde + 1, 0, True, lInnMatt, True)
+                                IIDVerdi = -FinnTrekkbb2(AspFra, AspTil, False, Farge, 2, 2, lTidlTrekk, IIDa, IIDb, 64, 64, False, False, False, RDybde + 1, 0, True, lInnMatt, True)
                             End If
 
                             ' When IID found another move among the scored ones, the move
                             ' already picked gets its score back so it is picked later, and
                             ' the IID move's slot is blocked. VerdiX is raised to 18000. An
                             ' IID move that sits in the unscored list is not swapped in.
-                            If (AspFra <> Temp Or AspTil <> ltemp3) And AspFra <> 64 And AspTil <> 64 And AspFra <> AspTil Then
-                                SVerdi(Temp2) = VerdiX
-                                Temp3 = FinnTrekkPlass(SFraTrekk, STilTrekk, AspFra, AspTil, iAntSlag)
-                                If Temp3 > 0 Then
-                                    Temp = AspFra
-                                    ltemp3 = AspTil
-                                    SVerdi(Temp2) = VerdiX
-                                    SVerdi(Temp3) = -30000
+                            If (AspFra <> TrekkFra Or AspTil <> TrekkTil) And AspFra <> 64 And AspTil <> 64 And AspFra <> AspTil Then
+                                SVerdi(TrekkPlass) = VerdiX
+                                IIDPlass = FinnTrekkPlass(SFraTrekk, STilTrekk, AspFra, AspTil, iAntSlag)
+                                If IIDPlass > 0 Then
+                                    TrekkFra = AspFra
+                                    TrekkTil = AspTil
+                                    SVerdi(TrekkPlass) = VerdiX
+                                    SVerdi(IIDPlass) = -30000
                                     VerdiX = 18000
                                 End If
                             End If
                         End If
                     End If
 
-                    ' Position only stops the loop after this pass, so the last move is still
+                    ' FlereTrekk only stops the loop after this pass, so the last move is still
                     ' searched.
                     If ii >= AntTrekk + iAntSlag Then
-                        Position = False
+                        FlereTrekk = False
                     End If
 
-                    ' RuteFarge 2 means an empty square, so SpiltSearchPv marks a capture.
-                    ' Ordlengde keeps the captured piece's type for the pawn-endgame
+                    ' RuteFarge 2 means an empty square, so ErSlag marks a capture.
+                    ' SlåttType keeps the captured piece's type for the pawn-endgame
                     ' extension.
-                    If bbBrett.RuteFarge(ltemp3) <> 2 Then
-                        SpiltSearchPv = True
-                        Ordlengde = bbBrett.BrikkeType(ByttFarge(Farge), bbBrett.RuteBrikkeNr(ltemp3))
+                    If bbBrett.RuteFarge(TrekkTil) <> 2 Then
+                        ErSlag = True
+                        SlåttType = bbBrett.BrikkeType(ByttFarge(Farge), bbBrett.RuteBrikkeNr(TrekkTil))
                     End If
 
                     ' Capture scores are SEE + 7950, so VerdiX >= 7900 means SEE >= -50. For
                     ' example, 8250 gives lSEEVerdi 300. Hash and IID moves (20000, 30000)
                     ' that capture also pass and get a large lSEEVerdi, which keeps them out
                     ' of the futility margins below.
-                    If SpiltSearchPv = True And VerdiX >= 7900 Then
+                    If ErSlag = True And VerdiX >= 7900 Then
                         GodtSlag = True
                         lSEEVerdi = VerdiX - 7950
                     Else
@@ -713,30 +712,30 @@ NesteTrekk:
                     Extend = 0
 
                     'Futility pruning
-                    If Dybde <= 1 And i > 1 And SpiltSearchPv = False And bbBrett.Poeng(Farge) - bbBrett.Poeng(ByttFarge(Farge)) + 200 < a Then
+                    If Dybde <= 1 And i > 1 And ErSlag = False And bbBrett.Poeng(Farge) - bbBrett.Poeng(ByttFarge(Farge)) + 200 < a Then
                         ' Futility at Dybde <= 1: after the first played move (i counts played
                         ' moves), a quiet move is skipped when material + 200 is still below
                         ' a. Moves that give check are kept. Pawn moves to square 47 or higher
                         ' for White, or 15 or lower for Black, are also kept. Piece 13 is the
                         ' king slot, as in LovligTrekkSjakk.
-                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(Temp)) = 1 Then
+                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(TrekkFra)) = 1 Then
                             If Farge = 0 Then
                                 ' GoTo LMT jumps past both Flytt2 and FlyttTilbake2. A pruned
                                 ' move is never made, so it must not be undone.
-                                If ltemp3 < 47 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil < 47 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             Else
-                                If ltemp3 > 15 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil > 15 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             End If
                         Else
-                            If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                            If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                 GoTo LMT
                             End If
                         End If
@@ -745,45 +744,45 @@ NesteTrekk:
                     ' At depth 2 the margin is 300 plus the capture's SEE gain. Unlike depths
                     ' 1 and 3, captures are not exempt.
                     If Dybde > 1 And Dybde <= 2 And i > 1 And bbBrett.Poeng(Farge) - bbBrett.Poeng(ByttFarge(Farge)) + lSEEVerdi + 300 < a Then
-                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(Temp)) = 1 Then
+                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(TrekkFra)) = 1 Then
                             If Farge = 0 Then
-                                If ltemp3 < 47 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil < 47 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             Else
-                                If ltemp3 > 15 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil > 15 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             End If
                         Else
-                            If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                            If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                 GoTo LMT
                             End If
                         End If
                     End If
 
                     ' At depth 3 the margin is 500 plus SEE gain, and only for quiet moves.
-                    If i > 1 And Dybde > 2 And Dybde <= 3 And bbBrett.Poeng(Farge) - bbBrett.Poeng(ByttFarge(Farge)) + lSEEVerdi + 500 < a And SpiltSearchPv = False Then
-                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(Temp)) = 1 Then
+                    If i > 1 And Dybde > 2 And Dybde <= 3 And bbBrett.Poeng(Farge) - bbBrett.Poeng(ByttFarge(Farge)) + lSEEVerdi + 500 < a And ErSlag = False Then
+                        If bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(TrekkFra)) = 1 Then
                             If Farge = 0 Then
-                                If ltemp3 < 47 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil < 47 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             Else
-                                If ltemp3 > 15 Then
-                                    If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                                If TrekkTil > 15 Then
+                                    If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                         GoTo LMT
                                     End If
                                 End If
                             End If
                         Else
-                            If SetterSjakk(Temp, ltemp3, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
+                            If SetterSjakk(TrekkFra, TrekkTil, Farge, bbBrett.BrikkePlass(ByttFarge(Farge), 13)) = False Then
                                 GoTo LMT
                             End If
                         End If
@@ -791,14 +790,14 @@ NesteTrekk:
 
                     ' FlyttTilbake2 below runs after this If whether or not Flytt2 returned
                     ' True, so TilbakeFlyttType must describe what Flytt2 did in both cases.
-                    If Flytt2(Temp, ltemp3, TilbakeFlyttType) Then
+                    If Flytt2(TrekkFra, TrekkTil, TilbakeFlyttType) Then
                         AntTrekkAnal += 1
                         i += 1
 
                         ' Scored as a draw: the 50-move counter above 99 half-moves for a
                         ' quiet non-pawn move, or both sides without pawns and with material
                         ' below 15400.
-                        If (bbBrett.Trekk50 > 99 And SpiltSearchPv = False And bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(Temp)) <> 1) Or (bbBrett.Poeng(0) < 15400 And bbBrett.Brikker(0, 1) = 0 And bbBrett.Poeng(1) < 15400 And bbBrett.Brikker(1, 1) = 0) Then
+                        If (bbBrett.Trekk50 > 99 And ErSlag = False And bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(TrekkFra)) <> 1) Or (bbBrett.Poeng(0) < 15400 And bbBrett.Brikker(0, 1) = 0 And bbBrett.Poeng(1) < 15400 And bbBrett.Brikker(1, 1) = 0) Then
                             lVerdi1 = 0
                         Else
                             ' The child's key goes in at ply RDybde + 1 so that deeper nodes
@@ -826,24 +825,24 @@ NesteTrekk:
                             ' From here on Hashnummer belongs to the child position. The
                             ' node's own slot is in lZobrist.
                             Hashnummer = bbBrett.Zobrist Mod HashSize
-                            lMatt = False
+                            lRepetisjon = False
                             ' Any earlier key on this path, or a match in the game history
                             ' (SpilteTrekk indexed by key mod 100000), scores 0. The history
                             ' slot holds one key, so positions sharing a slot overwrite each
                             ' other.
                             For jj = 1 To RDybde
                                 If bbBrett.Zobrist = lTidlTrekk(jj) Then 'Repetisjon
-                                    lMatt = True
+                                    lRepetisjon = True
                                 End If
                             Next jj
-                            If lMatt Or SpilteTrekk(bbBrett.Zobrist Mod 100000L).Zobrist = bbBrett.Zobrist Then
+                            If lRepetisjon Or SpilteTrekk(bbBrett.Zobrist Mod 100000L).Zobrist = bbBrett.Zobrist Then
                                 lVerdi1 = 0
                             Else
                                 lPVS = True
                                 lSlagtrekk2 = bbBrett.Sjakk
 
                                 'Slagveksling ned mot bondesluttspill forlenges
-                                If SpiltSearchPv = True And lSlagtrekk = True And Ordlengde > 1 And Math.Abs(bbBrett.Poeng(0) - bbBrett.Poeng(1)) < 250 Then
+                                If ErSlag = True And lSlagtrekk = True And SlåttType > 1 And Math.Abs(bbBrett.Poeng(0) - bbBrett.Poeng(1)) < 250 Then
                                     ' Types 2 to 5 are knights, bishops, rooks and queens,
                                     ' matching the tables used in SEE. When none remain after
                                     ' a capture that answers a capture, the captured piece was
@@ -862,20 +861,20 @@ NesteTrekk:
                                 ' (gStartPoeng) stays under 240. They also turn off LMR for
                                 ' passed pawns moving into the far half and for captures next
                                 ' to the enemy king.
-                                If lSlagtrekk2 AndAlso (SpiltSearchPv Or SEERute(ltemp3) > -50) Then
+                                If lSlagtrekk2 AndAlso (ErSlag Or SEERute(TrekkTil) > -50) Then
                                     'Sjakk forlenger søket
                                     Extend += 1
-                                ElseIf GodtSlag And lSlagtrekk And InnRute = ltemp3 And Math.Abs(Math.Abs(bbBrett.Poeng(0) - bbBrett.Poeng(1)) - gStartPoeng) < 240 Then
+                                ElseIf GodtSlag And lSlagtrekk And InnRute = TrekkTil And Math.Abs(Math.Abs(bbBrett.Poeng(0) - bbBrett.Poeng(1)) - gStartPoeng) < 240 Then
                                     'Tilbakeslag
                                     Extend += 1
                                     ' Recapture: a good capture on InnRute, the square the
                                     ' previous move captured on, extends one ply when the
                                     ' balance is within 240 of gStartPoeng.
                                     lPVS = False
-                                ElseIf bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(ltemp3)) = 1 AndAlso (bbBrett.Brikker(ByttFarge(Farge), 1) And FriBonde(Farge, ltemp3)) = 0 AndAlso ((Farge = 0 And ltemp3 > 31) Or (Farge = 1 And ltemp3 < 32)) AndAlso SEERute(ltemp3) > -50 Then
+                                ElseIf bbBrett.BrikkeType(Farge, bbBrett.RuteBrikkeNr(TrekkTil)) = 1 AndAlso (bbBrett.Brikker(ByttFarge(Farge), 1) And FriBonde(Farge, TrekkTil)) = 0 AndAlso ((Farge = 0 And TrekkTil > 31) Or (Farge = 1 And TrekkTil < 32)) AndAlso SEERute(TrekkTil) > -50 Then
                                     'Fribonde som går fram
                                     lPVS = False
-                                ElseIf SpiltSearchPv And (En << ltemp3 And KongeFlyttTabell(bbBrett.BrikkePlass(ByttFarge(Farge), 13))) Then
+                                ElseIf ErSlag And (En << TrekkTil And KongeFlyttTabell(bbBrett.BrikkePlass(ByttFarge(Farge), 13))) Then
                                     ' A capture on a square next to the enemy king is searched
                                     ' at full depth.
                                     lPVS = False
@@ -888,9 +887,9 @@ NesteTrekk:
                                 ' > 8. Extend is added back.
                                 If Dybde >= 2 And (i > iAntSlag Or i > 4) And i > 4 And lSlagtrekk2 = False And VarSjakk1 = False And GodtSlag = False And MaxDybde > 4 And lPVS = True Then
                                     'LMR-reduksjon
-                                    lBDCount = 1
+                                    LMRReduksjon = 1
                                     If MaxDybde > 9 And Dybde > 6 And i > 8 Then
-                                        lBDCount = 2
+                                        LMRReduksjon = 2
                                     End If
 
                                     ' After the root has a best move (lFramskyndet) and gPVSOK
@@ -899,12 +898,12 @@ NesteTrekk:
                                     ' the full-window search below.
                                     If lFramskyndet And RDybde = 0 And Dybde > 2 And Nodetype = 1 And gPVSOK Then
                                         lMaxi = a
-                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 - lBDCount + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 - LMRReduksjon + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         If lVerdi1 > a Then
                                             Nodetype = 0
                                         End If
                                     Else
-                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 - lBDCount + Extend, MaxDybde, lTidlTrekk, -b, -a, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 - LMRReduksjon + Extend, MaxDybde, lTidlTrekk, -b, -a, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                     End If
                                 Else
                                     ' Setting a + 1 forces the full-depth search for moves
@@ -921,13 +920,13 @@ NesteTrekk:
                                         ' Zero-window test first. Only a move that beats a is
                                         ' searched again with the full window.
                                         lMaxi = a
-                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -lMaxi - 1, -lMaxi, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         If lVerdi1 > a Then
                                             Nodetype = 0
-                                            lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                            lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         End If
                                     Else
-                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                        lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         ' When the first root move fails low inside the
                                         ' aspiration window, the window is opened to ±31000
                                         ' and searched again. gAspFail tells
@@ -936,7 +935,7 @@ NesteTrekk:
                                             a = -31000
                                             b = 31000
                                             gAspFail = True
-                                            lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, Temp, ltemp3, SpiltSearchPv, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
+                                            lVerdi1 = -FinnTrekkbb2(BFra, BTil, True, ByttFarge(Farge), Dybde - 1 + Extend, MaxDybde, lTidlTrekk, -b, -a, TrekkFra, TrekkTil, ErSlag, lSlagtrekk2, VarSjakk1, RDybde + 1, Nodetype, LMRRed, lInnMatt, bIID)
                                         End If
                                     End If
                                 End If
@@ -945,7 +944,7 @@ NesteTrekk:
                                 ' iteration orders root moves by it: 2000 of 10000 nodes gives
                                 ' 2000 × 500 / 10000 + 10000 = 10100.
                                 If RDybde = 0 And bIID = False Then
-                                    SubTre(Temp, ltemp3) = AntTrekkAnal - OldAntTrekkAnal
+                                    SubTre(TrekkFra, TrekkTil) = AntTrekkAnal - OldAntTrekkAnal
                                     OldAntTrekkAnal = AntTrekkAnal
                                 End If
                             End If
@@ -958,16 +957,16 @@ NesteTrekk:
                             lFramskyndet = True
                             lSVerdi = 1
                             a = lVerdi1
-                            lBFra = Temp
-                            lBTil = ltemp3
+                            lBFra = TrekkFra
+                            lBTil = TrekkTil
                             If RDybde = 0 And bIID = False Then
-                                gBFra = Temp
-                                gBTil = ltemp3
+                                gBFra = TrekkFra
+                                gBTil = TrekkTil
                                 gVerdi = a
                             End If
                             If bIID = False Then
                                 'Oppdater historieheuristikk
-                                HistHeur(Temp, ltemp3) += Dybde * Dybde
+                                HistHeur(TrekkFra, TrekkTil) += Dybde * Dybde
                                 ' History grows by Dybde². Entry (0, 0) holds the total of all
                                 ' increments, so every entry stays at or below it.
                                 HistHeur(0, 0) += Dybde * Dybde
@@ -978,23 +977,23 @@ NesteTrekk:
                                     ' not mate-losing (a > -30500), not the first move, and
                                     ' ordered below 8010, which leaves out hash, subtree and
                                     ' root-best moves.
-                                    HistKiller(RDybde, Temp, ltemp3) += 1
+                                    HistKiller(RDybde, TrekkFra, TrekkTil) += 1
                                     HistKiller(RDybde, 0, 0) += 1
                                     ' There are two slots per ply. A move whose count reaches
                                     ' slot 1 pushes the old slot-1 move down to slot 2, unless
                                     ' it already is slot 1.
-                                    If HistKiller(RDybde, Temp, ltemp3) >= MaxKiller(RDybde, 1) And (MaxKillerFra(RDybde, 1) <> Temp Or MaxKillerTil(RDybde, 1) <> ltemp3) Then
+                                    If HistKiller(RDybde, TrekkFra, TrekkTil) >= MaxKiller(RDybde, 1) And (MaxKillerFra(RDybde, 1) <> TrekkFra Or MaxKillerTil(RDybde, 1) <> TrekkTil) Then
                                         'Skyv ned
                                         MaxKiller(RDybde, 2) = MaxKiller(RDybde, 1)
                                         MaxKillerFra(RDybde, 2) = MaxKillerFra(RDybde, 1)
                                         MaxKillerTil(RDybde, 2) = MaxKillerTil(RDybde, 1)
-                                        MaxKiller(RDybde, 1) = HistKiller(RDybde, Temp, ltemp3)
-                                        MaxKillerFra(RDybde, 1) = Temp
-                                        MaxKillerTil(RDybde, 1) = ltemp3
-                                    ElseIf HistKiller(RDybde, Temp, ltemp3) >= MaxKiller(RDybde, 2) And (MaxKillerFra(RDybde, 1) <> Temp Or MaxKillerTil(RDybde, 1) <> ltemp3) Then
-                                        MaxKiller(RDybde, 2) = HistKiller(RDybde, Temp, ltemp3)
-                                        MaxKillerFra(RDybde, 2) = Temp
-                                        MaxKillerTil(RDybde, 2) = ltemp3
+                                        MaxKiller(RDybde, 1) = HistKiller(RDybde, TrekkFra, TrekkTil)
+                                        MaxKillerFra(RDybde, 1) = TrekkFra
+                                        MaxKillerTil(RDybde, 1) = TrekkTil
+                                    ElseIf HistKiller(RDybde, TrekkFra, TrekkTil) >= MaxKiller(RDybde, 2) And (MaxKillerFra(RDybde, 1) <> TrekkFra Or MaxKillerTil(RDybde, 1) <> TrekkTil) Then
+                                        MaxKiller(RDybde, 2) = HistKiller(RDybde, TrekkFra, TrekkTil)
+                                        MaxKillerFra(RDybde, 2) = TrekkFra
+                                        MaxKillerTil(RDybde, 2) = TrekkTil
                                     End If
                                 End If
                             End If
@@ -1022,16 +1021,16 @@ LMT:
                     If Break = True Then
                         BFra = 64
                         BTil = 64
-                        GoTo Fiskerdig
+                        GoTo Ferdig
                     End If
                 Else
-                    Position = False
+                    FlereTrekk = False
                 End If
 
                 ' The ii counter and both list lengths decide the end, so every generated move
                 ' is searched unless a beta cut happens first.
-                If ii >= AntTrekk + iAntSlag And Spilt = True Then 'Sikrer at alle trekk er søkt
-                    Position = False
+                If ii >= AntTrekk + iAntSlag And ListeLaget = True Then 'Sikrer at alle trekk er søkt
+                    FlereTrekk = False
                 End If
                 ii += 1
             End While
@@ -1097,7 +1096,7 @@ LMT:
         If Dybde > 3 Then
             Application.DoEvents()
         End If
-Fiskerdig:
+Ferdig:
         Return lv
 
     End Function
@@ -1109,11 +1108,11 @@ Fiskerdig:
         Dim lFTid As Double
         Dim lXTid, lVerdi As Integer
         Dim AntAktivBrikker As Byte
-        Dim Breaktester, fps As Boolean
+        Dim Breaktester, BokTrekkFunnet As Boolean
         Dim lXVerdi, Linje, ii, jj, kk As Integer
         Dim Zob As ULong
         Dim SjakkFlag As Byte
-        Dim Start, Start2, lBahia As Double
+        Dim Start, Start2, lTidIgjen As Double
         Dim lTidlTrekk(50) As ULong
         Dim Diff2 As Double
         Dim Ok As Boolean
@@ -1126,7 +1125,7 @@ Fiskerdig:
             ' Aspiration half-width. A previous score of 35 gives the window (-5, 75).
             Dim d As Integer = 40 'Aspirasjonsvindu
             On Error GoTo Feil
-            fps = False
+            BokTrekkFunnet = False
             Start = My.Computer.Clock.TickCount
             ' 0.2 s is kept back for each move. Test-suite mode adds it back below.
             TidPrTrekk = TidPrTrekk - 0.2
@@ -1202,7 +1201,7 @@ Fiskerdig:
                 ' Trekk reaches 20 below. After that BokFerdig stays set.
                 TrekkListe = FinnÅpning(bbBrett)
                 If TrekkListe <> "" Then
-                    fps = True
+                    BokTrekkFunnet = True
                 Else
                     BokFerdig = True
                 End If
@@ -1213,7 +1212,7 @@ Fiskerdig:
             End If
 
             'Hvis boka ikke gir noe trekk
-            If fps = False Then
+            If BokTrekkFunnet = False Then
                 ' HovedTrekk is a Byte that is added to depths in the hash replacement test,
                 ' so it is capped at 230.
                 If bbBrett.Trekk < 230 Then
@@ -1352,17 +1351,17 @@ Fiskerdig:
                         End If
 
                         lFTid = My.Computer.Clock.TickCount
-                        lBahia = lTid * 1000 + Start - lFTid
+                        lTidIgjen = lTid * 1000 + Start - lFTid
                         If 0 And Not (bTestSuits Or xTestSuits) And Not lAspFail And Math.Abs(lVerdi) <> 9999 Then
                             If Farge = 0 Then
                                 If lVerdi - lXVerdi < -75 Then
-                                    If lBahia > 3 * (TidHardStop - Start) Then
+                                    If lTidIgjen > 3 * (TidHardStop - Start) Then
                                         TidHardStop = TidHardStop + TidHardStop - Start
                                         EkstraTid = -1
                                         Diff2 = (TidHardStop - Start) / 2
                                     End If
                                 End If
-                            ElseIf lVerdi - lXVerdi > 75 AndAlso lBahia > 3 * (TidHardStop - Start) Then
+                            ElseIf lVerdi - lXVerdi > 75 AndAlso lTidIgjen > 3 * (TidHardStop - Start) Then
                                 TidHardStop = TidHardStop + TidHardStop - Start
                                 EkstraTid = -1
                                 Diff2 = (TidHardStop - Start) / 2
@@ -1584,7 +1583,7 @@ Feil:
         Dim ii, jj, y As Byte
         Dim k As Integer
         Dim A2 As Byte
-        Dim AntTrekk As Double
+        Dim Verdi As Double
         Dim ZTil(90) As Byte
         Dim VerdiX(90) As Integer
         On Error GoTo Feil
@@ -1593,22 +1592,22 @@ Feil:
         ' bonus score at least 150 above b returns b without calling Eval.
         If bbBrett.Sjakk = False And bbBrett.Poeng(0) > 16350 And bbBrett.Poeng(1) > 16350 Then
             'Stillingen er allerede så god at slag ikke trengs å undersøkes
-            AntTrekk = bbBrett.Poeng(0) - bbBrett.Poeng(1) + bbBrett.TilleggsPoeng(0) - bbBrett.TilleggsPoeng(1) + bbBrett.TilleggsBPoeng(0) - bbBrett.TilleggsBPoeng(1)
+            Verdi = bbBrett.Poeng(0) - bbBrett.Poeng(1) + bbBrett.TilleggsPoeng(0) - bbBrett.TilleggsPoeng(1) + bbBrett.TilleggsBPoeng(0) - bbBrett.TilleggsBPoeng(1)
             If Farge = 1 Then
-                AntTrekk = -AntTrekk
+                Verdi = -Verdi
             End If
-            If AntTrekk >= b + 150 Then
+            If Verdi >= b + 150 Then
                 Return b
             End If
         End If
 
-        AntTrekk = Eval(Farge)
-        If AntTrekk >= b Then 'Betakutt på stående verdi
+        Verdi = Eval(Farge)
+        If Verdi >= b Then 'Betakutt på stående verdi
             Return b
         ElseIf Dybde > 0 Then
             Ant = 0
-            If AntTrekk > a Then
-                a = AntTrekk
+            If Verdi > a Then
+                a = Verdi
             End If
 
             BeregnAlleBrikker()
@@ -1659,14 +1658,14 @@ Feil:
             For ii = 1 To Ant
                 If Flytt2(lZFra(ii), ZTil(ii), lFlytt) Then
                     AntTrekkQuis += 1
-                    AntTrekk = -Quis(Dybde - 1, ByttFarge(Farge), -b, -a, sFra, sTil, RDybde, AntSjakk)
-                    If AntTrekk >= b Then
+                    Verdi = -Quis(Dybde - 1, ByttFarge(Farge), -b, -a, sFra, sTil, RDybde, AntSjakk)
+                    If Verdi >= b Then
                         Quis = b
                         FlyttTilbake2(lFlytt)
                         Exit Function
                     End If
-                    If AntTrekk > a Then
-                        a = AntTrekk
+                    If Verdi > a Then
+                        a = Verdi
                         'Nytt beste trekk lagres
                         sFra = lZFra(ii)
                         sTil = ZTil(ii)
@@ -1679,7 +1678,7 @@ Feil:
             BTil = sTil
         Else
             ' At Dybde 0 the static score is returned without looking at captures.
-            Return AntTrekk 'Stopper dyptgående Q-søk
+            Return Verdi 'Stopper dyptgående Q-søk
         End If
         Exit Function
 ' Any runtime error ends here. It is logged, and the best score so far is returned.
@@ -1699,21 +1698,21 @@ Feil:
         Dim Ant, sFra, sTil As Byte
         Dim lZFra(90) As Byte
         Dim ii, x, y, Temp As Byte
-        Dim AntTrekk As Double
+        Dim Verdi As Double
         Dim ZTil(90) As Byte
         Dim VerdiX(90) As Integer
 
-        AntTrekk = bbbrett.Poeng(0) - bbbrett.Poeng(1)
+        Verdi = bbbrett.Poeng(0) - bbbrett.Poeng(1)
         If Farge = 1 Then
-            AntTrekk = -AntTrekk
+            Verdi = -Verdi
         End If
 
-        If AntTrekk >= b Then
+        If Verdi >= b Then
             QuisLE = b
         ElseIf Dybde > 0 Then
             Ant = 0
-            If AntTrekk > a Then
-                a = AntTrekk
+            If Verdi > a Then
+                a = Verdi
             End If
 
             BeregnAlleBrikker()
@@ -1755,14 +1754,14 @@ Feil:
             For ii = 1 To Ant
                 If Flytt2(lZFra(ii), ZTil(ii), lFlytt) Then
                     AntTrekkQuis += 1
-                    AntTrekk = -Quis(Dybde - 1, ByttFarge(Farge), -b, -a, sFra, sTil, RDybde, AntSjakk)
-                    If AntTrekk >= b Then
+                    Verdi = -Quis(Dybde - 1, ByttFarge(Farge), -b, -a, sFra, sTil, RDybde, AntSjakk)
+                    If Verdi >= b Then
                         QuisLE = b
                         FlyttTilbake2(lFlytt)
                         Exit Function
                     End If
-                    If AntTrekk > a Then
-                        a = AntTrekk
+                    If Verdi > a Then
+                        a = Verdi
                         'Nytt beste trekk lagres
                         sFra = lZFra(ii)
                         sTil = ZTil(ii)
@@ -1774,7 +1773,7 @@ Feil:
             BFra = sFra
             BTil = sTil
         Else
-            QuisLE = AntTrekk 'Stopper dyptgående Q-søk
+            QuisLE = Verdi 'Stopper dyptgående Q-søk
         End If
     End Function
 
@@ -1896,37 +1895,37 @@ Feil:
 
     Private Sub QSortMoves(ByVal Fra() As Byte, ByVal Til() As Byte, ByVal Verdi() As Integer, ByVal iStart As Integer, ByVal iEnd As Integer)
         If iEnd > iStart Then
-            Dim Fir As Byte = iStart
+            Dim Første As Byte = iStart
             Dim Sist As Byte = iEnd
             ' The pivot index is a Double rounded to even: (1 + 4) / 2 = 2.5 becomes 2. The
             ' arrays are passed by reference value, so the caller sees the swaps.
-            Dim Temp As Integer = Verdi((Fir + Sist) / 2)
+            Dim Temp As Integer = Verdi((Første + Sist) / 2)
             Dim Temp2, Temp3 As Byte
             Dim Temp1 As Integer
 
             Do
-                While Verdi(Fir) > Temp
-                    Fir += 1
+                While Verdi(Første) > Temp
+                    Første += 1
                 End While
                 While Verdi(Sist) < Temp
                     Sist -= 1
                 End While
-                If Fir <= Sist Then
-                    Temp1 = Verdi(Fir)
-                    Verdi(Fir) = Verdi(Sist)
+                If Første <= Sist Then
+                    Temp1 = Verdi(Første)
+                    Verdi(Første) = Verdi(Sist)
                     Verdi(Sist) = Temp1
-                    Temp2 = Fra(Fir)
-                    Fra(Fir) = Fra(Sist)
+                    Temp2 = Fra(Første)
+                    Fra(Første) = Fra(Sist)
                     Fra(Sist) = Temp2
-                    Temp3 = Til(Fir)
-                    Til(Fir) = Til(Sist)
+                    Temp3 = Til(Første)
+                    Til(Første) = Til(Sist)
                     Til(Sist) = Temp3
-                    Fir += 1
+                    Første += 1
                     Sist -= 1
                 End If
-            Loop While Fir <= Sist
+            Loop While Første <= Sist
 
-            QSortMoves(Fra, Til, Verdi, Fir, iEnd)
+            QSortMoves(Fra, Til, Verdi, Første, iEnd)
             QSortMoves(Fra, Til, Verdi, iStart, Sist)
         End If
     End Sub
@@ -2727,31 +2726,31 @@ Feil:
     ''' </summary>
     Function SEEBrikkeBak(ByVal Fra As Byte, ByVal Til As Byte) As Byte
         'Finner ut om det er noen brikker som ligger bak i samme bane.
-        Dim Hold, Temp As Byte
+        Dim BrikkeTyp, Temp As Byte
         Dim Retur As Byte
         Dim Retn As Byte
-        Dim BrettFylt As Boolean
+        Dim RuteFylt As Boolean
 
         Retur = 0
         Retn = Mod_Init.RetnSEE(Fra, Til)
         Temp = Fra
 
-        BrettFylt = False
-        While RetnStop(Retn, Temp) = False And BrettFylt = False
+        RuteFylt = False
+        While RetnStop(Retn, Temp) = False And RuteFylt = False
             Temp = Temp + Mod_Init.RetnFlytt(Retn)
             If bbBrett.RuteFarge(Temp) < 2 Then
-                Hold = bbBrett.BrikkeType(bbBrett.RuteFarge(Temp), bbBrett.RuteBrikkeNr(Temp))
+                BrikkeTyp = bbBrett.BrikkeType(bbBrett.RuteFarge(Temp), bbBrett.RuteBrikkeNr(Temp))
                 If Retn < 5 Then
                     'Retning 1-4 er vertikal og horisontal, 5-8 er diagonal
-                    If Hold = 4 Or Hold = 5 Then
+                    If BrikkeTyp = 4 Or BrikkeTyp = 5 Then
                         Retur = Temp
                     End If
                 Else
-                    If Hold = 3 Or Hold = 5 Then
+                    If BrikkeTyp = 3 Or BrikkeTyp = 5 Then
                         Retur = Temp
                     End If
                 End If
-                BrettFylt = True
+                RuteFylt = True
             End If
         End While
 
@@ -2930,18 +2929,18 @@ Feil:
     ''' </summary>
     Function LagTid(ByVal Tid As Double) As String
         'Gjør tiden i sekunder om til formatet mm:ss
-        Dim Sekunder, Minutter, Timer As Double
+        Dim Sekunder, RestSekunder, Minutter As Double
 
         'Runder av til nærmeste sekund
         Sekunder = Math.Round(Tid)
 
         'Sekunder ut over hele minutter
-        Minutter = Sekunder Mod 60
+        RestSekunder = Sekunder Mod 60
 
         'Hele minutter
-        Timer = (Sekunder - Minutter) / 60
+        Minutter = (Sekunder - RestSekunder) / 60
 
-        LagTid = Format(Math.Round(Timer), "00") & ":" & Format(Math.Round(Minutter), "00")
+        LagTid = Format(Math.Round(Minutter), "00") & ":" & Format(Math.Round(RestSekunder), "00")
     End Function
 
     ''' <summary>

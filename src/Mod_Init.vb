@@ -205,49 +205,49 @@ Friend Module Mod_Init
         ' Tabell for radbevegelse av tårn og dronning.
         Dim En As ULong = 1
 
-        Dim Fell1 As Byte
-        Dim Fell2 As Byte
+        Dim Felt1 As Byte
+        Dim Felt2 As Byte
         Dim RuteTabell As ULong
-        Dim Currfell As ULong
+        Dim FeltBit As ULong
 
         For Brett As Integer = 0 To 7
             For Exist As Integer = 0 To 63
                 'Nærmeste Felt til venstre
                 Dim RR As Integer = Brett - 1
-                Fell1 = 0
+                Felt1 = 0
                 Dim Tom As Boolean = False
                 ' Scans left from the neighbour square to the first set bit. With none found,
-                ' Fell1 stays 0, the edge. The blocker square itself stays in the set. Example:
+                ' Felt1 stays 0, the edge. The blocker square itself stays in the set. Example:
                 ' Brett 3 with Exist 1 gives indices 1, 2, 4, 5, 6 and 7.
                 While Not Tom And RR > 0
                     ' Exist holds the six inner squares of the line. Bit k stands for the square
                     ' with 0-based index k+1. The two end squares are left out because a piece
                     ' there blocks nothing further along.
                     If Exist And (En << RR - 1) Then
-                        Fell1 = RR
+                        Felt1 = RR
                         Tom = True
                     End If
                     RR -= 1
                 End While
 
                 'Nærmeste Felt til høyre
-                Fell2 = 7
+                Felt2 = 7
                 Tom = False
                 RR = Brett + 1
 
                 While Not Tom And RR < 7
                     If Exist And (En << RR - 1) Then
-                        Fell2 = RR
+                        Felt2 = RR
                         Tom = True
                     End If
                     RR += 1
                 End While
 
                 RuteTabell = 0
-                For RR = Fell1 To Fell2
+                For RR = Felt1 To Felt2
                     If RR <> Brett Then
-                        Currfell = En << RR
-                        RuteTabell += Currfell
+                        FeltBit = En << RR
+                        RuteTabell += FeltBit
                     End If
                 Next RR
                 RadTabell(Brett, Exist) = RuteTabell
@@ -268,42 +268,42 @@ Friend Module Mod_Init
     Public Sub InitierKolTabell()
         Dim En As ULong = 1
 
-        Dim Fell1 As Byte
-        Dim Fell2 As Byte
+        Dim Felt1 As Byte
+        Dim Felt2 As Byte
         Dim RuteTabell As ULong
-        Dim Currfell As ULong
+        Dim FeltBit As ULong
 
         For Brett As Integer = 0 To 7
             For Exist As Integer = 0 To 63
                 'Nærmeste Felt til venstre
-                Fell1 = 0
+                Felt1 = 0
                 Dim RR As Integer = Brett - 1
                 Dim Tom As Boolean = False
                 While Not Tom And RR > 0
                     If Exist And (En << RR - 1) Then
-                        Fell1 = RR
+                        Felt1 = RR
                         Tom = True
                     End If
                     RR -= 1
                 End While
 
                 'Nærmeste Felt til høyre
-                Fell2 = 7
+                Felt2 = 7
                 Tom = False
                 RR = Brett + 1
                 While Not Tom And RR < 7
                     If Exist And (En << RR - 1) Then
-                        Fell2 = RR
+                        Felt2 = RR
                         Tom = True
                     End If
                     RR += 1
                 End While
 
                 RuteTabell = 0
-                For RR = Fell1 To Fell2
+                For RR = Felt1 To Felt2
                     If RR <> Brett Then
-                        Currfell = En << RR * 8
-                        RuteTabell += Currfell
+                        FeltBit = En << RR * 8
+                        RuteTabell += FeltBit
                     End If
                 Next RR
                 ' Sets are built only at Brett*8, the first square of each rank, stepping 8 per
@@ -330,12 +330,12 @@ Friend Module Mod_Init
     Public Sub InitierDiag1Tabell()
         Dim En As ULong = 1
 
-        Dim Fell1 As Byte
-        Dim Fell2 As Byte
+        Dim Felt1 As Byte
+        Dim Felt2 As Byte
         Dim Hinder1 As Byte
         Dim Hinder2 As Byte
         Dim RuteTabell As ULong
-        Dim Currfell As ULong
+        Dim FeltBit As ULong
 
         Dim RX As Byte
         Dim BY As Byte
@@ -348,11 +348,11 @@ Friend Module Mod_Init
 
                 ' Diagonalens endepunkter
                 If RX <= (9 - BY) Then
-                    Fell1 = 1
-                    Fell2 = RX + BY - 1
+                    Felt1 = 1
+                    Felt2 = RX + BY - 1
                 Else
-                    Fell2 = 8
-                    Fell1 = RX - (8 - BY)
+                    Felt2 = 8
+                    Felt1 = RX - (8 - BY)
                 End If
 
                 'Nærmeste Felt til venstre
@@ -361,7 +361,7 @@ Friend Module Mod_Init
                 Dim Tom As Boolean = False
                 While Not Tom And RR > 0
                     ' As in the rank table, Exist bit k marks the square in column x = k+2. A
-                    ' blocker beyond a diagonal end never narrows Fell1 or Fell2, so one bit
+                    ' blocker beyond a diagonal end never narrows Felt1 or Felt2, so one bit
                     ' layout serves diagonals of every length.
                     If Exist And (En << RR - 1) Then
                         Hinder1 = RR
@@ -369,7 +369,7 @@ Friend Module Mod_Init
                     End If
                     RR -= 1
                 End While
-                If Hinder1 + 1 > Fell1 Then Fell1 = Hinder1 + 1
+                If Hinder1 + 1 > Felt1 Then Felt1 = Hinder1 + 1
 
                 'Nærmeste Felt til høyre
                 Hinder2 = 9
@@ -382,15 +382,15 @@ Friend Module Mod_Init
                     End If
                     RR += 1
                 End While
-                If Hinder2 < Fell2 Then Fell2 = Hinder2
+                If Hinder2 < Felt2 Then Felt2 = Hinder2
 
                 RuteTabell = 0
-                For RR = Fell1 To Fell2
+                For RR = Felt1 To Felt2
                     If RR <> RX Then
                         ' Each column moved changes the index by 7, upward when RR lies left of
                         ' RX.
-                        Currfell = En << Brett + 7 * (RX - RR)
-                        RuteTabell += Currfell
+                        FeltBit = En << Brett + 7 * (RX - RR)
+                        RuteTabell += FeltBit
                     End If
                 Next RR
                 Diag1Tabell(Brett, Exist) = RuteTabell
@@ -401,12 +401,12 @@ Friend Module Mod_Init
     Public Sub InitierDiag2Tabell()
         Dim En As ULong = 1
 
-        Dim Fell1 As Byte
-        Dim Fell2 As Byte
+        Dim Felt1 As Byte
+        Dim Felt2 As Byte
         Dim Hinder1 As Byte
         Dim Hinder2 As Byte
         Dim RuteTabell As ULong
-        Dim Currfell As ULong
+        Dim FeltBit As ULong
 
         Dim RX As Byte
         Dim BY As Byte
@@ -419,11 +419,11 @@ Friend Module Mod_Init
 
                 ' Diagonalens endepunkter
                 If RX < BY Then
-                    Fell1 = 1
-                    Fell2 = RX + (8 - BY)
+                    Felt1 = 1
+                    Felt2 = RX + (8 - BY)
                 Else
-                    Fell2 = 8
-                    Fell1 = RX - (BY - 1)
+                    Felt2 = 8
+                    Felt1 = RX - (BY - 1)
                 End If
 
                 'Nærmeste Felt til venstre
@@ -438,8 +438,8 @@ Friend Module Mod_Init
                     RR -= 1
                 End While
                 ' Hinder1 already holds the blocker's x here, not x-1 as in InitierDiag1Tabell, so
-                ' Fell1 becomes that x.
-                If Hinder1 + 1 > Fell1 Then Fell1 = Hinder1
+                ' Felt1 becomes that x.
+                If Hinder1 + 1 > Felt1 Then Felt1 = Hinder1
 
                 'Nærmeste Felt til høyre
                 Hinder2 = 9
@@ -452,13 +452,13 @@ Friend Module Mod_Init
                     End If
                     RR += 1
                 End While
-                If Hinder2 < Fell2 Then Fell2 = Hinder2
+                If Hinder2 < Felt2 Then Felt2 = Hinder2
 
                 RuteTabell = 0
-                For RR = Fell1 To Fell2
+                For RR = Felt1 To Felt2
                     If RR <> RX Then
-                        Currfell = En << Brett + 9 * (RR - RX)
-                        RuteTabell += Currfell
+                        FeltBit = En << Brett + 9 * (RR - RX)
+                        RuteTabell += FeltBit
                     End If
                 Next RR
                 Diag2Tabell(Brett, Exist) = RuteTabell
@@ -579,9 +579,9 @@ Friend Module Mod_Init
 
     Public Sub InitierZTabeller()
         Dim c As Integer, b As Integer, a As Integer, loopx As Integer, sum As ULong
-        Dim Pot2 As ULong = 16
-        Dim Mask1 As ULong = 15
-        Dim BaseTo As ULong = 2
+        Dim Skift As ULong = 16
+        Dim Eksponent As ULong = 15
+        Dim Grunntall As ULong = 2
         ' Without an argument Randomize seeds from the system timer. The keys therefore differ on
         ' every run, and hash values cannot be kept between runs.
         Randomize()
@@ -593,9 +593,9 @@ Friend Module Mod_Init
                     For loopx = 0 To 64
                         ' CLng rounds each Rnd() * 2^15 term to 0..32768. The four terms are ORed
                         ' in at bits 0, 16, 32 and 47.
-                        sum = CLng(Rnd() * (BaseTo ^ Mask1)) Or (CLng(Rnd() * (BaseTo ^ Mask1)) << Pot2) Or _
-                              (CLng(Rnd() * (BaseTo ^ Mask1)) << 32) Or _
-                              (CLng(Rnd() * (BaseTo ^ Mask1)) << 47)
+                        sum = CLng(Rnd() * (Grunntall ^ Eksponent)) Or (CLng(Rnd() * (Grunntall ^ Eksponent)) << Skift) Or _
+                              (CLng(Rnd() * (Grunntall ^ Eksponent)) << 32) Or _
+                              (CLng(Rnd() * (Grunntall ^ Eksponent)) << 47)
                         ZBrikke(c, b, a, loopx) = sum
                     Next loopx
                 Next a
@@ -604,42 +604,42 @@ Friend Module Mod_Init
 
             For loopx = 0 To 1
                 For b = 0 To 4 ' Rokade type
-                    sum = CLng(Rnd() * (BaseTo ^ Mask1)) Or (CLng(Rnd() * (BaseTo ^ Mask1)) << Pot2) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 32) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 47)
+                    sum = CLng(Rnd() * (Grunntall ^ Eksponent)) Or (CLng(Rnd() * (Grunntall ^ Eksponent)) << Skift) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 32) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 47)
                     ZRokade(loopx, b) = sum
 
-                    sum = CLng(Rnd() * (BaseTo ^ Mask1)) Or (CLng(Rnd() * (BaseTo ^ Mask1)) << Pot2) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 32) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 47)
+                    sum = CLng(Rnd() * (Grunntall ^ Eksponent)) Or (CLng(Rnd() * (Grunntall ^ Eksponent)) << Skift) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 32) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 47)
                     ZRokert(loopx, b) = sum
                 Next b
 
                 For b = 0 To 8
-                    sum = CLng(Rnd() * (BaseTo ^ Mask1)) Or (CLng(Rnd() * (BaseTo ^ Mask1)) << Pot2) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 32) Or _
-                          (CLng(Rnd() * (BaseTo ^ Mask1)) << 47)
+                    sum = CLng(Rnd() * (Grunntall ^ Eksponent)) Or (CLng(Rnd() * (Grunntall ^ Eksponent)) << Skift) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 32) Or _
+                          (CLng(Rnd() * (Grunntall ^ Eksponent)) << 47)
                     ZPessent(b) = sum
                 Next b
             Next loopx
 
 
-            sum = CLng(Rnd() * (BaseTo ^ Mask1)) Or (CLng(Rnd() * (BaseTo ^ Mask1)) << Pot2) Or _
-                  (CLng(Rnd() * (BaseTo ^ Mask1)) << 32) Or _
-                  (CLng(Rnd() * (BaseTo ^ Mask1)) << 47)
+            sum = CLng(Rnd() * (Grunntall ^ Eksponent)) Or (CLng(Rnd() * (Grunntall ^ Eksponent)) << Skift) Or _
+                  (CLng(Rnd() * (Grunntall ^ Eksponent)) << 32) Or _
+                  (CLng(Rnd() * (Grunntall ^ Eksponent)) << 47)
             ZFarge(c) = sum
         Next c
 
     End Sub
 
     Public Sub LesÅpningsBok()
-        Dim Los As String = "Openings.txt"
+        Dim FilNavn As String = "Openings.txt"
         ' The path is relative to the working directory. A missing file throws
         ' FileNotFoundException.
-        Dim Temp As String = My.Computer.FileSystem.ReadAllText(Los)
+        Dim Temp As String = My.Computer.FileSystem.ReadAllText(FilNavn)
 
         Dim Len1 As Long = Len(Temp)
-        Dim TeI As Long = 1
+        Dim LinjeNr As Long = 1
 
         ' Text is appended to existing entries, so this expects ÅpnBok to be empty. A second call
         ' would double every line.
@@ -649,9 +649,9 @@ Friend Module Mod_Init
             ' keeps a leading line feed. Lines start at index 1. A character after the 10000th
             ' carriage return indexes past ÅpnBok and throws.
             If Mid(Temp, I, 1) = vbCr Then
-                TeI += 1
+                LinjeNr += 1
             Else
-                ÅpnBok(TeI) &= Mid(Temp, I, 1)
+                ÅpnBok(LinjeNr) &= Mid(Temp, I, 1)
             End If
 
         Next I

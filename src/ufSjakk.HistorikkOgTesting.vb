@@ -76,12 +76,12 @@ Partial Public Class ufSjakk
         Dim Fil As String
         Fil = "Historikk.Txt"
 
-        Dim ToegninMinne As String
+        Dim FilTekst As String
         Dim i As Integer
         Dim AntSpill As Integer
         Dim BareSpill() As String = New String(0) {}
 
-        ToegninMinne = My.Computer.FileSystem.ReadAllText(Fil)
+        FilTekst = My.Computer.FileSystem.ReadAllText(Fil)
 
         AntSpill = 0
         Dim PP As Integer
@@ -89,13 +89,13 @@ Partial Public Class ufSjakk
 
         ' Only text ending in vbCrLf counts as a game, so a last line without a line break is not
         ' read. Index 0 of BareSpill stays unused.
-        Do While InStr(ToegninMinne, vbCrLf) > 0
+        Do While InStr(FilTekst, vbCrLf) > 0
             AntSpill = AntSpill + 1
             ReDim Preserve BareSpill(AntSpill)
-            PP = InStr(ToegninMinne, vbCrLf)
-            BareSpill(AntSpill) = Mid(ToegninMinne, 1, PP - 1)
+            PP = InStr(FilTekst, vbCrLf)
+            BareSpill(AntSpill) = Mid(FilTekst, 1, PP - 1)
             ' Cuts off the line just read plus its two-character vbCrLf.
-            ToegninMinne = Mid(ToegninMinne, PP + 2)
+            FilTekst = Mid(FilTekst, PP + 2)
         Loop
 
         ReDim SpillNavn(AntSpill)
@@ -222,7 +222,7 @@ Partial Public Class ufSjakk
         Dim AntTrekk As Byte
         Dim Rute As Short
         Dim j As Short
-        Dim PatternMatchBrikkene As Long
+        Dim Runde As Long
 
         ' -1 marks an unused slot in Linje.
         For i = 0 To 40
@@ -250,13 +250,13 @@ Partial Public Class ufSjakk
         ' Colour 0 is the side shown as "Hvit".
         If Farge = 0 Then
 
-            For PatternMatchBrikkene = 1 To 1
+            For Runde = 1 To 1
                 OppdaterHBrikkeTrekk(Brikke, Type)
             Next
             Trekk2Tabell(bbBrett.Lovlig(Farge, Brikke), Linje, AntTrekk)
         Else
 
-            For PatternMatchBrikkene = 1 To 1
+            For Runde = 1 To 1
                 OppdaterSBrikkeTrekk(Brikke, Type)
             Next
             Trekk2Tabell(bbBrett.Lovlig(Farge, Brikke), Linje, AntTrekk)

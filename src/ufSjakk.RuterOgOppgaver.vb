@@ -533,7 +533,7 @@ Partial Public Class ufSjakk
         MsgBox((StoppTid - startTid) & " " & AntTrekkAnal & " " & AntTrekkAnal / (StoppTid - startTid) * 1000 & " " & xTeller / AntTrekkAnal)
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles tbAntMulti.TextChanged
+    Private Sub tbAntMulti_TextChanged(sender As Object, e As EventArgs) Handles tbAntMulti.TextChanged
         ' Clamps the value to 1..5. Writing Text here raises this event again, once, with the
         ' clamped value. Empty or non-numeric text, for example while the box is cleared to type
         ' a new value, leaves AntMulti as it was.
@@ -612,7 +612,7 @@ Partial Public Class ufSjakk
 
         Dim lDybde As Byte
         Dim FilNavn As String
-        Dim tmpArray As String
+        Dim LoggTekst As String
 
         ' CByte fails on text that is not a whole number from 0 to 255.
         lDybde = CByte(tbOppgDybde.Text)
@@ -620,7 +620,7 @@ Partial Public Class ufSjakk
         ' "Oppgave3-6.log".
         FilNavn = "Oppgave3-" & lDybde & ".log"
 
-        tmpArray = ""
+        LoggTekst = ""
         ' For a depth below 3 the loop never runs and no file is written.
         For i As Byte = 3 To lDybde
             ' Reset for every depth, so each row counts only that depth's moves.
@@ -628,10 +628,10 @@ Partial Public Class ufSjakk
             tbOppgDybde.Text = i
             Call LøsOppgaver()
             ' Tab-separated row: depth, time used, correct answers, moves analysed.
-            tmpArray = tmpArray & i & vbTab & tbOppgTidBrukt.Text & vbTab & tbOppgRiktige.Text & vbTab & AntTrekkAnal & vbNewLine
+            LoggTekst = LoggTekst & i & vbTab & tbOppgTidBrukt.Text & vbTab & tbOppgRiktige.Text & vbTab & AntTrekkAnal & vbNewLine
             ' The whole log is rewritten after each depth, so the file already holds every
             ' finished depth if a later one is stopped.
-            Call My.Computer.FileSystem.WriteAllText(FilNavn, tmpArray, False)
+            Call My.Computer.FileSystem.WriteAllText(FilNavn, LoggTekst, False)
         Next
 
     End Sub

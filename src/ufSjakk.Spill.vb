@@ -3,12 +3,10 @@ Partial Public Class ufSjakk
 
     Private Sub cbStartSpill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbStartSpill.Click
         Dim B As Integer
-        Dim Svar As String
         Dim Start As Boolean = True
         If SpillStartet Then
             'Vil du starte på nytt?
-            Svar = MsgBox("Vil du starte på nytt?", MsgBoxStyle.YesNo)
-            If CDbl(Svar) = MsgBoxResult.No Then Start = False
+            If MsgBox("Vil du starte på nytt?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Start = False
         End If
         If Start Then
             ' Stops any running search and gives it 100 ms before the board is reset.
