@@ -198,7 +198,7 @@ Module Mod_Backup
                     Teller1 += 1
                     ' Per-mille share of all counted nodes: SubTre 20000 with AntTrekkAnal at
                     ' 80000 scores 250.
-                    SVerdi(Teller1) = CInt(CDbl(CDbl((SubTre(NyFra, NyTil)) * CDbl(1000)) / CDbl(AntTrekkAnal)))
+                    SVerdi(Teller1) = CInt(SubTre(NyFra, NyTil) * 1000 / AntTrekkAnal)
                     SFraTrekk(Teller1) = NyFra
                     STilTrekk(Teller1) = NyTil
                 Else
@@ -250,12 +250,12 @@ Module Mod_Backup
                         STilTrekk(Teller1) = NyTil
                     ElseIf HistHeur(NyFra, NyTil) / (HistHeur(0, 0) + 1) > 0 Then
                         Teller1 += 1
-                        SVerdi(Teller1) = CInt((CDbl(HistHeur(NyFra, NyTil)) / CDbl(HistHeur(0, 0))) * CDbl(1000)) + 2000
+                        SVerdi(Teller1) = CInt(HistHeur(NyFra, NyTil) / HistHeur(0, 0) * 1000) + 2000
                         SFraTrekk(Teller1) = NyFra
                         STilTrekk(Teller1) = NyTil
                     ElseIf HistKiller(RDybde, NyFra, NyTil) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
                         Teller1 += 1
-                        SVerdi(Teller1) = CInt((CDbl(HistKiller(RDybde, NyFra, NyTil)) / CDbl(HistKiller(RDybde, 0, 0))) * CDbl(1000)) + 1
+                        SVerdi(Teller1) = CInt(HistKiller(RDybde, NyFra, NyTil) / HistKiller(RDybde, 0, 0) * 1000) + 1
                         SFraTrekk(Teller1) = NyFra
                         STilTrekk(Teller1) = NyTil
                     ElseIf False And GodeTrekk(RDybde, NyFra, NyTil) <> 0 Then
@@ -357,7 +357,7 @@ Eoq:
                             Ekte = True
                         End If
                     Next
-                    If Ekte Or SpilteTrekk(CInt(lBrett.Zobrist Mod 100000)).Zobrist = lBrett.Zobrist Then
+                    If Ekte Or SpilteTrekk(CInt(lBrett.Zobrist Mod LitenHash)).Zobrist = lBrett.Zobrist Then
                         lVerdi1 = 0
                     ElseIf False And TranspTabell(Hashnummer).Zobrist = lBrett.Zobrist And TranspTabell(Hashnummer).Dybde >= Dybde And TranspTabell(Hashnummer).Type = 1 Then
                         lVerdi1 = TranspTabell(Hashnummer).Verdi

@@ -2639,13 +2639,13 @@ KSslutt:
         Ant = Null
         Do While Not lTrekk = 0
             If lTrekk >> 48 Then ‘Sjekker om rute er større enn 65535
-                t = CULng(LedRuteTabell(lTrekk >> 48) + 48)
+                t = LedRuteTabell(lTrekk >> 48) + 48
             ElseIf lTrekk >> 32 Then ‘Sjekker om rute er større enn 4294967295
-                t = CULng(LedRuteTabell(lTrekk >> 32) + 32)
+                t = LedRuteTabell(lTrekk >> 32) + 32
             ElseIf lTrekk >> 16 Then ‘Sjekker om rute er større enn 65535
-                t = CULng(LedRuteTabell(lTrekk >> 16) + 16)
+                t = LedRuteTabell(lTrekk >> 16) + 16
             Else
-                t = CULng(LedRuteTabell(lTrekk))
+                t = LedRuteTabell(lTrekk)
             End If
             lTrekk = lTrekk And FjernLedTabell(t)
             Ant = Ant + 1

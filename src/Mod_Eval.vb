@@ -252,7 +252,7 @@ Module Mod_Eval
 
         ' The slot is the key modulo 100000, so BondeStillinger needs at least 100000 entries. The
         ' full key is stored and compared to tell slot collisions apart.
-        bi = System.Convert.ToInt64(BZobrist Mod 100000)
+        bi = BZobrist Mod BondeHash
 
         ' A hit must also restore HFri and SFri, because the passed-pawn terms below read these
         ' module fields and nothing else sets them on this path.
@@ -1476,7 +1476,7 @@ FeilFarligFriBondeS:
 
         gSkalerEval = 1
         For i = 0 To 7
-            AntKBønder(i) = 3 - AntTrekk(CULng(i))
+            AntKBønder(i) = 3 - AntTrekk(i)
         Next
         For i = 0 To 14
             KSikkerhetFradrag(i) = -i * (i + 3) \ 2

@@ -835,7 +835,7 @@ NesteTrekk:
                                     lRepetisjon = True
                                 End If
                             Next jj
-                            If lRepetisjon Or SpilteTrekk(bbBrett.Zobrist Mod 100000L).Zobrist = bbBrett.Zobrist Then
+                            If lRepetisjon Or SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist Then
                                 lVerdi1 = 0
                             Else
                                 lPVS = True
@@ -1142,7 +1142,7 @@ Ferdig:
 
             ' The root position is entered in the game history so that lines returning to it
             ' score as a draw.
-            SpilteTrekk(bbBrett.Zobrist Mod 100000L).Zobrist = bbBrett.Zobrist 'Tar vare på stillingen
+            SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist 'Tar vare på stillingen
 
             'Finn reelt antall brikker for hver farge
             For ii = 0 To 1

@@ -14,8 +14,8 @@ Friend Module Mod_Init
     ''' </summary>
     Public TranspTabell(HashSize) As TranspTabellType
     Public TranspTabell2(HashSize) As TranspTabellType
-    Public SpilteTrekk(100000) As SpilteTrekkType
-    Public BondeStillinger(100000) As BondeHashType
+    Public SpilteTrekk(LitenHash) As SpilteTrekkType
+    Public BondeStillinger(BondeHash) As BondeHashType
     Public AnalyserteTrekk(HashSize) As ULong
 
     ' Mulig konge: (x, y)
@@ -539,13 +539,13 @@ Friend Module Mod_Init
             Diag2Skift(B) = MaskDiag2(B) - (MaskDiag2(B) Mod 8) + 1
         Next B
         For xx As Byte = 0 To 63
-            If CType(Rute2X(xx) + Rute2Y(xx), Short) > 9 Then
+            If Rute2X(xx) + Rute2Y(xx) > 9 Then
                 ' Ruta ligger over hoveddiagonalen
                 AndDiag1(xx) = 127 - (2 ^ (7 - ((9 - Rute2X(xx)) + (9 - Rute2Y(xx)) - 1)) - 1)
                 AndDiag1(xx) = AndDiag1(xx) And 63
             Else
                 ' Ruta ligger på eller under hoveddiagonalen
-                AndDiag1(xx) = 2 ^ (CType(Rute2X(xx) + Rute2Y(xx), Short) - 2) - 1
+                AndDiag1(xx) = 2 ^ (Rute2X(xx) + Rute2Y(xx) - 2) - 1
                 AndDiag1(xx) = AndDiag1(xx) And 63
             End If
         Next xx
@@ -772,9 +772,9 @@ Friend Module Mod_Init
         RetnFlytt(3) = 1 ' Høyre ett hakk
         RetnFlytt(4) = -1 ' Venstre ett hakk
         RetnFlytt(5) = 9 ' Rett opp mot høyre
-        RetnFlytt(6) = CType(-7, Short) ' Rett ned mot venstre
+        RetnFlytt(6) = -7 ' Rett ned mot venstre
         RetnFlytt(7) = 7 ' Rett opp mot venstre
-        RetnFlytt(8) = CType(-9, Short) ' Rett ned mot høyre
+        RetnFlytt(8) = -9 ' Rett ned mot høyre
 
     End Sub
 

@@ -339,7 +339,7 @@ Module Mod_MultiPros
                     'HistoriseTabell
                 ElseIf RDybde = 0 And SubTre(FraRute, TilRuten) > 0 Then
                     AntSlag = AntSlag + 1
-                    SorterVerdi(AntSlag) = CInt(Math.Round((SubTre(FraRute, TilRuten) * 500) / AntTrekkAnal))
+                    SorterVerdi(AntSlag) = Math.Round(SubTre(FraRute, TilRuten) * 500 / AntTrekkAnal)
                     FraTrekk(AntSlag) = FraRute
                     TilTrekk(AntSlag) = TilRuten
 
@@ -408,16 +408,16 @@ Module Mod_MultiPros
 
                         'Test av historie tabell
 
-                    ElseIf CDbl(HistHeur(FraRute, TilRuten) / (HistHeur(0, 0) + 1)) > 0 Then
+                    ElseIf HistHeur(FraRute, TilRuten) / (HistHeur(0, 0) + 1) > 0 Then
                         AntSlag = AntSlag + 1
-                        SorterVerdi(AntSlag) = CInt(Math.Round(CDbl(HistHeur(FraRute, TilRuten) / HistHeur(0, 0)) * 1000) + 2000)
+                        SorterVerdi(AntSlag) = Math.Round(HistHeur(FraRute, TilRuten) / HistHeur(0, 0) * 1000) + 2000
                         FraTrekk(AntSlag) = FraRute
                         TilTrekk(AntSlag) = TilRuten
 
                         'Test av historie Killer Test av historie tabell
-                    ElseIf CDbl(HistKiller(RDybde, FraRute, TilRuten) / (HistKiller(RDybde, 0, 0) + 1)) > 0 Then
+                    ElseIf HistKiller(RDybde, FraRute, TilRuten) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
                         AntSlag = AntSlag + 1
-                        SorterVerdi(AntSlag) = CInt(Math.Round(CDbl(HistKiller(RDybde, FraRute, TilRuten) / HistKiller(RDybde, 0, 0)) * 1000) + 1)
+                        SorterVerdi(AntSlag) = Math.Round(HistKiller(RDybde, FraRute, TilRuten) / HistKiller(RDybde, 0, 0) * 1000) + 1
                         FraTrekk(AntSlag) = FraRute
                         TilTrekk(AntSlag) = TilRuten
 

@@ -135,8 +135,8 @@ Module Mod_TestSuits
             ' carries over.
             ReDim TranspTabell(HashSize)
             ReDim TranspTabell2(HashSize)
-            ReDim SpilteTrekk(100000)
-            ReDim BondeStillinger(100000)
+            ReDim SpilteTrekk(LitenHash)
+            ReDim BondeStillinger(BondeHash)
             ReDim AnalyserteTrekk(HashSize)
 
             Call LesFEN(TestSuits(j).FEN)
@@ -155,7 +155,7 @@ Module Mod_TestSuits
             If Left(Feilmelding, 4) <> muligTrekk Then
                 muligTrekk = Left(Feilmelding, 4)
             End If
-            TestSuits(j).Svar = Trekk2PGN(CByte(S2Rute(Mid(muligTrekk, 1, 2))), CByte(S2Rute(Mid(muligTrekk, 3, 2))))
+            TestSuits(j).Svar = Trekk2PGN(S2Rute(Mid(muligTrekk, 1, 2)), S2Rute(Mid(muligTrekk, 3, 2)))
 
             FunnetSvar = False
             bmLin = ""
@@ -313,7 +313,7 @@ Module Mod_TestSuits
                 Dim muligTrekk As String
                 ' Here the move is taken from the analysis list, not from Feilmelding.
                 muligTrekk = Mid(AnalyseListe(MaxHintDybde).TrekkListe, 1, 4)
-                TestSuits(j).Svar = Trekk2PGN(CByte(S2Rute(Mid(muligTrekk, 1, 2))), CByte(S2Rute(Mid(muligTrekk, 3, 2))))
+                TestSuits(j).Svar = Trekk2PGN(S2Rute(Mid(muligTrekk, 1, 2)), S2Rute(Mid(muligTrekk, 3, 2)))
 
                 FunnetSvar = False
                 For i = 1 To TestSuits(j).AntBm
@@ -421,7 +421,7 @@ Module Mod_TestSuits
 
         'Må initialisere disse to før analysen av oppgaven kan begynne
         ReDim TranspTabell(HashSize)
-        ReDim SpilteTrekk(100000)
+        ReDim SpilteTrekk(LitenHash)
         ' Tur 0 means white to move.
         If bbBrett.Tur = 0 Then
             ufSjakk.tbTur.Text = "Hvit"

@@ -62,8 +62,8 @@ Module Mod_Xboard
                     AktivBok = 0
                 End If
                 BokFerdig = False
-                ReDim SpilteTrekk(100000)
-                ReDim BondeStillinger(100000)
+                ReDim SpilteTrekk(LitenHash)
+                ReDim BondeStillinger(BondeHash)
                 xAntSpilte = 0
                 xForce = False
                 xFarge = 1
@@ -78,7 +78,7 @@ Module Mod_Xboard
                 xTenk()
             Case "setboard"
                 LesFEN(Mid(Trim(Linje), 10))
-                ReDim SpilteTrekk(100000)
+                ReDim SpilteTrekk(LitenHash)
                 ReDim TranspTabell(HashSize)
                 xAntSpilte = 0
                 BokFerdig = True
@@ -155,8 +155,8 @@ Module Mod_Xboard
     ''' </summary>
     Private Sub xFerdigTrekk(ByVal Trekk As String)
         BeregnAlleBrikker()
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Zobrist = bbBrett.Zobrist
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Ant += 1
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Ant += 1
         xAntSpilte += 1
         xSpilteTrekk(xAntSpilte) = UCase(Left(Trekk, 4))
     End Sub

@@ -430,7 +430,7 @@ Partial Public Class ufSjakk
         ' ReDim without Preserve empties both arrays, so nothing from the previous position
         ' carries over.
         ReDim TranspTabell(HashSize)
-        ReDim SpilteTrekk(100000)
+        ReDim SpilteTrekk(LitenHash)
 
         If bbBrett.Tur = 0 Then
             tbTur.Text = "Hvit"
@@ -445,8 +445,8 @@ Partial Public Class ufSjakk
         ' Every array is recreated empty. The two 100000-entry arrays have fixed sizes.
         ReDim TranspTabell(HashSize)
         ReDim TranspTabell2(HashSize)
-        ReDim BondeStillinger(100000)
-        ReDim SpilteTrekk(100000)
+        ReDim BondeStillinger(BondeHash)
+        ReDim SpilteTrekk(LitenHash)
 
 
     End Sub

@@ -30,8 +30,8 @@ Partial Public Class ufSjakk
             tbTur.Text = "Hvit"
             lbTrekk.Items.Clear()
             ' Indexes run from 0 to 100000, and slots are picked by Zobrist Mod 100000.
-            ReDim SpilteTrekk(100000)  'Nullstiller tabellen
-            ReDim BondeStillinger(100000)  'Nullstill tabellen
+            ReDim SpilteTrekk(LitenHash)  'Nullstiller tabellen
+            ReDim BondeStillinger(BondeHash)  'Nullstill tabellen
             InitFEN = "rnbqkbnr/pppppppp/8/8/8/8/PPPPPPPP/RNBQKBNR w KQkq"
             SlettRuter()
             TegnbbBrett()
@@ -158,8 +158,8 @@ Partial Public Class ufSjakk
                 ' This is recorded after the promotion fix, so the counter is keyed on the final
                 ' piece. The slot is Zobrist Mod 100000, and the stored key lets SjekkSlutt tell
                 ' whether the slot belongs to this position.
-                SpilteTrekk(bbBrett.Zobrist Mod 100000).Zobrist = bbBrett.Zobrist
-                SpilteTrekk(bbBrett.Zobrist Mod 100000).Ant += 1
+                SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist
+                SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Ant += 1
                 ' bbBrett.Tur already names the side to move next, so Tur = 0 here means side 1
                 ' just moved and STid is charged. Ticks are milliseconds: STid 300, 12500 ms used
                 ' and an increment of 2 give 289.5 seconds.
@@ -282,8 +282,8 @@ Partial Public Class ufSjakk
         Lovlig = Flytt2(S2Rute(Fra), S2Rute(Til), lUflytt)
         BeregnAlleBrikker()
         MFlytt = S2Rute(Fra) & S2Rute(Til)
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Zobrist = bbBrett.Zobrist
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Ant += 1
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Ant += 1
         SlettRuter()
         VisRute(S2Rute(Fra), System.Drawing.Color.ForestGreen)
         VisRute(S2Rute(Til), System.Drawing.Color.ForestGreen)
@@ -309,8 +309,8 @@ Partial Public Class ufSjakk
             tbHTidIgjen.Text = LagTid(HTid)
         End If
         Lovlig = Flytt2(Fra, Til, lUflytt)
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Zobrist = bbBrett.Zobrist
-        SpilteTrekk(bbBrett.Zobrist Mod 100000).Ant += 1
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist
+        SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Ant += 1
         SlettRuter()
         VisRute(Fra, System.Drawing.Color.ForestGreen)
         VisRute(Til, System.Drawing.Color.ForestGreen)
@@ -408,7 +408,7 @@ Partial Public Class ufSjakk
         Trekk50 = False
         ' This isn't guarded by Burde, so a repetition also overwrites an earlier draw reason.
         ' Exactly three recorded occurrences end the game.
-        If SpilteTrekk(bbBrett.Zobrist Mod 100000).Zobrist = bbBrett.Zobrist And SpilteTrekk(bbBrett.Zobrist Mod 100000).Ant = 3 Then
+        If SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Zobrist = bbBrett.Zobrist And SpilteTrekk(bbBrett.Zobrist Mod LitenHash).Ant = 3 Then
             Trekk50 = True
             Svar = " - Trekkgjentakelse"
             Burde = True
@@ -445,7 +445,7 @@ Partial Public Class ufSjakk
         ' after a time loss refills both clocks, and returns False.
         If (HTid < 0 Or STid < 0 Or Trekk50) AndAlso MsgBox("Vil du fortsette?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If Trekk50 Then
-                ReDim SpilteTrekk(100000)  'Nullstiller tabellen
+                ReDim SpilteTrekk(LitenHash)  'Nullstiller tabellen
             Else
                 HTid = CDbl(tbHTotTid.Text) * 60
                 STid = CDbl(tbSTotTid.Text) * 60
