@@ -28,7 +28,7 @@ Module Mod_MultiPros
     Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliSeconds As Integer)
 
     Public Function FinnTrekkbbMP(ByVal lbrett As bbBrettType, ByRef UtFra As Byte, ByRef UtTil As Byte, ByVal Dybde As Double, ByVal Farge As Byte, Optional ByVal a As Integer = -31000, Optional ByVal b As Integer = 31000) As Integer
-        Dim UtFra2(90) As Byte
+        Dim lFra(90) As Byte
         Dim Trinn As Byte
         Dim AntTrekk As Byte
         Dim AntSlag As Byte
@@ -37,7 +37,7 @@ Module Mod_MultiPros
         Dim NesteTil As Byte
         Dim Tilbake As UFlyttType
         Dim Maksverdi As Integer
-        Dim laTil(90) As Byte
+        Dim lTil(90) As Byte
         Dim Thread(90) As System.Threading.Thread
         Dim ForsteThread As System.Threading.Thread
         Dim AndreThread As System.Threading.Thread
@@ -60,7 +60,7 @@ Module Mod_MultiPros
         Next
 
         BeregnAlleBrikker(lbrett)
-        FinnAlleTrekkUsortertMP(lbrett, Farge, UtFra2, laTil, AntTrekk, AntSlagListe)
+        FinnAlleTrekkUsortertMP(lbrett, Farge, lFra, lTil, AntTrekk, AntSlagListe)
 
         ga = a
         gb = b
@@ -88,8 +88,8 @@ Module Mod_MultiPros
                 ' FinnTrekk reads gFra, gTil, ga and gb into locals when it starts. The next pass
                 ' overwrites these globals for the following move, so it waits until they are read.
                 gTrekk = Trinn
-                NesteFra = UtFra2(Trinn)
-                NesteTil = laTil(Trinn)
+                NesteFra = lFra(Trinn)
+                NesteTil = lTil(Trinn)
 
                 gFra = NesteFra
                 gTil = NesteTil
@@ -168,15 +168,15 @@ Module Mod_MultiPros
         Dim NesteTil As Byte
         Dim Maksverdi As Integer
         Dim Pros As Byte
-        Dim LaFra As Byte
-        Dim LaTil As Byte
+        Dim lFra As Byte
+        Dim lTil As Byte
 
         Pros = gPros
         Dybde = gDybde
         a = ga
         b = gb
-        LaFra = gFra
-        LaTil = gTil
+        lFra = gFra
+        lTil = gTil
         gLest = True
 
         ' Negamax step: the opponent's score is negated and searched with the window swapped and
@@ -190,8 +190,8 @@ Module Mod_MultiPros
                 ga = Maksverdi
                 gVerdi = Maksverdi
 
-                gBestFra = LaFra
-                gBestTil = LaTil
+                gBestFra = lFra
+                gBestTil = lTil
             End If
 
             ' Frees the slot that FinnTrekkbbMP is waiting on.

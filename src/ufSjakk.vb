@@ -56,53 +56,24 @@ Partial Public Class ufSjakk
     Friend WithEvents cbEPDEval As System.Windows.Forms.Button
     Friend WithEvents bbSpidd As System.Windows.Forms.Button
 
-    ''' <summary>
-    ''' This field is Public, so other classes can read and change it. It starts as False.
-    ''' </summary>
     Public SpillStartet As Boolean
-    ''' <summary>
-    ''' One As clause gives all four fields the type Double, and each starts at 0.
-    ''' </summary>
     Private Tid1, Tid2, HTid, STid As Double
-    ''' <summary>
-    ''' A Short holds values from -32768 to 32767, and this one starts at 0.
-    ''' </summary>
     Private Seier As Short
-    ''' <summary>
-    ''' Both arrays are declared without a size and stay Nothing until they are assigned or ReDim'd.
-    ''' Reading Length or an element before that throws a NullReferenceException.
-    ''' </summary>
     Private SpillNavn(), SpillTrekk() As String
-    ''' <summary>
-    ''' MFlytt starts as Nothing rather than an empty string. Comparing it with = "" is True, but
-    ''' calling members such as Length throws until it is assigned.
-    ''' </summary>
     Private MFlytt As String
 
     Private lUflytt As UFlyttType
-    ''' <summary>
-    ''' The bound in VB is the highest index, so this array holds 51 entries, indexes 0 through 50.
-    ''' Any counter used to index it must stay within that range, or an IndexOutOfRangeException is
-    ''' thrown.
-    ''' </summary>
     Private lUflyttAlle(50) As UFlyttType
     Private AntUflyttAlle As Integer
     Private HintFerdig As Boolean
     Private TenkFerdig As Boolean
 
     Private Const NyttTrekkFilnavn As String = "Protokoll"
-    ''' <summary>
-    ''' Sleep blocks the thread that calls it. If it is called on the form's thread, the window
-    ''' neither repaints nor handles input until the call returns.
-    ''' </summary>
+
     Private Sub Sleep(ByVal dwMilliSeconds As Long)
         System.Threading.Thread.Sleep(CInt(dwMilliSeconds))
     End Sub
 
-    ''' <summary>
-    ''' InitializeComponent must run before anything touches a control field. Until it has run,
-    ''' every WithEvents field below is Nothing.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -110,14 +81,9 @@ Partial Public Class ufSjakk
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The managed components are disposed only when disposing is True, meaning an explicit
-        ' Dispose rather than finalization. The null check covers a form whose designer never
-        ' created the components container.
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' The base call runs whether or not disposing is set, so the form's window handle and
-        ' child controls are always released.
         MyBase.Dispose(disposing)
     End Sub
 
