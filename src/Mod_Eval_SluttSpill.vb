@@ -11,11 +11,10 @@ Module Mod_Eval_SluttSpill
         Dim Ant, Ant2 As Short
         Dim AntTrekk As Byte
         Dim YBonde, Bonde, XBonde, YRad, u, Ant3 As Byte
-        Dim Sluttspill(6) As Short
+        Dim NøkkelFelt(6) As Short
 
 
-        ' Set before any return, so every path, including the 0 result, leaves EvalSlutt True. The
-        ' callers at 206 and 209 overwrite it afterwards.
+        ' Set before any return, so every path, including the 0 result, leaves EvalSlutt True.
         EvalSlutt = True
         'Sjekker om motstanderbonde er kraftig nok til å gå på promosjon
         If bbBrett.AntBrikker(0, 1) = 1 Then
@@ -52,22 +51,22 @@ Module Mod_Eval_SluttSpill
                 ' as undecided (0).
                 If Ant - Ant2 > 1 Then GoTo LøserUt
                 'Finn felt den må forbi
-                Trekk2Tabell(AleneBondeNøkkelFelt(0, Bonde), Sluttspill, AntTrekk)
-                ' Sluttspill is read from index 1 to AntTrekk, so AntTrekk must not exceed 6.
+                Trekk2Tabell(AleneBondeNøkkelFelt(0, Bonde), NøkkelFelt, AntTrekk)
+                ' NøkkelFelt is read from index 1 to AntTrekk, so AntTrekk must not exceed 6.
                 For u = 1 To AntTrekk
                     ' One extra step when the own pawn stands between the king and the key square.
-                    If (BImellom(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) And bbBrett.Brikker(0, 1)) = 0 Then
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u))
+                    If (BImellom(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) And bbBrett.Brikker(0, 1)) = 0 Then
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u))
                     Else
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) + 1
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) + 1
                     End If
 
                     ' Reaching a key square strictly first wins. The smaller Ant3 lowers the score
                     ' slightly, so faster routes rank higher.
-                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) Then
+                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) Then
                         'Kongen rekker å komme inn
                         Return 3008 - YBonde * 10 - Ant3
-                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) And XBonde <> 1 And XBonde <> 8 _
+                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) And XBonde <> 1 And XBonde <> 8 _
                     AndAlso (RuteAvstand(bbBrett.BrikkePlass(0, 13), Bonde + 8) < RuteAvstand(bbBrett.BrikkePlass(1, 13), Bonde + 8) _
                     And bbBrett.BrikkePlass(1, 13) - bbBrett.BrikkePlass(0, 13) <> 16) Then 'Og han har tempo
                         ' An equal race still wins off the rook files if the own king is nearer to
@@ -104,20 +103,20 @@ Module Mod_Eval_SluttSpill
                 If Ant - Ant2 > 0 Then GoTo LøserUt
 
 
-                Trekk2Tabell(AleneBondeNøkkelFelt(0, Bonde), Sluttspill, AntTrekk)
+                Trekk2Tabell(AleneBondeNøkkelFelt(0, Bonde), NøkkelFelt, AntTrekk)
                 For u = 1 To AntTrekk
-                    If (BImellom(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) And bbBrett.Brikker(0, 1)) = 0 Then
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u))
+                    If (BImellom(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) And bbBrett.Brikker(0, 1)) = 0 Then
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u))
                     Else
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) + 1
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) + 1
                     End If
 
                     ' Same key-square race as above, but the defender's move costs the attacker
                     ' one tempo, hence the - 1.
-                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) - 1 Then
+                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) - 1 Then
                         'Kongen rekker å komme inn, han har nok tid til å gå
                         Return -(3008 - YBonde * 10 - Ant3)
-                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) - 1 And XBonde <> 1 And XBonde <> 8 _
+                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) - 1 And XBonde <> 1 And XBonde <> 8 _
                     AndAlso (RuteAvstand(bbBrett.BrikkePlass(0, 13), Bonde + 8) < RuteAvstand(bbBrett.BrikkePlass(1, 13), Bonde + 8) - 1 _
                     Or bbBrett.BrikkePlass(1, 13) - bbBrett.BrikkePlass(0, 13) = 16) Then
                         Return -(3008 - YBonde * 10 - Ant3)
@@ -155,16 +154,16 @@ Module Mod_Eval_SluttSpill
 
                 If Ant - Ant2 > 1 Then GoTo LøserUt
 
-                Trekk2Tabell(AleneBondeNøkkelFelt(1, Bonde), Sluttspill, AntTrekk)
+                Trekk2Tabell(AleneBondeNøkkelFelt(1, Bonde), NøkkelFelt, AntTrekk)
                 For u = 1 To AntTrekk
-                    If (BImellom(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) And bbBrett.Brikker(1, 1)) = 0 Then
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u))
+                    If (BImellom(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) And bbBrett.Brikker(1, 1)) = 0 Then
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u))
                     Else
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) + 1
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) + 1
                     End If
-                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) Then
+                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) Then
                         Return 3008 - YBonde * 10 - Ant3
-                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) And XBonde <> 1 And XBonde <> 8 _
+                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) And XBonde <> 1 And XBonde <> 8 _
                     AndAlso (RuteAvstand(bbBrett.BrikkePlass(1, 13), Bonde - 8) < RuteAvstand(bbBrett.BrikkePlass(0, 13), Bonde - 8) _
                     And bbBrett.BrikkePlass(1, 13) - bbBrett.BrikkePlass(0, 13) <> 16) Then
                         Return 3008 - YBonde * 10 - Ant3
@@ -188,16 +187,16 @@ Module Mod_Eval_SluttSpill
                 If Ant - Ant2 > 0 Then GoTo LøserUt
 
 
-                Trekk2Tabell(AleneBondeNøkkelFelt(1, Bonde), Sluttspill, AntTrekk)
+                Trekk2Tabell(AleneBondeNøkkelFelt(1, Bonde), NøkkelFelt, AntTrekk)
                 For u = 1 To AntTrekk
-                    If (BImellom(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) And bbBrett.Brikker(1, 1)) = 0 Then
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u))
+                    If (BImellom(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) And bbBrett.Brikker(1, 1)) = 0 Then
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u))
                     Else
-                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), Sluttspill(u)) + 1
+                        Ant3 = RuteAvstand(bbBrett.BrikkePlass(1, 13), NøkkelFelt(u)) + 1
                     End If
-                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) - 1 Then
+                    If Ant3 < RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) - 1 Then
                         Return -(3008 - YBonde * 10 - Ant3)
-                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), Sluttspill(u)) - 1 And XBonde <> 1 And XBonde <> 8 _
+                    ElseIf Ant3 = RuteAvstand(bbBrett.BrikkePlass(0, 13), NøkkelFelt(u)) - 1 And XBonde <> 1 And XBonde <> 8 _
                     AndAlso (RuteAvstand(bbBrett.BrikkePlass(1, 13), Bonde - 8) < RuteAvstand(bbBrett.BrikkePlass(0, 13), Bonde - 8) - 1 _
                     Or bbBrett.BrikkePlass(1, 13) - bbBrett.BrikkePlass(0, 13) = 16) Then
                         Return -(3008 - YBonde * 10 - Ant3)

@@ -1,14 +1,14 @@
 Module Mod_PGN
 
     Function Trekk2PGN(ByVal Fra As Byte, ByVal Til As Byte) As String
-        Dim Flytt, FlyttTilbake As UFlyttType
-        Dim FraFarge, FraType, TilFarge, TilType As Byte
+        Dim lFlytt, lSvarFlytt As UFlyttType
+        Dim FraFarge, FraBrikkeNr, TilFarge, FraBrikkeType As Byte
         Dim AntTreff As Byte
         Dim Temp(16) As Short
         Dim Teller As Byte
         Dim i, j, k As Byte
         Dim TilRute As Byte
-        Dim Tittel As String
+        Dim Notasjon As String
         BeregnAlleBrikker()
         If LovligTrekk(bbBrett, Fra, Til) = False Then
             Trekk2PGN = "Ulovlig"
@@ -16,14 +16,13 @@ Module Mod_PGN
         End If
         FraFarge = bbBrett.RuteFarge(Fra)
         TilFarge = bbBrett.RuteFarge(Til)
-        FraType = bbBrett.RuteBrikkeNr(Fra)
-        ' TilType is the type of the moving piece, not of the piece on Til.
-        TilType = bbBrett.BrikkeType(FraFarge, FraType)
+        FraBrikkeNr = bbBrett.RuteBrikkeNr(Fra)
+        FraBrikkeType = bbBrett.BrikkeType(FraFarge, FraBrikkeNr)
         ' A pawn that changes file captures, also en passant onto an empty square.
-        If TilType = 1 And Rute2X(Fra) <> Rute2X(Til) Then TilFarge = ByttFarge(FraFarge)
+        If FraBrikkeType = 1 And Rute2X(Fra) <> Rute2X(Til) Then TilFarge = ByttFarge(FraFarge)
         ' Collects every square holding a piece of this colour and type, so we can count how many
         ' of them reach Til.
-        Trekk2Tabell(bbBrett.Brikker(FraFarge, TilType), Temp, Teller)
+        Trekk2Tabell(bbBrett.Brikker(FraFarge, FraBrikkeType), Temp, Teller)
         'Finner antall lovlige felt
         AntTreff = 0
         For i = 1 To Teller
@@ -32,34 +31,34 @@ Module Mod_PGN
             End If
         Next i
         If AntTreff = 0 Then
-            Tittel = "Feil"
+            Notasjon = "Feil"
         ElseIf AntTreff = 1 Then 'Bonde, spring, dronning, konge, Tårn
             ' TilFarge 2 is written without "x", so it stands for an empty target square.
             If TilFarge = 2 Then
-                If TilType = 6 Then 'Konge
+                If FraBrikkeType = 6 Then 'Konge
                     ' A king moving two squares is castling: O-O when Til > Fra, otherwise O-O-O.
                     If RuteAvstand(Fra, Til) = 2 And Til > Fra Then
-                        Tittel = "O-O"
+                        Notasjon = "O-O"
                     ElseIf RuteAvstand(Fra, Til) = 2 And Til < Fra Then
-                        Tittel = "O-O-O"
+                        Notasjon = "O-O-O"
                     Else
-                        Tittel = Type2Char(TilType) & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & LCase(Rute2S(Til))
                     End If
                 Else
-                    Tittel = Type2Char(TilType) & LCase(Rute2S(Til))
+                    Notasjon = Type2Char(FraBrikkeType) & LCase(Rute2S(Til))
                 End If
             Else
-                If TilType = 1 Then 'Bonde
+                If FraBrikkeType = 1 Then 'Bonde
                     ' Pawn captures name the from-file, e.g. "exd5".
-                    Tittel = LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
+                    Notasjon = LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
                 Else
-                    Tittel = Type2Char(TilType) & "x" & LCase(Rute2S(Til))
+                    Notasjon = Type2Char(FraBrikkeType) & "x" & LCase(Rute2S(Til))
                 End If
             End If
         Else
             ' Several candidates: keep only those sharing Fra's Rute2X; if one remains, its file
             ' letter is enough, e.g. "Nbd2".
-            Trekk2Tabell(bbBrett.Brikker(FraFarge, TilType) And FullY(Rute2X(Fra)), Temp, Teller)
+            Trekk2Tabell(bbBrett.Brikker(FraFarge, FraBrikkeType) And FullY(Rute2X(Fra)), Temp, Teller)
             'Finner antall lovlige felt
             AntTreff = 0
             For i = 1 To Teller
@@ -68,21 +67,21 @@ Module Mod_PGN
                 End If
             Next i
             If AntTreff = 0 Then
-                Tittel = "Feil"
+                Notasjon = "Feil"
             ElseIf AntTreff = 1 Then
                 If TilFarge = 2 Then
-                    Tittel = Type2Char(TilType) & LCase(Left$(Rute2S(Fra), 1)) & LCase(Rute2S(Til))
+                    Notasjon = Type2Char(FraBrikkeType) & LCase(Left$(Rute2S(Fra), 1)) & LCase(Rute2S(Til))
                 Else
-                    If TilType = 1 Then
-                        Tittel = LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
+                    If FraBrikkeType = 1 Then
+                        Notasjon = LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
                     Else
-                        Tittel = Type2Char(TilType) & LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & LCase(Left$(Rute2S(Fra), 1)) & "x" & LCase(Rute2S(Til))
                     End If
                 End If
             Else
                 ' Still ambiguous: try Fra's rank digit instead, e.g. "R1e2"; failing that, the
                 ' full from-square.
-                Trekk2Tabell(bbBrett.Brikker(FraFarge, TilType) And Full(Rute2Y(Fra)), Temp, Teller)
+                Trekk2Tabell(bbBrett.Brikker(FraFarge, FraBrikkeType) And Full(Rute2Y(Fra)), Temp, Teller)
                 'Finner antall lovlige felt
                 AntTreff = 0
                 For i = 1 To Teller
@@ -91,29 +90,29 @@ Module Mod_PGN
                     End If
                 Next i
                 If AntTreff = 0 Then
-                    Tittel = "Feil"
+                    Notasjon = "Feil"
                 ElseIf AntTreff = 1 Then
                     If TilFarge = 2 Then
-                        Tittel = Type2Char(TilType) & Mid$(Rute2S(Fra), 2, 1) & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & Mid$(Rute2S(Fra), 2, 1) & LCase(Rute2S(Til))
                     Else
-                        Tittel = Type2Char(TilType) & Mid$(Rute2S(Fra), 2, 1) & "x" & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & Mid$(Rute2S(Fra), 2, 1) & "x" & LCase(Rute2S(Til))
                     End If
                 Else
                     If TilFarge = 2 Then
-                        Tittel = Type2Char(TilType) & LCase(Rute2S(Fra)) & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & LCase(Rute2S(Fra)) & LCase(Rute2S(Til))
                     Else
-                        Tittel = Type2Char(TilType) & LCase(Rute2S(Fra)) & "x" & LCase(Rute2S(Til))
+                        Notasjon = Type2Char(FraBrikkeType) & LCase(Rute2S(Fra)) & "x" & LCase(Rute2S(Til))
                     End If
                 End If
             End If
         End If
         ' Promotion is always written as a queen.
-        If TilType = 1 And (Rute2Y(Til) = 1 Or Rute2Y(Til) = 8) Then
-            Tittel &= "=Q"
+        If FraBrikkeType = 1 And (Rute2Y(Til) = 1 Or Rute2Y(Til) = 8) Then
+            Notasjon &= "=Q"
         End If
         BeregnAlleBrikker()
-        ' Play the move on the board; Flytt keeps what is needed to undo it.
-        Flytt2(Fra, Til, Flytt)
+        ' Play the move on the board; lFlytt keeps what is needed to undo it.
+        Flytt2(Fra, Til, lFlytt)
         BeregnAlleBrikker()
         'Teller antall lovlige trekk for motstander etter utført trekk
         AntTreff = 0
@@ -123,26 +122,26 @@ Module Mod_PGN
                 j = bbBrett.BrikkePlass(bbBrett.Tur, i)
                 TilRute = bbBrett.LovligTabell(bbBrett.Tur, i).Tabell(k)
                 BeregnAlleBrikker()
-                If Flytt2(j, TilRute, FlyttTilbake) = True Then
+                If Flytt2(j, TilRute, lSvarFlytt) = True Then
                     AntTreff += 1
                 End If
-                FlyttTilbake2(FlyttTilbake)
+                FlyttTilbake2(lSvarFlytt)
             Next k
         Next i
         ' No replies and in check gives "#"; check with replies gives "+"; no replies without
         ' check adds nothing.
         If AntTreff = 0 Then
             If ErSjakk(bbBrett.Tur, bbBrett) Then
-                Tittel = Tittel & "#"
+                Notasjon = Notasjon & "#"
             End If
         Else
             If ErSjakk(bbBrett.Tur, bbBrett) Then
-                Tittel = Tittel & "+"
+                Notasjon = Notasjon & "+"
             End If
         End If
         ' Undo the move so the board is left as it was.
-        FlyttTilbake2(Flytt)
-        Trekk2PGN = Tittel
+        FlyttTilbake2(lFlytt)
+        Trekk2PGN = Notasjon
     End Function
 
     Function Type2Char(ByVal BrikkeType As Byte) As String

@@ -38,7 +38,7 @@ Module Mod_TestSuits
         Dim NåddDybde As Byte
         Dim Tidsgrense As Double
         Dim muligBestTrekk As Integer
-        Dim Feilmelding As String
+        Dim TrekkL As String
         Dim TidsForbruk As Boolean
         Dim ResStreng As String
         Dim Start, OppgStart, Slutt As Double
@@ -129,7 +129,7 @@ Module Mod_TestSuits
         Start = CDbl(My.Computer.Clock.TickCount)
         ResStreng = ""
         For j = 1 To Ant
-            Feilmelding = ""
+            TrekkL = ""
 
             ' ReDim without Preserve clears these tables, so nothing from the previous position
             ' carries over.
@@ -142,18 +142,18 @@ Module Mod_TestSuits
             Call LesFEN(TestSuits(j).FEN)
 
             OppgStart = My.Computer.Clock.TickCount
-            muligBestTrekk = FinnTrekkbbIterativ(bbBrett.Tur, Dybde, Feilmelding, TidsForbruk, 0, Tidsgrense, NåddDybde, True, 0)
+            muligBestTrekk = FinnTrekkbbIterativ(bbBrett.Tur, Dybde, TrekkL, TidsForbruk, 0, Tidsgrense, NåddDybde, True, 0)
             Slutt = My.Computer.Clock.TickCount
             TestSuits(j).Dybde = NåddDybde
             ' TickCount is in milliseconds; 2350 ms is logged as 2.35.
             TestSuits(j).Tid = (Slutt - OppgStart) / 1000
 
             Dim muligTrekk As String
-            ' Either branch leaves muligTrekk holding the first four characters of Feilmelding,
+            ' Either branch leaves muligTrekk holding the first four characters of TrekkL,
             ' read as two two-character squares.
-            muligTrekk = CStr(S2Rute(Left(UCase(Feilmelding), 2))) & CStr(S2Rute(Mid(UCase(Feilmelding), 3, 2)))
-            If Left(Feilmelding, 4) <> muligTrekk Then
-                muligTrekk = Left(Feilmelding, 4)
+            muligTrekk = CStr(S2Rute(Left(UCase(TrekkL), 2))) & CStr(S2Rute(Mid(UCase(TrekkL), 3, 2)))
+            If Left(TrekkL, 4) <> muligTrekk Then
+                muligTrekk = Left(TrekkL, 4)
             End If
             TestSuits(j).Svar = Trekk2PGN(S2Rute(Mid(muligTrekk, 1, 2)), S2Rute(Mid(muligTrekk, 3, 2)))
 
@@ -207,7 +207,7 @@ Module Mod_TestSuits
         Dim Dybde As Byte
         Dim NåddDybde As Byte
         Dim Tidsgrense As Double
-        Dim Feilmelding As String
+        Dim TrekkL As String
         Dim TidsForbruk As Boolean
         Dim Evalverdi As Integer
         Dim ResStreng As String
@@ -289,7 +289,7 @@ Module Mod_TestSuits
         Start = CDbl(My.Computer.Clock.TickCount)
         ResStreng = ""
         For j = 1 To Ant
-            Feilmelding = ""
+            TrekkL = ""
             Call LesFEN(TestSuits(j).FEN)
 
             OppgStart = My.Computer.Clock.TickCount
@@ -297,7 +297,7 @@ Module Mod_TestSuits
             If Dybde = 0 Then
                 Evalverdi = Eval(bbBrett.Tur)
             Else
-                Evalverdi = FinnTrekkbbIterativ(bbBrett.Tur, Dybde, Feilmelding, TidsForbruk, 0, Tidsgrense, NåddDybde, False, 0)
+                Evalverdi = FinnTrekkbbIterativ(bbBrett.Tur, Dybde, TrekkL, TidsForbruk, 0, Tidsgrense, NåddDybde, False, 0)
             End If
             Slutt = My.Computer.Clock.TickCount
             TestSuits(j).Dybde = NåddDybde
@@ -311,7 +311,7 @@ Module Mod_TestSuits
 
             If Dybde > 0 Then
                 Dim muligTrekk As String
-                ' Here the move is taken from the analysis list, not from Feilmelding.
+                ' Here the move is taken from the analysis list, not from TrekkL.
                 muligTrekk = Mid(AnalyseListe(MaxHintDybde).TrekkListe, 1, 4)
                 TestSuits(j).Svar = Trekk2PGN(S2Rute(Mid(muligTrekk, 1, 2)), S2Rute(Mid(muligTrekk, 3, 2)))
 
