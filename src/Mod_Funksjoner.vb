@@ -137,74 +137,74 @@ Module Mod_Funksjoner
     ''' check. The scoring tiers are the same as in FinnAlleTrekk.
     ''' </summary>
     Sub FinnAlleTrekkSjakk(ByVal bbbrett As bbBrettType, ByVal Farge As Byte, ByVal RDybde As Byte, ByVal zFra As Byte, ByVal ZTil As Byte, ByVal AspFra As Byte, ByVal AspTil As Byte, ByRef bPVS As Boolean, ByRef FraTrekk() As Byte, ByRef TilTrekk() As Byte, ByRef FraTrekk2() As Byte, ByRef TilTrekk2() As Byte, ByRef SorterVerdi() As Integer, ByRef Ant As Integer, ByRef AntSlag As Byte, ByVal lzTrekk As Boolean, ByVal NodeType As Byte)
-        Dim ii, j, Temp, lTemp As Byte
+        Dim ii, j, TrekkFra, TrekkTil As Byte
         Dim SEETemp As Integer
         Ant = 0
         AntSlag = 0
 
         For ii = 1 To AntBrikkerIgjen(Farge)
             For j = 1 To bbbrett.AntTrekk(Farge, BrikkerIgjen(Farge, ii))
-                Temp = bbbrett.BrikkePlass(Farge, BrikkerIgjen(Farge, ii))
-                lTemp = bbbrett.LovligTabell(Farge, BrikkerIgjen(Farge, ii)).Tabell(j)
-                If LovligTrekkSjakk(bbbrett, Temp, lTemp) = True Then
-                    If Temp = zFra And lTemp = ZTil Then 'Hash-trekk
+                TrekkFra = bbbrett.BrikkePlass(Farge, BrikkerIgjen(Farge, ii))
+                TrekkTil = bbbrett.LovligTabell(Farge, BrikkerIgjen(Farge, ii)).Tabell(j)
+                If LovligTrekkSjakk(bbbrett, TrekkFra, TrekkTil) = True Then
+                    If TrekkFra = zFra And TrekkTil = ZTil Then 'Hash-trekk
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 30000
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
                         bPVS = True
-                    ElseIf Temp = AspFra And lTemp = AspTil Then 'IID trekk
+                    ElseIf TrekkFra = AspFra And TrekkTil = AspTil Then 'IID trekk
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 20000
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
                         bPVS = True
                     Else
-                        If RDybde = 0 And GodeTrekk(0, Temp, lTemp) > 0 Then  'Tatte trekk
+                        If RDybde = 0 And GodeTrekk(0, TrekkFra, TrekkTil) > 0 Then  'Tatte trekk
                             AntSlag += 1
-                            SorterVerdi(AntSlag) = 11000 + GodeTrekk(0, Temp, lTemp)
-                            FraTrekk(AntSlag) = Temp
-                            TilTrekk(AntSlag) = lTemp
+                            SorterVerdi(AntSlag) = 11000 + GodeTrekk(0, TrekkFra, TrekkTil)
+                            FraTrekk(AntSlag) = TrekkFra
+                            TilTrekk(AntSlag) = TrekkTil
                         End If
-                        If RDybde = 0 And SubTre(Temp, lTemp) > 0 Then  'Subtre-trekk
+                        If RDybde = 0 And SubTre(TrekkFra, TrekkTil) > 0 Then  'Subtre-trekk
                             AntSlag += 1
-                            SorterVerdi(AntSlag) = Math.Round(SubTre(Temp, lTemp) * 500 / AntTrekkAnal) + 10000
-                            FraTrekk(AntSlag) = Temp
-                            TilTrekk(AntSlag) = lTemp
+                            SorterVerdi(AntSlag) = Math.Round(SubTre(TrekkFra, TrekkTil) * 500 / AntTrekkAnal) + 10000
+                            FraTrekk(AntSlag) = TrekkFra
+                            TilTrekk(AntSlag) = TrekkTil
                         Else
                             SEETemp = 0
 
                             If Farge = 0 Then
-                                If bbbrett.BrikkeType(0, bbbrett.RuteBrikkeNr(Temp)) = 1 And Rute2Y(lTemp) = 8 Then
-                                    SEETemp = SEE(Temp, lTemp)
+                                If bbbrett.BrikkeType(0, bbbrett.RuteBrikkeNr(TrekkFra)) = 1 And Rute2Y(TrekkTil) = 8 Then
+                                    SEETemp = SEE(TrekkFra, TrekkTil)
                                     If SEETemp > -50 Then
                                         AntSlag += 1
                                         SorterVerdi(AntSlag) = 9000
-                                        FraTrekk(AntSlag) = Temp
-                                        TilTrekk(AntSlag) = lTemp
+                                        FraTrekk(AntSlag) = TrekkFra
+                                        TilTrekk(AntSlag) = TrekkTil
                                         GoTo NesteTrekk
                                     End If
                                 End If
                             Else
-                                If bbbrett.BrikkeType(1, bbbrett.RuteBrikkeNr(Temp)) = 1 And Rute2Y(lTemp) = 1 Then
-                                    SEETemp = SEE(Temp, lTemp)
+                                If bbbrett.BrikkeType(1, bbbrett.RuteBrikkeNr(TrekkFra)) = 1 And Rute2Y(TrekkTil) = 1 Then
+                                    SEETemp = SEE(TrekkFra, TrekkTil)
                                     If SEETemp > -50 Then
                                         AntSlag += 1
                                         SorterVerdi(AntSlag) = 9000
-                                        FraTrekk(AntSlag) = Temp
-                                        TilTrekk(AntSlag) = lTemp
+                                        FraTrekk(AntSlag) = TrekkFra
+                                        TilTrekk(AntSlag) = TrekkTil
                                         GoTo NesteTrekk
                                     End If
                                 End If
                             End If
-                            If bbbrett.RuteFarge(lTemp) <> 2 And bbbrett.RuteFarge(lTemp) <> Farge Then
+                            If bbbrett.RuteFarge(TrekkTil) <> 2 And bbbrett.RuteFarge(TrekkTil) <> Farge Then
                                 'Slag er umiddelbart interessante
-                                SEETemp = SEE(Temp, lTemp)
+                                SEETemp = SEE(TrekkFra, TrekkTil)
                                 If SEETemp > -50 Then
                                     AntSlag += 1
                                     SorterVerdi(AntSlag) = SEETemp + 7950
-                                    FraTrekk(AntSlag) = Temp
-                                    TilTrekk(AntSlag) = lTemp
+                                    FraTrekk(AntSlag) = TrekkFra
+                                    TilTrekk(AntSlag) = TrekkTil
                                     If SEETemp > 50 Then
                                         bPVS = True
                                     End If
@@ -212,45 +212,45 @@ Module Mod_Funksjoner
                                 End If
                             End If
 
-                            If Temp = MaxKillerFra(RDybde, 1) And lTemp = MaxKillerTil(RDybde, 1) Then 'Kun killers i hovedvariantsøk, for å spare plass.
+                            If TrekkFra = MaxKillerFra(RDybde, 1) And TrekkTil = MaxKillerTil(RDybde, 1) Then 'Kun killers i hovedvariantsøk, for å spare plass.
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 8002
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf Temp = MaxKillerFra(RDybde, 2) And lTemp = MaxKillerTil(RDybde, 2) Then
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf TrekkFra = MaxKillerFra(RDybde, 2) And TrekkTil = MaxKillerTil(RDybde, 2) Then
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 8001
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf Temp = MaxKillerFra(RDybde + 2, 1) And lTemp = MaxKillerTil(RDybde + 2, 1) Then
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf TrekkFra = MaxKillerFra(RDybde + 2, 1) And TrekkTil = MaxKillerTil(RDybde + 2, 1) Then
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 7991
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf Temp = MaxKillerFra(RDybde + 2, 2) And lTemp = MaxKillerTil(RDybde + 2, 2) Then
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf TrekkFra = MaxKillerFra(RDybde + 2, 2) And TrekkTil = MaxKillerTil(RDybde + 2, 2) Then
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 7990
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf HistHeur(Temp, lTemp) / (HistHeur(0, 0) + 1) > 0 Then
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf HistHeur(TrekkFra, TrekkTil) / (HistHeur(0, 0) + 1) > 0 Then
                                 AntSlag += 1
-                                SorterVerdi(AntSlag) = Math.Round(HistHeur(Temp, lTemp) / HistHeur(0, 0) * 1000) + 2000
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf HistKiller(RDybde, Temp, lTemp) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
+                                SorterVerdi(AntSlag) = Math.Round(HistHeur(TrekkFra, TrekkTil) / HistHeur(0, 0) * 1000) + 2000
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf HistKiller(RDybde, TrekkFra, TrekkTil) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
                                 AntSlag += 1
-                                SorterVerdi(AntSlag) = Math.Round(HistKiller(RDybde, Temp, lTemp) / HistKiller(RDybde, 0, 0) * 1000) + 1
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
-                            ElseIf 0 And GodeTrekk(RDybde, Temp, lTemp) <> 0 Then
+                                SorterVerdi(AntSlag) = Math.Round(HistKiller(RDybde, TrekkFra, TrekkTil) / HistKiller(RDybde, 0, 0) * 1000) + 1
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
+                            ElseIf 0 And GodeTrekk(RDybde, TrekkFra, TrekkTil) <> 0 Then
                                 AntSlag += 1
-                                SorterVerdi(AntSlag) = GodeTrekk(RDybde, Temp, lTemp) - 5500
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
+                                SorterVerdi(AntSlag) = GodeTrekk(RDybde, TrekkFra, TrekkTil) - 5500
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
                             Else
                                 Ant += 1
-                                FraTrekk2(Ant) = Temp
-                                TilTrekk2(Ant) = lTemp
+                                FraTrekk2(Ant) = TrekkFra
+                                TilTrekk2(Ant) = TrekkTil
                             End If
                         End If
                     End If
@@ -269,80 +269,80 @@ NesteTrekk:
     ''' history, and 1..1001 for ply history. Each list holds slots 1..90 in FinnTrekkbb2.
     ''' </summary>
     Sub FinnAlleTrekk(ByVal Farge As Byte, ByVal RDybde As Byte, ByVal zFra As Byte, ByVal ZTil As Byte, ByVal zFra2 As Byte, ByVal ZTil2 As Byte, ByVal AspFra As Byte, ByVal AspTil As Byte, ByRef bPVS As Boolean, ByRef FraTrekk() As Byte, ByRef TilTrekk() As Byte, ByRef FraTrekk2() As Byte, ByRef TilTrekk2() As Byte, ByRef SorterVerdi() As Integer, ByRef Ant As Integer, ByRef AntSlag As Byte, ByVal lzTrekk As Boolean)
-        Dim ii, j, Temp As Byte
-        Dim lTemp As Byte
+        Dim ii, j, TrekkFra As Byte
+        Dim TrekkTil As Byte
         Dim SEETemp As Integer
         Ant = 0
         AntSlag = 0
         For ii = 1 To AntBrikkerIgjen(Farge)
-            Temp = bbBrett.BrikkePlass(Farge, BrikkerIgjen(Farge, ii))
+            TrekkFra = bbBrett.BrikkePlass(Farge, BrikkerIgjen(Farge, ii))
             For j = 1 To bbBrett.AntTrekk(Farge, BrikkerIgjen(Farge, ii))
-                lTemp = bbBrett.LovligTabell(Farge, BrikkerIgjen(Farge, ii)).Tabell(j)
+                TrekkTil = bbBrett.LovligTabell(Farge, BrikkerIgjen(Farge, ii)).Tabell(j)
                 ' bPVS is set by a hash or IID move and by a capture with SEE above 50.
-                If Temp = zFra And lTemp = ZTil Then 'Hash-trekk
+                If TrekkFra = zFra And TrekkTil = ZTil Then 'Hash-trekk
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 30000
-                    FraTrekk(AntSlag) = Temp
-                    TilTrekk(AntSlag) = lTemp
+                    FraTrekk(AntSlag) = TrekkFra
+                    TilTrekk(AntSlag) = TrekkTil
                     bPVS = True
-                ElseIf Temp = zFra2 And lTemp = ZTil2 Then 'Hash-trekk fra tabell 2
+                ElseIf TrekkFra = zFra2 And TrekkTil = ZTil2 Then 'Hash-trekk fra tabell 2
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 20000
-                    FraTrekk(AntSlag) = Temp
-                    TilTrekk(AntSlag) = lTemp
+                    FraTrekk(AntSlag) = TrekkFra
+                    TilTrekk(AntSlag) = TrekkTil
                     bPVS = True
-                ElseIf Temp = AspFra And lTemp = AspTil Then 'IID trekk
+                ElseIf TrekkFra = AspFra And TrekkTil = AspTil Then 'IID trekk
                     AntSlag += 1
                     SorterVerdi(AntSlag) = 20000
-                    FraTrekk(AntSlag) = Temp
-                    TilTrekk(AntSlag) = lTemp
+                    FraTrekk(AntSlag) = TrekkFra
+                    TilTrekk(AntSlag) = TrekkTil
                     bPVS = True
-                ElseIf RDybde = 0 And GodeTrekk(0, Temp, lTemp) > 0 Then  'Tatte trekk
+                ElseIf RDybde = 0 And GodeTrekk(0, TrekkFra, TrekkTil) > 0 Then  'Tatte trekk
                     AntSlag += 1
-                    SorterVerdi(AntSlag) = 11000 + GodeTrekk(0, Temp, lTemp)
-                    FraTrekk(AntSlag) = Temp
-                    TilTrekk(AntSlag) = lTemp
-                ElseIf RDybde = 0 And SubTre(Temp, lTemp) > 0 Then  'Subtre-trekk
+                    SorterVerdi(AntSlag) = 11000 + GodeTrekk(0, TrekkFra, TrekkTil)
+                    FraTrekk(AntSlag) = TrekkFra
+                    TilTrekk(AntSlag) = TrekkTil
+                ElseIf RDybde = 0 And SubTre(TrekkFra, TrekkTil) > 0 Then  'Subtre-trekk
                     AntSlag += 1
-                    SorterVerdi(AntSlag) = Math.Round(SubTre(Temp, lTemp) * 500 / AntTrekkAnal) + 10000
-                    FraTrekk(AntSlag) = Temp
-                    TilTrekk(AntSlag) = lTemp
+                    SorterVerdi(AntSlag) = Math.Round(SubTre(TrekkFra, TrekkTil) * 500 / AntTrekkAnal) + 10000
+                    FraTrekk(AntSlag) = TrekkFra
+                    TilTrekk(AntSlag) = TrekkTil
                 Else
                     SEETemp = 0
 
                     If Farge = 0 Then
-                        If bbBrett.BrikkeType(0, bbBrett.RuteBrikkeNr(Temp)) = 1 And Rute2Y(lTemp) = 8 Then
-                            SEETemp = SEE(Temp, lTemp)
+                        If bbBrett.BrikkeType(0, bbBrett.RuteBrikkeNr(TrekkFra)) = 1 And Rute2Y(TrekkTil) = 8 Then
+                            SEETemp = SEE(TrekkFra, TrekkTil)
                             If SEETemp > -50 Then
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 9000
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
                                 GoTo NesteTrekk
                             End If
                         End If
                     Else
-                        If bbBrett.BrikkeType(1, bbBrett.RuteBrikkeNr(Temp)) = 1 And Rute2Y(lTemp) = 1 Then
-                            SEETemp = SEE(Temp, lTemp)
+                        If bbBrett.BrikkeType(1, bbBrett.RuteBrikkeNr(TrekkFra)) = 1 And Rute2Y(TrekkTil) = 1 Then
+                            SEETemp = SEE(TrekkFra, TrekkTil)
                             If SEETemp > -50 Then
                                 AntSlag += 1
                                 SorterVerdi(AntSlag) = 9000
-                                FraTrekk(AntSlag) = Temp
-                                TilTrekk(AntSlag) = lTemp
+                                FraTrekk(AntSlag) = TrekkFra
+                                TilTrekk(AntSlag) = TrekkTil
                                 GoTo NesteTrekk
                             End If
                         End If
                     End If
-                    If bbBrett.RuteFarge(lTemp) <> 2 And bbBrett.RuteFarge(lTemp) <> Farge Then
+                    If bbBrett.RuteFarge(TrekkTil) <> 2 And bbBrett.RuteFarge(TrekkTil) <> Farge Then
                         'Slag er umiddelbart interessante
-                        SEETemp = SEE(Temp, lTemp)
+                        SEETemp = SEE(TrekkFra, TrekkTil)
                         If SEETemp > -50 Then
                             AntSlag += 1
                             ' Capture scores overlap the killer band: SEE 52 gives 8002, the
                             ' same as killer slot 1.
                             SorterVerdi(AntSlag) = SEETemp + 7950
-                            FraTrekk(AntSlag) = Temp
-                            TilTrekk(AntSlag) = lTemp
+                            FraTrekk(AntSlag) = TrekkFra
+                            TilTrekk(AntSlag) = TrekkTil
                             If SEETemp > 50 Then
                                 bPVS = True
                             End If
@@ -352,52 +352,52 @@ NesteTrekk:
 
                     ' Killers of this ply come first, then the ones stored two plies up
                     ' (RDybde + 2).
-                    If Temp = MaxKillerFra(RDybde, 1) And lTemp = MaxKillerTil(RDybde, 1) Then 'Kun killers i hovedvariantsøk, for å spare plass.
+                    If TrekkFra = MaxKillerFra(RDybde, 1) And TrekkTil = MaxKillerTil(RDybde, 1) Then 'Kun killers i hovedvariantsøk, for å spare plass.
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 8002
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf Temp = MaxKillerFra(RDybde, 2) And lTemp = MaxKillerTil(RDybde, 2) Then
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf TrekkFra = MaxKillerFra(RDybde, 2) And TrekkTil = MaxKillerTil(RDybde, 2) Then
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 8001
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf Temp = MaxKillerFra(RDybde + 2, 1) And lTemp = MaxKillerTil(RDybde + 2, 1) Then
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf TrekkFra = MaxKillerFra(RDybde + 2, 1) And TrekkTil = MaxKillerTil(RDybde + 2, 1) Then
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 7991
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf Temp = MaxKillerFra(RDybde + 2, 2) And lTemp = MaxKillerTil(RDybde + 2, 2) Then
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf TrekkFra = MaxKillerFra(RDybde + 2, 2) And TrekkTil = MaxKillerTil(RDybde + 2, 2) Then
                         AntSlag += 1
                         SorterVerdi(AntSlag) = 7990
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf HistHeur(Temp, lTemp) / (HistHeur(0, 0) + 1) > 0 Then
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf HistHeur(TrekkFra, TrekkTil) / (HistHeur(0, 0) + 1) > 0 Then
                         AntSlag += 1
                         ' This branch only runs for a positive count; the +1 in the test only
                         ' keeps the divisor non-zero. Since the total is never below one
                         ' entry, the score lies in 2000..3000. For example, 50 of 200 gives
                         ' 2250.
-                        SorterVerdi(AntSlag) = Math.Round(HistHeur(Temp, lTemp) / HistHeur(0, 0) * 1000) + 2000
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf HistKiller(RDybde, Temp, lTemp) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
+                        SorterVerdi(AntSlag) = Math.Round(HistHeur(TrekkFra, TrekkTil) / HistHeur(0, 0) * 1000) + 2000
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf HistKiller(RDybde, TrekkFra, TrekkTil) / (HistKiller(RDybde, 0, 0) + 1) > 0 Then
                         AntSlag += 1
                         ' Same scale for the ply table, 1..1001.
-                        SorterVerdi(AntSlag) = Math.Round(HistKiller(RDybde, Temp, lTemp) / HistKiller(RDybde, 0, 0) * 1000) + 1
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
-                    ElseIf 0 And GodeTrekk(RDybde, Temp, lTemp) <> 0 Then
+                        SorterVerdi(AntSlag) = Math.Round(HistKiller(RDybde, TrekkFra, TrekkTil) / HistKiller(RDybde, 0, 0) * 1000) + 1
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
+                    ElseIf 0 And GodeTrekk(RDybde, TrekkFra, TrekkTil) <> 0 Then
                         AntSlag += 1
-                        SorterVerdi(AntSlag) = GodeTrekk(RDybde, Temp, lTemp) - 5500
-                        FraTrekk(AntSlag) = Temp
-                        TilTrekk(AntSlag) = lTemp
+                        SorterVerdi(AntSlag) = GodeTrekk(RDybde, TrekkFra, TrekkTil) - 5500
+                        FraTrekk(AntSlag) = TrekkFra
+                        TilTrekk(AntSlag) = TrekkTil
                     Else
                         ' Moves without any score are searched after all scored ones, in
                         ' generation order.
                         Ant += 1
-                        FraTrekk2(Ant) = Temp
-                        TilTrekk2(Ant) = lTemp
+                        FraTrekk2(Ant) = TrekkFra
+                        TilTrekk2(Ant) = TrekkTil
                     End If
                 End If
 NesteTrekk:

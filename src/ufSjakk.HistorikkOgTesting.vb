@@ -346,7 +346,7 @@ Partial Public Class ufSjakk
 
         Dim Linje(40) As Short
         Dim i As Short
-        Dim Type As Short
+        Dim Brikke As Short
         Dim Farge As Short
         Dim AntTrekk As Byte
         Dim Rute As Short
@@ -364,15 +364,13 @@ Partial Public Class ufSjakk
             For j = 1 To 16
                 If bbBrett.BrikkePlass(i, j) = Rute Then
                     Farge = i
-                    ' Here Type holds the slot j, which is how Truer is indexed, just as Lovlig
-                    ' and Berørte are indexed by Brikke.
-                    Type = j
+                    Brikke = j
                 End If
             Next
         Next
 
-        Trekk2Tabell(bbBrett.Truer(Farge, Type), Linje, AntTrekk)
-        Trekk2Tabell(bbBrett.Truer(Farge, Type), Linje, AntTrekk)
+        Trekk2Tabell(bbBrett.Truer(Farge, Brikke), Linje, AntTrekk)
+        Trekk2Tabell(bbBrett.Truer(Farge, Brikke), Linje, AntTrekk)
         VisRuter(Linje, Color.DarkRed, AntTrekk)
 
     End Sub

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The main window's jobs, through its own controls and handlers.
+''' The main window, through its own controls and handlers.
 ''' </summary>
 Public Class VinduTester
 
